@@ -1,0 +1,6 @@
+Public Module CustomModule
+    Public UID As String = ""
+    Public AppMsg As String = ""
+    Public F As Form
+    Public ConnectionString As String = ""
+End Module
