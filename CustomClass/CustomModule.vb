@@ -1,4 +1,5 @@
-Public Module CustomModule
+' The shared library's module: its members are split over CustomModule.*.vb (Partial).
+Partial Public Module CustomModule
     Public UID As String = ""
     Public AppMsg As String = ""
     Public F As Form
