@@ -4,4 +4,6 @@ Partial Public Module CustomModule
     Public AppMsg As String = ""
     Public F As Form
     Public ConnectionString As String = ""
+    ' The root folder of the documents' attachments (a setting of the program).
+    Public AttachRoot As String = "attach"
 End Module

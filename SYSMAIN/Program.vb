@@ -9,6 +9,7 @@ Public Module Program
         CustomModule.ConnectionString = ConfigurationManager.ConnectionStrings("ame").ConnectionString
         CustomModule.UID = ConfigurationManager.AppSettings("UID")
         CustomModule.AppMsg = ConfigurationManager.AppSettings("AppMsg")
+        CustomModule.AttachRoot = ConfigurationManager.AppSettings("AttachRoot")
         CustomModule.F = New MAIN
         Application.Run(CustomModule.F)
     End Sub
