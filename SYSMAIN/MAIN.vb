@@ -1,3 +1,5 @@
+Imports CustomClass
+
 ' The main MDI window: its menu opens the documents of Lib2 as MDI children.
 Public Class MAIN
     Inherits Form
@@ -9,8 +11,19 @@ Public Class MAIN
         WindowState = FormWindowState.Maximized
         Dim Menu As New MenuStrip
         Dim M_AR As New ToolStripMenuItem("AR")
+        M_AR.DropDownItems.Add(New ToolStripMenuItem("Receive Payment", Nothing, Sub() Open("AR_PY", Function() New Lib2.AR_PY)) With {.Name = "M_AR_PY"})
+        M_AR.DropDownItems.Add(New ToolStripMenuItem("Sales Shipment", Nothing, Sub() Open("AR_SM", Function() New Lib2.AR_SM)) With {.Name = "M_AR_SM"})
         Menu.Items.Add(M_AR)
         MainMenuStrip = Menu
         Controls.Add(Menu)
+    End Sub
+
+    ' Shows the document window FormName (its Name and Tag) as a child of CustomModule.F: the one already open, if any.
+    Sub Open(FormName As String, Create As Func(Of Form))
+        If MyPermission(FrmRep.None, Permission.View, FormName) Then Exit Sub
+        Dim FRM As Form = If(GetChild(FormName, FormName), Create())
+        FRM.MdiParent = CustomModule.F
+        FRM.Show()
+        FRM.BringToFront()
     End Sub
 End Class

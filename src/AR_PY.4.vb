@@ -100,19 +100,17 @@ Partial Public Class AR_PY
                                     Changed = False
                                     Row.Cells(11).Value = ToDouble(frm.L_8.Text, P_DEC_AMT_FOR)
 
+                                    ' The dialog returns this invoice's lines only: they replace the
+                                    ' invoice's earlier lines (removed, not left Deleted).
                                     DT_TEMP.Rows.Cast(Of DataRow)() _
-                                        .Where(Function(z) z!id_ref <> Row.Cells(0).Value).ToList.ForEach(
+                                        .Where(Function(z) z!var_num = Row.Cells(0).Value).ToList.ForEach(
                                         Sub(y)
-                                            y.Delete()
+                                            DT_TEMP.Rows.Remove(y)
                                         End Sub)
 
-                                    ' Values are added by position. The 18 columns must match
-                                    ' DT_TEMP's column order exactly.
                                     .DT_TEMP.Rows.Cast(Of DataRow) _
                                         .ToList.ForEach(Sub(y)
-                                                            DT_TEMP.Rows.Add(y!row_id, y!row_num, y!tran_date, y!src, y!id, y!desc,
-                                                                             y!id_ref, y!currency, y!rate, y!P_status, y!amt_for, y!paid_for, y!bal_for,
-                                                                             y!amt_fun, y!paid_fun, y!bal_fun, y!amt, y!paid)
+                                                            DT_TEMP.Rows.Add(y.ItemArray)
                                                         End Sub)
                                 End If
                             End With
@@ -133,7 +131,7 @@ Partial Public Class AR_PY
                             .Params.Add(P_DEC_AMT_FOR)
                             .Params.Add(P_DEC_AMT_FUN)
                             .Params.Add(P_DEC_RATE_FOR)
-                            .Params.Add(ToDouble(T_RATE1.Text.Trim, 2))
+                            .Params.Add(ToDoubleNoRound(T_RATE1.Text.Trim))
                             .DT_TEMP = DT_TEMP.Copy
                             .L_1.Text = T_ID.Text.Trim
                             .L_2.Text = T_CUS.Text.Trim & If(T_CUS_NAME.Text.Trim <> "", " - " & T_CUS_NAME.Text.Trim, "")
@@ -162,13 +160,11 @@ Partial Public Class AR_PY
                                 ' On OK, the dialog's copy replaces every row of DT_TEMP.
                                 DT_TEMP.Rows.Cast(Of DataRow)() _
                                     .ToList.ForEach(Sub(y)
-                                                        y.Delete()
+                                                        DT_TEMP.Rows.Remove(y)
                                                     End Sub)
                                 .DT_TEMP.Rows.Cast(Of DataRow) _
                                     .ToList.ForEach(Sub(y)
-                                                        DT_TEMP.Rows.Add(y!row_id, y!row_num, y!tran_date, y!src, y!id, y!desc,
-                                                                         y!id_ref, y!currency, y!rate, y!P_status, y!amt_for, y!paid_for, y!bal_for,
-                                                                         y!amt_fun, y!paid_fun, y!bal_fun, y!amt, y!paid)
+                                                        DT_TEMP.Rows.Add(y.ItemArray)
                                                     End Sub)
                             End If
                         End With
@@ -223,61 +219,29 @@ Partial Public Class AR_PY
                                     Row.Cells(9).Value = ToDouble(frm_ite.L_10.Text, P_DEC_AMT_FOR)
 
                                     DT_APP_ITE_1.Rows.Cast(Of DataRow)() _
-                                        .Where(Function(z) z!id_ref <> Row.Cells(0).Value).ToList.ForEach(
+                                        .Where(Function(z) z!var_num = Row.Cells(0).Value).ToList.ForEach(
                                         Sub(y)
-                                            y.Delete()
+                                            DT_APP_ITE_1.Rows.Remove(y)
                                         End Sub)
 
                                     '' '========= Detail
                                     .DT_APP_ITE_1.Rows.Cast(Of DataRow) _
                                        .ToList.ForEach(Sub(y)
-                                                           ' The same 18-column positional layout as DT_TEMP,
-                                                           ' so it must match DT_APP_ITE_1's column order.
-                                                           DT_APP_ITE_1.Rows.Add(y!row_id, y!row_num, y!tran_date, y!src,
-                                                                                 y!id, y!desc, y!id_ref, y!currency, y!rate,
-                                                                                 y!P_status, y!amt_for, y!paid_for, y!bal_for,
-                                                                                 y!amt_fun, y!paid_fun, y!bal_fun, y!amt, y!paid)
+                                                           ' The dialog returns this invoice's lines only.
+                                                           DT_APP_ITE_1.Rows.Add(y.ItemArray)
                                                        End Sub)
 
                                     '' '========= Master
-                                    DT_TEMP.Rows.Clear()
+                                    ' Cell 11 now holds the lines' applied total, so this invoice's own
+                                    ' credit and GL lines give way; the dialog's DT_APP_ITE_2 holds all
+                                    ' the receipt's line applications.
+                                    DT_TEMP.Rows.Cast(Of DataRow).Where(Function(z) z!var_num = Row.Cells(0).Value).ToList.ForEach(Sub(y) DT_TEMP.Rows.Remove(y))
                                     DT_APP_ITE_2.Rows.Clear()
-                                    Dim ACC_Break As String = Nothing
-                                    ' Method starts at 1, so the first row always gets a header,
-                                    ' even when its acc matches the initial ACC_Break.
-                                    Dim Method As Integer = 1
                                     .DT_APP_ITE_2.Rows.Cast(Of DataRow) _
                                     .ToList.ForEach(
                                         Sub(y)
-                                            ' Each change of acc starts a new group. The group's
-                                            ' first row is preceded by a header row holding (acc,
-                                            ' GLAccount). For example, accs A, A, B become header
-                                            ' A, A1, A2, header B, B1. Unsorted input repeats
-                                            ' headers for the same acc.
-                                            If ACC_Break <> y!acc Then
-                                                ACC_Break = y!acc
-                                                Method = 1
-                                            End If
-                                            If Method = 1 Then
-                                                DT_APP_ITE_2.Rows.Add(y!acc, y!GLAccount)
-                                                DT_APP_ITE_2.Rows.Add(y!row_id, y!row_num, y!id_ref,
-                                                                      y!des, y!amt_for, y!paid_for, y!bal_for,
-                                                                      y!amt_fun, y!paid_fun, y!bal_fun,
-                                                                      y!amt, y!paid)
-                                                Method = 0
-                                            Else
-                                                DT_APP_ITE_2.Rows.Add(y!row_id, y!row_num, y!id_ref,
-                                                                        y!des, y!amt_for, y!paid_for, y!bal_for,
-                                                                        y!amt_fun, y!paid_fun, y!bal_fun,
-                                                                        y!amt, y!paid)
-                                            End If
+                                            DT_APP_ITE_2.Rows.Add(y.ItemArray)
                                         End Sub)
-
-                                    DT_TEMP.Rows.Cast(Of DataRow) _
-                                        .ToList.ForEach(Sub(y)
-                                                            DT_APP_ITE_2.Rows.Add(y!id, y!bp_id, y!currency, y!rate,
-                                                                                              y!amt_for, y!amt_fun)
-                                                        End Sub)
 
                                 End If
                             End With

@@ -185,8 +185,8 @@ Partial Public Class AR_PY
                 ' This runs after T_CUR is set, because it depends on the invoice currency.
                 MyCurrency(2)
                 Load_Press(T_CUS.Text.Trim, "***NEW***")
-                ' Invoice ids are compared as numbers, so "0012" matches 12.
-                Dim row As DataGridViewRow = (From itm As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where ToLong(itm.Cells(5).Value) = ToLong(P1)).FirstOrDefault
+                ' The invoice's row is the one whose id (cell 0) is P1.
+                Dim row As DataGridViewRow = (From itm As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where NullOK(itm.Cells(0).Value) = P1).FirstOrDefault
                 If Not IsNothing(row) Then
                     ' The current cell moves to the tick column before it is set, and
                     ' Calculate_Master then includes the invoice in the totals.

@@ -2,6 +2,9 @@ Imports CustomClass.CustomModule
 
 Partial Public Class AR_PY
     Inherits System.Windows.Forms.Form
+    ' Grid keys of the invoice layout (0 invoice, 1 rate, 4 amount, 5 amount due, 10 tick) and the GL layout (0 account,
+    ' 2 class, 4 amount); C_COL and C_CUS name the invoice's columns in ame_ar_in and AME_PRO_LOAD_PY_PRESS.
+    Const C_COL_NO = 0, C_RATE = 1, C_AMT = 4, C_BAL = 5, C_SEL = 10, C_ACCID = 0, C_CLAID = 2, C_COL = "var_id", C_CUS = "var_cusid"
 
     ''' <summary>
     ''' Returns True when the save must stop and False when it may go on. Each failed check shows
@@ -134,6 +137,8 @@ Partial Public Class AR_PY
         ' would add to the previous total.
         FUN_AR_NET = 0
         Dim cmdo As MySql.Data.MySqlClient.MySqlCommandBuilder
+        ' The lines go into Ds.Tables(0) through aq's writers, their home amounts at RATE.
+        Dim Q As New aq With {.abn = Num, .abo = RATE, .abp = Me}
         Select Case C_TYPE.Text.Trim
             Case "Apply to Sale Invoice"
                 '//==>> Get data grid date into array
@@ -142,18 +147,14 @@ Partial Public Class AR_PY
                 Dim ArrINLst() As Object = (From RW As DataGridViewRow In ListINLst Select RW.Cells(C_COL_NO).Value).ToArray
                 Dim DT_INLst As DataTable = GetTable(Tbl.ame_ar_in + " T1", "T1.var_id, T1.dou_rate", "T1.var_id", {"T1.var_id", "IN", ArrINLst}, Nothing, Nothing)
                 DT_INLst.PrimaryKey = {DT_INLst.Columns(0)}
-                ListINLst.ForEach(Sub(F)
-                                      ' Each balance is converted with the invoice's own stored
-                                      ' rate, not the header rate. Example: balance 200.00 at rate
-                                      ' 4 adds 50.00. Select(...)(0) assumes the invoice exists,
-                                      ' which the invoice checks in Permission_Save ensure.
-                                      FUN_AR_NET += ToDouble(ToDouble(F.Cells(C_BAL).Value, P_DEC_AMT_FOR) / ToDouble(DT_INLst.Select(C_COL & "='" & F.Cells(C_COL_NO).Value & "'")(0).Item(C_RATE), P_DEC_AMT_FOR), P_DEC_AMT_FUN)
-                                  End Sub)
+                ' Each selected invoice gives a line (aq.ar, AR_PY2.vb) and adds what it settles, at the
+                ' invoice's own rate, to FUN_AR_NET.
+                Dim AR As New aq.ar With {.abr = DT_INLst, .acc = Q}
+                ListINLst.ForEach(AddressOf AR.acd)
             Case Else
                 '//==>> Get data grid amount into total
-                Call (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).ToList.ForEach(Sub(F)
-                                                                                                      FUN_AR_NET += ToDouble(F.Cells(C_AMT).Value, P_DEC_AMT_FOR)
-                                                                                                  End Sub)
+                Dim AT As New aq.at With {.acg = Q}
+                Call (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).ToList.ForEach(AddressOf AT.ach)
                 FUN_AR_NET = ToDouble(FUN_AR_NET * ToDoubleNoRound(T_RATE1.Text.Trim), P_DEC_AMT_FUN)
         End Select
 

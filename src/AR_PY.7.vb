@@ -22,7 +22,7 @@ Partial Public Class AR_PY
                         Case "Apply to Sale Invoice"
                             EnableCtrl(True, M_SAVE, M_DELETE, M_ACTION, M_ACTION_1, M_PRINT, M_AUTO, M_CREDIT_GLACC, M_INVOICE, M_ATTACH)
                         Case "Prepayment"
-                            EnableCtrl(True, M_SAVE, M_DELETE, M_ACTION, M_ACTION_1, M_PRINT, M_ATTACH)
+                            EnableCtrl(True, M_SAVE, M_DELETE, M_ACTION, M_ACTION_1, M_PRINT, M_CREDIT_GLACC, M_ATTACH)
                         Case Else
                             EnableCtrl(True, M_SAVE, M_DELETE, M_ACTION, M_ACTION_1, M_PRINT)
                     End Select
@@ -53,6 +53,8 @@ Partial Public Class AR_PY
         DT_APP_ITE_1.Rows.Clear()
         DT_APP_ITE_2.Rows.Clear()
         DGV.Rows.Clear()
+        ' The receipt's saved applications: credits and GL accounts, invoice lines and theirs.
+        For i = 1 To 3 : Da(i).SelectCommand.Parameters("@var_id").Value = Num : Da(i).Fill(Ds.Tables(i)) : Next
 
         If Exist("ame_ar_py", "var_id", {"var_id", "=", Num}, New String() {}, False) = True Then
             ' Table 0 holds the header. For a sale invoice type, table 1 holds the invoice lines,
@@ -66,20 +68,13 @@ Partial Public Class AR_PY
             DS.Tables(0).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                              L_STATUS.Text = r.Item("ame_sta")
                                                              T_ID.Text = r.Item("var_id")
-                                                             DTP_DATE.Value = r.Item("ame_dat")
+                                                             D_DATE.Value = r.Item("ame_dat")
                                                              C_TYPE.Text = r.Item("ame_typ")
                                                              C_PREFIX.Text = r.Item("var_pre")
-                                                             N_NUM.Value = r.Item("ame_num")
-                                                             L_TERM_DATE.Text = r.Item("ame_ter_dat")
-                                                             N_TERM_DAY.Value = r.Item("ame_num26")
-                                                             N_TERM_PER.Value = r.Item("ame_num27")
                                                              T_PAID.Text = Format(CDec(r.Item("ame_cas_amo")), P_DEC_AMT_FOR)
                                                              T_CUS.Text = r.Item("var_id_buy")
-                                                             CMB_CUS.Text = r.Item("ame_buy")
-                                                             T_JOB.Text = r.Item("ame_pro")
-                                                             T_ADD.Text = r.Item("ame_loc")
-                                                             T_CU_NAME.Text = r.Item("ame_cus")
-                                                             M_NOTE.Text = r.Item("ame_not")
+                                                             T_CUS_NAME.Text = r.Item("ame_cus")
+                                                             T_REM.Text = r.Item("ame_not")
                                                              L_PMT.Text = r.Item("ame_pmt")
                                                              T_ACC.Text = r.Item("var_id_acc")
                                                              T_ACC_NAME.Text = r.Item("var_gle")
@@ -89,8 +84,6 @@ Partial Public Class AR_PY
                                                              T_TOTAL_FUN.Text = Format(CDec(r.Item("ame_pmt_amt")), P_DEC_AMT_FOR)
                                                              T_PAID.Text = r.Item("ame_pay")
                                                              T_BAL.Text = r.Item("ame_bal")
-                                                             L_CRE.Text = r.Item("ame_dat_cre")
-                                                             L_UPD.Text = r.Item("ame_dat_upd")
                                                          End Sub)
 
             Select Case C_TYPE.Text.Trim
@@ -102,10 +95,10 @@ Partial Public Class AR_PY
                                                                          r.Item("ame_ite_dat"),
                                                                          r.Item("ame_due_dat"),
                                                                          r.Item("ame_amo"),
-                                                                         Format(CDec(r.Item("ame_pmt_amo")), P_DEC_AMT_FOR),
-                                                                         Format(CDec(r.Item("ame_dis_amo")), P_DEC_AMT_FOR),
-                                                                         Format(CDec(r.Item("ame_pay")), P_DEC_AMT_FOR),
-                                                                         Format(CDec(r.Item("ame_bal")), P_DEC_AMT_FOR),
+                                                                         ToDouble(r.Item("ame_pmt_amo"), P_DEC_AMT_FOR),
+                                                                         ToDouble(r.Item("ame_dis_amo"), P_DEC_AMT_FOR),
+                                                                         r.Item("ame_pay"),
+                                                                         ToDouble(r.Item("ame_bal"), P_DEC_AMT_FOR),
                                                                          r.Item("ame_gid_sal"),
                                                                          r.Item("ame_gid_sal1"),
                                                                          r.Item("ame_gid_sal2"))
@@ -170,8 +163,6 @@ Partial Public Class AR_PY
                                                                          r.Item("ame_num"), ''str_num
                                                                          Format(CDec(r.Item("ame_cas_amo")), P_DEC_AMT_FOR), ''dbl_amt
                                                                          Format(CDec(r.Item("ame_cas_amo")), P_DEC_AMT_FOR), ''dbl_amt2
-                                                                         def_var__1, ''var__1
-                                                                         def_var__2, ''var__2
                                                                          r.Item("ame_gid"),
                                                                          r.Item("ame_gid1"),
                                                                          r.Item("ame_gid2"))
@@ -260,10 +251,10 @@ Partial Public Class AR_PY
                                                                         r.Item("ame_ite_dat"),
                                                                         r.Item("ame_due_dat"),
                                                                         r.Item("ame_amo"),
-                                                                        Format(CDec(r.Item("ame_pmt_amo")), P_DEC_AMT_FOR),
-                                                                        Format(CDec(r.Item("ame_dis_amo")), P_DEC_AMT_FOR),
-                                                                        Format(CDec(r.Item("ame_pay")), P_DEC_AMT_FOR),
-                                                                        Format(CDec(r.Item("ame_bal")), P_DEC_AMT_FOR),
+                                                                        ToDouble(r.Item("ame_pmt_amo"), P_DEC_AMT_FOR),
+                                                                        ToDouble(r.Item("ame_dis_amo"), P_DEC_AMT_FOR),
+                                                                        r.Item("ame_pay"),
+                                                                        ToDouble(r.Item("ame_bal"), P_DEC_AMT_FOR),
                                                                         r.Item("ame_gid_sal"),
                                                                         r.Item("ame_gid_sal1"),
                                                                         r.Item("ame_gid_sal2"))
@@ -318,7 +309,6 @@ Partial Public Class AR_PY
                 If L_PMT.Text.Trim = "" Then EnableCtrl(True, M_AUTO, M_CREDIT_GLACC, M_INVOICE)
                 If DGV.RowCount > 0 Then DGV.CurrentCell = DGV.Rows(0).Cells("")
             End If
-            DGV.Controls.Cast(Of Control)().Where(Function(r) r.Tag("STATUS") = "ENABLE").ToList().ForEach(Sub(r) r.Tag("?") = True)
         Catch ex As Exception
             ' Errors are shown to the user and not rethrown, so a failed load leaves whatever was
             ' cleared or filled up to that point.
@@ -389,17 +379,15 @@ Partial Public Class AR_PY
                 ' Rows with nothing in column 9 add nothing to the totals.
                 DGV.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.Cells(9).Value Is Nothing).ToList().ForEach(
                     Sub(r)
-                        MyDiscount += ToDouble(r.Cells(7).Value, P_DEC_AMT_FOR)
-                        MyCash += ToDouble(r.Cells(10).Value, P_DEC_AMT_FOR)
+                        MyDiscount += ToDouble(r.Cells(8).Value, P_DEC_AMT_FOR)
+                        MyCash += ToDouble(r.Cells(9).Value, P_DEC_AMT_FOR)
                         MyApply += ToDouble(r.Cells(11).Value, P_DEC_AMT_FOR)
                     End Sub
                 )
             Case Else
-                DGV.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.Cells(4) Is Nothing).ToList().ForEach(
+                DGV.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.Cells(4).Value Is Nothing).ToList().ForEach(
                     Sub(r)
-                        MyCash += ToDouble(r.Cells(1).Value, P_DEC_AMT_FOR)
-                        MyDiscount += ToDouble(r.Cells(2).Value, P_DEC_AMT_FOR)
-                        MyApply += ToDouble(r.Cells(3).Value, P_DEC_AMT_FOR)
+                        MyCash += ToDouble(r.Cells(4).Value, P_DEC_AMT_FOR)
                     End Sub
                 )
         End Select

@@ -287,9 +287,6 @@ Partial Class AR_PY
 #End Region
 
 #Region "LOAD"
-    Public Property DT_TEMP As DataTable
-    Public Property DT_APP_ITE_1 As DataTable
-    Public Property DT_APP_ITE_2 As DataTable
     Public Sub AR_PY_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyIcon(Me)
     End Sub

@@ -157,9 +157,10 @@ Public Class AR_PY_ITE
                     .Params.Add(P_DEC_AMT_FUN)
                     .Params.Add(P_DEC_RATE_FOR)
                     ' The child reads these by position: indices 6 and 7 are the line number and
-                    ' item id, not the rate as in this form.
+                    ' item id, and 8 the rate (index 6 in this form).
                     .Params.Add(rG.Cells(0).Value)
                     .Params.Add(rG.Cells(1).Value)
+                    .Params.Add(RATE_FOR)
                     ' A copy, so cancelling the child leaves this table unchanged.
                     .DT_APP_ITE_2 = DT_APP_ITE_2.Copy
                     .L_1.Text = L_1.Text.Trim

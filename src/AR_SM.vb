@@ -505,7 +505,7 @@ Public Class AR_SM
             ' the current sold lines, not from the saved rows alone.
             Dim Dt As DataTable = GetTable("ame_ar_sm_det", "var_poid", "int_poline", _
                                            New Object() {"var_id", "=", Num}, Nothing, "var_poid")
-            Call Load_Press((From r As DataRow In Dt.Rows Where NullOK(r(0)) <> "" Select r(0).ToString).ToList)
+            Call Load_Press((From r As DataRow In Dt.Rows Where NullOK(r(0)) <> "" Select CStr(r(0))).ToList)
 
             M_SAVE.Tag = "SAVE" : BTN_GRID.Visible = False : Enable(True)
             ' Deleted entries are shown without lines.

@@ -52,7 +52,7 @@ Public Module TestDb
         Dim t As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler t.Tick,
             Sub()
-                For Each f In Application.OpenForms.Cast(Of Form).ToList
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                     If known.Contains(f) OrElse Not f.Modal OrElse Not f.Visible Then Continue For
                     known.Add(f)
                     Shown.Add(f.Text & ": " & String.Join(" ", AllText(f)))

@@ -1,0 +1,327 @@
+Imports CustomClass
+Imports Lib2
+Imports Xunit
+
+' Credits, GL accounts and invoice lines applied to a receipt (AR_PY_APP, AR_PY_ITE, AR_PY_ITE_APP) and the payment
+' histories (AR_PY_HIS_1, AR_PY_HIS_2), through AR_PY as the program opens them.
+Public Class ArPyAppTests
+    Private Cus, Inv, Inv2, Crn, Pre, Acc, Cla, Rcp As String
+    Private ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
+
+    ' A customer with invoice Inv (lines 100 and 200) and Inv2 (400), credit note Crn (120), posted prepayment Pre
+    ' (200), an account and a class; an open receipt Rcp paying 50 cash on Inv and applying 40 of Pre to Inv2.
+    Private Sub NewData()
+        TestDb.Init()
+        Cus = TestDb.NewId("C") : Inv = TestDb.NewId("IN") : Inv2 = TestDb.NewId("IN") : Crn = TestDb.NewId("CN")
+        Pre = TestDb.NewId("PP") : Acc = TestDb.NewId("A") : Cla = TestDb.NewId("K") : Rcp = TestDb.NewId("PY")
+        TestDb.Exec("INSERT INTO ame_mt_cus (var_id, var_name, var_cur) VALUES (@p0, 'Customer', 'USD')", Cus)
+        TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES (@p0, 'Fees', 'USD')", Acc)
+        TestDb.Exec("INSERT INTO ame_mt_cla (var_id, var_name) VALUES (@p0, 'Class')", Cla)
+        TestDb.Exec("INSERT INTO ame_ar_in (var_id, var_cusid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
+                    "(@p0, @p2, 'USD', '2024-03-01', 300, 300), (@p1, @p2, 'USD', '2024-03-02', 400, 400)", Inv, Inv2, Cus)
+        TestDb.Exec("INSERT INTO ame_ar_in_det (var_id, int_poline, var_itemid, dou_amt) VALUES (@p0, 1, 'IT-A', 100), (@p0, 2, 'IT-B', 200)", Inv)
+        TestDb.Exec("INSERT INTO ame_ar_cn (var_id, var_cusid, var_cur, dat_date, dou_amt, dou_net) VALUES (@p0, @p1, 'USD', '2024-03-03', 120, 120)", Crn, Cus)
+        TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, var_status, dou_amt, dou_net) VALUES " &
+                    "(@p0, 'Prepayment', @p2, @p3, @p4, 'USD', '2024-02-01', 'Posted', 200, 200), " &
+                    "(@p1, 'Apply to Sale Invoice', @p2, @p3, @p4, 'USD', '2024-03-10', 'Open', 50, 90)", Pre, Rcp, Cus, Cla, Acc)
+        TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt, dou_app) VALUES " &
+                    "(@p0, 1, @p1, @p3, 50, 0), (@p0, 2, @p2, @p3, 0, 40), (@p4, 1, @p5, @p3, 200, 0)", Rcp, Inv, Inv2, Cla, Pre, Acc)
+        TestDb.Exec("INSERT INTO ame_ar_py_app VALUES (@p0, 1, @p1, 'Prepayment', @p2, @p3, '', 40, 40, 1)", Rcp, Inv2, Pre, Cla)
+    End Sub
+
+    Private Function C(Of T As Control)(Frm As Control, Name As String) As T
+        Return CType(Frm.Controls.Find(Name, True).Single, T)
+    End Function
+
+    Private Function Menu(Frm As Form, Name As String) As ToolStripItem
+        Return Frm.Controls.OfType(Of ToolStrip).SelectMany(Function(m) m.Items.Find(Name, True)).Single
+    End Function
+
+    ' The row of Grid whose cell Col holds Key.
+    Private Function Row(Grid As DataGridView, Key As String, Optional Col As Integer = 0) As DataGridViewRow
+        Return Grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) NullOK(r.Cells(Col).Value) = Key)
+    End Function
+
+    ' Receipt Id in AR_PY (a new child of F unless Frm is given), as AR_PY_HIS_2 shows it.
+    Private Function ShowReceipt(Id As String, Optional Frm As AR_PY = Nothing) As AR_PY
+        If Frm Is Nothing Then Frm = New AR_PY With {.MdiParent = CustomModule.F} : Frm.Show()
+        CustomModule.ARR_INDEX(21) = CustomModule.INDEX_NUM("ame_ar_py", Id, "")
+        Assert.Equal(0, TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK))
+        Return Frm
+    End Function
+
+    ' Runs Job; the modal windows it opens go in turn to Acts (the last repeats), each run from the window's own message
+    ' loop so that it may click buttons that open further windows. Returns their captions and message texts.
+    Private Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
+        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
+        Using T As New Timer With {.Interval = 50}
+            AddHandler T.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
+                                       Dim Act = Acts(Math.Min(Texts.Count, Acts.Length - 1))
+                                       Texts.Add(f.Text & ": " & f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
+                                       f.BeginInvoke(Sub()
+                                                         Try
+                                                             Act(f)
+                                                         Catch ex As Exception
+                                                             Err = ex : f.DialogResult = DialogResult.Cancel
+                                                         End Try
+                                                     End Sub)
+                                   Next
+                               End Sub
+            T.Start()
+            Job()
+        End Using
+        If Err IsNot Nothing Then Throw New Exception("In a dialog", Err)
+        Return Texts
+    End Function
+
+    <Fact> Public Sub CreditAndGlAccountOnAnInvoiceSavedAndReopened()
+        NewData()
+        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Try
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Dim Due As String() = Nothing, Bal As String = Nothing
+            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Dim D1 = C(Of DataGridView)(f, "DGV1"), D2 = C(Of DataGridView)(f, "DGV2")
+                      ' What is free: the prepayment less this receipt's 40 on Inv2.
+                      Due = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells(1).Value & " " & r.Cells(6).FormattedValue).ToArray
+                      Row(D1, Crn, 1).Cells(10).Value = True
+                      D2.Rows.Add(Acc, "Fees", Cla, "fee")
+                      D2(4, 0).Value = 30.0
+                      Bal = C(Of Label)(f, "L_11").Text
+                      C(Of Button)(f, "B_OK").PerformClick()
+                  End Sub)
+            Assert.Equal({"Prepayment " & Pre & " 160.00", "Credit Note " & Crn & " 120.00"}, Due)
+            ' 300 due less 50 cash, 120 credit and 30 to the account.
+            Assert.Equal("100.00", Bal)
+            Assert.Equal(150.0, CDbl(Row(Grid, Inv).Cells(11).Value))
+            Assert.Equal(40.0, CDbl(Row(Grid, Inv2).Cells(11).Value))
+
+            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Dim Saved = TestDb.Scalar("SELECT GROUP_CONCAT(var_num, ' ', var_doctype, ' ', var_docid, ' ', dou_app ORDER BY var_num = @p1, int_line) FROM ame_ar_py_app WHERE var_id = @p0", Rcp, Inv2)
+            Assert.Equal(Inv & " Credit Note " & Crn & " 120," & Inv & " Apply to GL Account " & Acc & " 30," & Inv2 & " Prepayment " & Pre & " 40", Saved)
+
+            ShowReceipt(Rcp, Frm)
+            Assert.Equal(150.0, CDbl(Row(Grid, Inv).Cells(11).Value))
+            Dim Lines As String() = Nothing
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Lines = {NullOK(Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(9).FormattedValue),
+                               String.Join(" ", C(Of DataGridView)(f, "DGV2").Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) x.FormattedValue))}
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub)
+            Assert.Equal({"120.00", Acc & " Fees " & Cla & " fee 30.00"}, Lines)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+    <Fact> Public Sub CreditAndGlAccountOkRefusals()
+        NewData()
+        Dim Eur = TestDb.NewId("A")
+        TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES (@p0, 'Euro bank', 'EUR')", Eur)
+        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Try
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Dim Open As New List(Of Boolean)
+            Dim Texts = Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Dim D1 = C(Of DataGridView)(f, "DGV1"), D2 = C(Of DataGridView)(f, "DGV2"), B = C(Of Button)(f, "B_OK")
+                      Dim Try_ = Sub()
+                                     B.PerformClick()
+                                     Open.Add(f.Visible)
+                                 End Sub
+                      Row(D1, Crn, 1).Cells(9).Value = 121.0          ' above the credit's 120
+                      Try_()
+                      Row(D1, Crn, 1).Cells(9).Value = 0.0
+                      D2.Rows.Add("NOPE", "", Cla, "")                ' an unknown account
+                      D2(4, 0).Value = 10.0
+                      Try_()
+                      D2(0, 0).Value = Acc : D2(2, 0).Value = "NOPE"  ' an unknown class
+                      Try_()
+                      D2(0, 0).Value = Eur : D2(2, 0).Value = Cla     ' an account in another currency
+                      Try_()
+                      D2(0, 0).Value = Acc : D2(4, 0).Value = 0.0     ' a zero line
+                      Try_()
+                      D2(4, 0).Value = 251.0                          ' more than the 250 due after the cash
+                      Try_()
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub, Ok)
+            Assert.Equal({True, True, True, True, True, True}, Open)
+            Assert.Equal(7, Texts.Count)
+            Assert.Contains("Amount Due", Texts(6))
+            Assert.Equal(0.0, CDbl(Row(Grid, Inv).Cells(11).Value))
+            Assert.Single(Frm.DT_TEMP.Rows)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
+    <Fact> Public Sub ReceiveByItemWithALineSplitOverACredit()
+        NewData()
+        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Try
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Dim Refused As Boolean, Due As String = Nothing
+            Dim Texts = Drive(Sub() Menu(Frm, "M_INVOICE").PerformClick(),
+                  Sub(f)
+                      Dim D1 = C(Of DataGridView)(f, "DGV1"), B = C(Of Button)(f, "B_OK")
+                      Row(D1, "1").Cells(9).Value = 101.0       ' a discount above the line's 100 due
+                      B.PerformClick()
+                      Refused = f.Visible
+                      Row(D1, "1").Cells(9).Value = 10.0
+                      Row(D1, "1").Cells(11).Value = True       ' the rest of line 1 in cash
+                      D1.CurrentCell = Row(D1, "2").Cells(8)
+                      CType(f, AR_PY_ITE).DGV1_CellDoubleClick(D1, New DataGridViewCellEventArgs(8, D1.CurrentCell.RowIndex))
+                      B.PerformClick()
+                  End Sub, Ok,
+                  Sub(f)
+                      Due = C(Of Label)(f, "L_12").Text & " " & C(Of Label)(f, "L_7").Text
+                      Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(10).Value = True
+                      C(Of Button)(f, "B_OK").PerformClick()
+                  End Sub)
+            Assert.True(Refused)
+            Assert.Equal(3, Texts.Count)
+            Assert.Equal("IT-B -  200.00", Due)
+            Dim R = Row(Grid, Inv)
+            Assert.Equal({120.0, 10.0, 90.0}, {CDbl(R.Cells(11).Value), CDbl(R.Cells(8).Value), CDbl(R.Cells(9).Value)})
+
+            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Assert.Equal("1 IT-A 0 10 90,2 IT-B 120 0 0", TestDb.Scalar("SELECT GROUP_CONCAT(int_poline, ' ', var_itemid, ' ', dou_app, ' ', dou_disc, ' ', dou_amt ORDER BY int_poline) FROM ame_ar_py_ite WHERE var_id = @p0 AND var_num = @p1", Rcp, Inv))
+            Assert.Equal("2 Credit Note " & Crn & " 120", TestDb.Scalar("SELECT GROUP_CONCAT(int_poline, ' ', var_doctype, ' ', var_docid, ' ', dou_app) FROM ame_ar_py_ite_app WHERE var_id = @p0", Rcp))
+            ' Inv2's credit stays.
+            Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM ame_ar_py_app WHERE var_id = @p0 AND var_num = @p1", Rcp, Inv2))
+
+            ShowReceipt(Rcp, Frm)
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Dim Lines As String() = Nothing, Split As String = Nothing
+            Drive(Sub() Menu(Frm, "M_INVOICE").PerformClick(),
+                  Sub(f)
+                      Dim D1 = C(Of DataGridView)(f, "DGV1")
+                      Lines = D1.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join(" ", {8, 9, 10}.Select(Function(i) x.Cells(i).FormattedValue))).ToArray
+                      D1.CurrentCell = Row(D1, "2").Cells(8)
+                      CType(f, AR_PY_ITE).DGV1_CellDoubleClick(D1, New DataGridViewCellEventArgs(8, D1.CurrentCell.RowIndex))
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub,
+                  Sub(f)
+                      Split = NullOK(Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(9).FormattedValue)
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub)
+            Assert.Equal({"0.00 10.00 90.00", "120.00 0.00 0.00"}, Lines)
+            Assert.Equal("120.00", Split)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
+    <Fact> Public Sub PrepaymentAppliedToAGlAccountSavedAndReopened()
+        NewData()
+        Dim P2 = TestDb.NewId("PP")
+        TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
+                    "(@p0, 'Prepayment', @p1, @p2, @p3, 'USD', '2024-03-10', 200, 200)", P2, Cus, Cla, Acc)
+        TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt) VALUES (@p0, 1, @p1, @p2, 200)", P2, Acc, Cla)
+        Dim Frm = ShowReceipt(P2)
+        Try
+            Dim Tabs As Integer, Free As String = Nothing
+            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Tabs = C(Of TabControl)(f, "T").TabCount
+                      Free = C(Of Label)(f, "L_7").Text
+                      Dim D2 = C(Of DataGridView)(f, "DGV2")
+                      D2.Rows.Add(Acc, "Fees", Cla, "fee")
+                      D2(4, 0).Value = 60.0
+                      C(Of Button)(f, "B_OK").PerformClick()
+                  End Sub)
+            Assert.Equal(1, Tabs)
+            Assert.Equal("200.00", Free)
+            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Assert.Equal(P2 & " Apply to GL Account " & Acc & " 60", TestDb.Scalar("SELECT GROUP_CONCAT(var_num, ' ', var_doctype, ' ', var_docid, ' ', dou_app) FROM ame_ar_py_app WHERE var_id = @p0", P2))
+
+            ShowReceipt(P2, Frm)
+            Dim Line As String = Nothing
+            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Line = String.Join(" ", C(Of DataGridView)(f, "DGV2").Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) x.FormattedValue))
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub)
+            Assert.Equal(Acc & " Fees " & Cla & " fee 60.00", Line)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
+    <Fact> Public Sub PostingPostsTheApplications()
+        NewData()
+        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Try
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(10).Value = True
+                      Dim D2 = C(Of DataGridView)(f, "DGV2")
+                      D2.Rows.Add(Acc, "Fees", Cla, "fee")
+                      D2(4, 0).Value = 30.0
+                      C(Of Button)(f, "B_OK").PerformClick()
+                  End Sub)
+            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Drive(Sub() Menu(Frm, "M_ACTION_1").PerformClick(), Ok)
+            Assert.Equal("Posted", TestDb.Scalar("SELECT var_status FROM ame_ar_py WHERE var_id = @p0", Rcp))
+            Assert.Equal(30.0, TestDb.Scalar("SELECT SUM(D.dou_debit) FROM ame_ar_py P JOIN ame_gl_je_det D ON D.int_jid = P.int_jid WHERE P.var_id = @p0 AND D.var_accid = @p1", Rcp, Acc))
+
+            ' The next receipt of the customer: the credit note is used up, the prepayment has 160 left.
+            Dim Rcp2 = TestDb.NewId("PY")
+            TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
+                        "(@p0, 'Apply to Sale Invoice', @p1, @p2, @p3, 'USD', '2024-03-11', 10, 10)", Rcp2, Cus, Cla, Acc)
+            TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt) VALUES (@p0, 1, @p1, @p2, 10)", Rcp2, Inv2, Cla)
+            ShowReceipt(Rcp2, Frm)
+            Grid.CurrentCell = Row(Grid, Inv2).Cells(0)
+            Dim Due As String() = Nothing
+            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Due = C(Of DataGridView)(f, "DGV1").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value & " " & r.Cells(6).FormattedValue).ToArray
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub)
+            Assert.Equal({Pre & " 160.00"}, Due)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
+    <Fact> Public Sub HistoriesOfAPrepaymentAndAnInvoiceOpenTheReceipt()
+        NewData()
+        Dim Frm = ShowReceipt(Pre)
+        Try
+            Dim Rows As String() = Nothing, Totals As String() = Nothing
+            Drive(Sub() C(Of Button)(Frm, "B_PAID").PerformClick(),
+                  Sub(f)
+                      Dim D1 = C(Of DataGridView)(f, "DGV1")
+                      Rows = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells("Entry No").Value & " " & r.Cells(D1.ColumnCount - 1).FormattedValue).ToArray
+                      Totals = {C(Of Label)(f, "L_6").Text, C(Of Label)(f, "L_7").Text, C(Of Label)(f, "L_11").Text}
+                      CType(f, AR_PY_HIS_2).CellDoubleClick(D1, New DataGridViewCellEventArgs(1, 0))
+                  End Sub)
+            Assert.Equal({"AR-PY " & Rcp & " 40.00"}, Rows)
+            Assert.Equal({"200.00", "40.00", "160.00"}, Totals)
+            Assert.Equal(Rcp, C(Of Control)(Frm, "T_ID").Text)
+
+            Dim Inv1 As New AR_IN With {.MdiParent = CustomModule.F}
+            Inv1.Show()
+            CustomModule.ARR_INDEX(14) = CustomModule.INDEX_NUM("ame_ar_in", Inv, "")
+            Assert.Equal(0, TestDb.Answer(Sub() Inv1.B_N.PerformClick(), DialogResult.OK))
+            ShowReceipt(Pre, Frm)
+            Drive(Sub() Menu(Inv1, "M_PY_HIS").PerformClick(),
+                  Sub(f)
+                      Dim D1 = C(Of DataGridView)(f, "DGV1")
+                      Rows = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells("Status").Value).ToArray
+                      Totals = {"L_7", "L_8", "L_9", "L_10", "L_11"}.Select(Function(l) C(Of Label)(f, l).Text).ToArray
+                      CType(f, AR_PY_HIS_1).CellDoubleClick(D1, New DataGridViewCellEventArgs(0, 0))
+                  End Sub)
+            Inv1.Close()
+            Assert.Equal({Rcp & " Open"}, Rows)
+            Assert.Equal({"0.00", "0.00", "50.00", "50.00", "250.00"}, Totals)
+            Assert.Equal(Rcp, C(Of Control)(Frm, "T_ID").Text)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+End Class
