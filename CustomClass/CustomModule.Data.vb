@@ -40,7 +40,7 @@ Partial Public Module CustomModule
     ' True when a row matches Cond; with MsgIfFound it then tells that the {MsgArgs(0)} '{MsgArgs(1)}' already exists.
     Public Function Exist(TableName As String, Field As String, Cond As Object(), MsgArgs As Object(), MsgIfFound As Boolean) As Boolean
         Exist = GetTable(TableName, Field, Nothing, Cond, 1).Rows.Count > 0
-        If Exist AndAlso MsgIfFound Then Loading_Message(MSG_TYPE.Warning, 3, MsgArgs)
+        If Exist AndAlso MsgIfFound Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.Exists, MsgArgs)
     End Function
 
     ' Every result set of the stored procedure, in order. P: "P1", value, "P2", value, ...

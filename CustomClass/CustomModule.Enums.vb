@@ -12,6 +12,7 @@ Partial Public Module CustomModule
         M001 = 0
         Deleted = 1
         M002 = 2
+        Exists = 3
         Deleting = 5
         Error_ = 9 : Err_Sys = 9 : ErrorMessage = 9 : A5 = 9 : ERROR_MSG = 9 : General_Message = 9 : M010 = 9
         Failure = 9 : Error_Save = 9 : Message_NoInfor = 9

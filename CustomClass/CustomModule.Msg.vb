@@ -5,7 +5,7 @@ Partial Public Module CustomModule
         {MSG_KEY.M001, "The {0} '{1}' has been saved successfully."},
         {MSG_KEY.Deleted, "The {0} '{1}' has been deleted successfully."},
         {MSG_KEY.M002, "The {0} '{1}' has been updated successfully."},
-        {3, "The {0} '{1}' already exists."},
+        {MSG_KEY.Exists, "The {0} '{1}' already exists."},
         {MSG_KEY.Deleting, "Are you sure you want to delete {0} '{1}'?"},
         {MSG_KEY.Error_, "An error occurred."},
         {MSG_KEY.A14, "Invalid {0}. Operation not allowed!"},

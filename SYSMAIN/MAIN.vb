@@ -8,6 +8,7 @@ Public Class MAIN
         Name = "MAIN"
         Text = "Accounts Receivable"
         IsMdiContainer = True
+        Size = New Size(1280, 800)
         WindowState = FormWindowState.Maximized
         Dim Menu As New MenuStrip
         Dim M_AR As New ToolStripMenuItem("AR")
