@@ -88,7 +88,10 @@ BEGIN
 END$$
 -- The same for module P1 (e.g. 'AR-SM') by its first open prefix: P2 = 0 shows, 1 takes.
 CREATE FUNCTION AME_FUN_PREFIX(P1 VARCHAR(20), P2 INT) RETURNS VARCHAR(50) MODIFIES SQL DATA
-  RETURN AME_FUN_PREFIX_CUSTOM((SELECT MIN(var_id) FROM ame_sys_prefix WHERE var_module = P1 AND var_status = 'OPEN'), P1, P2)$$
+BEGIN
+  DECLARE v VARCHAR(20) DEFAULT (SELECT MIN(var_id) FROM ame_sys_prefix WHERE var_module = P1 AND var_status = 'OPEN');
+  RETURN AME_FUN_PREFIX_CUSTOM(v, P1, P2);
+END$$
 -- User P1's default prefix of module P2, else the module's first open prefix.
 CREATE FUNCTION AME_FUN_PREFIX_CUSTOM_DEF(P1 VARCHAR(50), P2 VARCHAR(20)) RETURNS VARCHAR(20) READS SQL DATA
   RETURN COALESCE((SELECT var_prefix FROM ame_sys_prefix_user WHERE var_uid = P1 AND var_module = P2),
@@ -154,7 +157,8 @@ END$$
 -- What has been applied out of prepayment P2 by other receipts (not deleted), rounded to P3 decimals.
 CREATE FUNCTION AME_FUN_AP_PY_PAID(P1 VARCHAR(20), P2 VARCHAR(50), P3 INT) RETURNS DOUBLE READS SQL DATA
   RETURN ROUND((SELECT COALESCE(SUM(T1.dou_app), 0) FROM ame_ar_py_app T1 JOIN ame_ar_py T2 ON T2.var_id = T1.var_id
-                WHERE T1.var_doctype = 'Prepayment' AND T1.var_docid = P2 AND T1.var_id <> P2 AND T2.var_status <> 'Deleted'), P3)$$
+                WHERE T1.var_doctype = 'Prepayment' AND T1.var_docid = P2 AND T1.var_id <> P2 AND T2.var_status <> 'Deleted')
+               + AME_FUN_AR_RF_PAID(P2, ''), P3)$$
 -- The receipts (one a line) that apply prepayment P2: always for an unpost (P4 = 1), and for a save (P4 = 0) only when
 -- the customer P3 differs from the one saved; '' when none.
 CREATE FUNCTION AME_FUN_EDIT_VEN_CUS(P1 VARCHAR(20), P2 VARCHAR(50), P3 VARCHAR(50), P4 INT) RETURNS VARCHAR(4000) READS SQL DATA

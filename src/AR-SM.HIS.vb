@@ -88,6 +88,9 @@ Public Class AR_SM_HIS
     Sub DGV_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV1.CellDoubleClick, DGV2.CellDoubleClick
         ' A double-click on the column header has RowIndex -1.
         If e.RowIndex = -1 Then Exit Sub
+        ' Closes the dialog first, also when Params(0) matches no case: under Mono the other windows stay disabled,
+        ' and their B_N unclickable, until it closes.
+        DialogResult = Windows.Forms.DialogResult.OK
         ' The summary grid opens the source document chosen by Params(0) and keyed by L_1. The
         ' detail grid opens the shipment named in column 0.
         If sender Is DGV1 Then
@@ -129,9 +132,6 @@ Public Class AR_SM_HIS
                 .B_N.PerformClick() : FRM = Nothing
             End With
         End If
-        ' This is reached after every non-header double-click, including a Params(0) that matches
-        ' no case.
-        DialogResult = Windows.Forms.DialogResult.OK
     End Sub
     Property Params As List(Of Object)
 End Class

@@ -8,6 +8,7 @@ Public Class AR_PY_ITE_APP
 
     Public Sub New()
         InitializeComponent()
+        AddHandler B_OK.Click, AddressOf Done
     End Sub
 
     Public Property DT_APP_ITE_2 As DataTable
@@ -25,13 +26,12 @@ Public Class AR_PY_ITE_APP
         MyBase.OnLoad(e)
     End Sub
 
-    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
-        If DialogResult = DialogResult.OK Then
-            DT_APP_ITE_2.Rows.Clear()
-            For Each r As DataRow In DT_TEMP.Rows
-                DT_APP_ITE_2.Rows.Add(r(0), r(1), r(2), Line, Item, r(3), r(4), r(5), r(6), r(7), r(8))
-            Next
-        End If
-        MyBase.OnFormClosed(e)
+    ' After AR_PY_APP's OK (accepted): DT_TEMP's lines, of this line.
+    Private Sub Done(sender As Object, e As EventArgs)
+        If DialogResult <> DialogResult.OK Then Exit Sub
+        DT_APP_ITE_2.Rows.Clear()
+        For Each r As DataRow In DT_TEMP.Rows
+            DT_APP_ITE_2.Rows.Add(r(0), r(1), r(2), Line, Item, r(3), r(4), r(5), r(6), r(7), r(8))
+        Next
     End Sub
 End Class

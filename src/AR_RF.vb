@@ -15,10 +15,10 @@ Public Class AR_RF
         InitializeComponent()
         Try
             MyIcon(Me)
-            ' The free amount of a saved refund leaves the refund itself out.
             TableName = "ame_ar_rf T1 LEFT JOIN ame_mt_cus T2 ON T2.var_id = T1.var_cusid LEFT JOIN ame_mt_acc T3 ON T3.var_id = T1.var_accid" &
                         " LEFT JOIN ame_ar_py T4 ON T4.var_id = T1.var_pyid"
             OrderBy = "T1.var_id"
+            ' The last column, what is free of the prepayment, leaves the refund itself out.
             Field = "T1.var_id, T1.dat_date, T1.var_cusid, COALESCE(T2.var_name, ''), T1.var_pyid, T1.var_cur, T1.dou_rate, T1.var_accid, " &
                     "COALESCE(T3.var_name, ''), T1.var_desc, T1.var_status, T1.dou_amt, T1.dou_net - T1.dou_amt, " &
                     "T4.dou_amt - AME_FUN_AR_PY_APP_USED(T4.var_type, T4.var_id, T1.var_id)"
@@ -165,6 +165,15 @@ Public Class AR_RF
             Close()
         End If
     End Sub
+
+    ' AR_PY_HIS_2 clicks B_N while its modal window is up, when Mono has disabled the other windows and a plain
+    ' PerformClick does nothing: this B_N shows the record all the same.
+    Public Class NavButton
+        Inherits Button
+        Public Shadows Sub PerformClick()
+            OnClick(EventArgs.Empty)
+        End Sub
+    End Class
 
     Sub B_ACC_Click(sender As Object, e As EventArgs) Handles B_ACC.Click
         Dim DIA As New DIALOG With {.Pro_ProcedureName = "AME_PRO_DIALOG_MT_ACC"}

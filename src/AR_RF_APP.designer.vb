@@ -442,7 +442,7 @@ Partial Class AR_RF_APP
         Me.L_Id.Name = "L_Id"
         Me.L_Id.Size = New System.Drawing.Size(100, 23)
         Me.L_Id.TabIndex = 0
-        Me.L_Id.Text = "Vendor"
+        Me.L_Id.Text = "Customer"
         Me.L_Id.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'AR_RF_APP

@@ -315,7 +315,7 @@ Public Class AR_SM
                 End If
             End If
         Catch ex As Exception
-            Loading_Message(0, 9)
+            Loading_Message(0, 9, ex.Message)
         End Try
     End Sub
 
@@ -538,9 +538,9 @@ Public Class AR_SM
             Dim DsOrder As DataSet = GetProcedure("AME_PRO_LOAD_ORDER", "P1", STR_CODE, _
                                               "P2", "'" & String.Join("','", Ls) & "'", "P3", T_ID.Text.Trim, "P4", T_CUR.Text.Trim)
 
-            ' With an empty list the grid is left as it is.
+            ' With an empty list the grid is left empty.
+            DGV.Rows.Clear()
             If Ls.Count > 0 Then
-                DGV.Rows.Clear()
                 DsOrder.Tables(0).Rows.Cast(Of DataRow).ToList().ForEach(Sub(r As DataRow) DGV.Rows.Add(r.ItemArray))
             End If
 
@@ -641,7 +641,7 @@ Public Class AR_SM
                 With DIA
                     .Pro_AddNew = True
                     .Pro_ProcedureName = "AME_PRO_DIALOG_MT_SHIP_ADDR"
-                    .Pro_Param.Add(TXT_HIDE(3).Text.Trim)
+                    .Pro_Param.Add(T_SA.Text.Trim)
                     .Pro_Param.Add("MT-CUS")
                     ' The address list is limited to the current customer under type MT-CUS.
                     .Pro_Param.Add(T_CUS.Text.Trim)
@@ -828,7 +828,8 @@ Public Class AR_SM
     End Sub
     Private Sub DGV_Changed(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV.CellValueChanged
         If Not e.ColumnIndex = -1 And Not e.RowIndex = -1 Then
-            If e.ColumnIndex = 11 Then
+            ' Only the tick of the current cell (a click) counts: under Mono, Rows.Add also raises this event.
+            If e.ColumnIndex = 11 AndAlso DGV.CurrentCell Is DGV.Rows(e.RowIndex).Cells(11) Then
                 Dim r As DataGridViewRow = DGV.Rows(e.RowIndex)
                 If r.Cells(11).Value = True Then
                     ' Ticking column 11 fills the remaining quantities: sold (5) minus shipped

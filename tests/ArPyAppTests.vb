@@ -5,25 +5,27 @@ Imports Xunit
 ' Credits, GL accounts and invoice lines applied to a receipt (AR_PY_APP, AR_PY_ITE, AR_PY_ITE_APP) and the payment
 ' histories (AR_PY_HIS_1, AR_PY_HIS_2), through AR_PY as the program opens them.
 Public Class ArPyAppTests
-    Private Cus, Inv, Inv2, Crn, Pre, Acc, Cla, Rcp As String
+    Private Cus, Inv, Inv2, Crn, Pre, Acc, Bnk, Cla, Rcp As String
     Private ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
 
     ' A customer with invoice Inv (lines 100 and 200) and Inv2 (400), credit note Crn (120), posted prepayment Pre
-    ' (200), an account and a class; an open receipt Rcp paying 50 cash on Inv and applying 40 of Pre to Inv2.
+    ' (200), an account Acc, a bank account and a class; an open receipt Rcp paying 50 cash on Inv and applying 40 of
+    ' Pre to Inv2.
     Private Sub NewData()
         TestDb.Init()
         Cus = TestDb.NewId("C") : Inv = TestDb.NewId("IN") : Inv2 = TestDb.NewId("IN") : Crn = TestDb.NewId("CN")
         Pre = TestDb.NewId("PP") : Acc = TestDb.NewId("A") : Cla = TestDb.NewId("K") : Rcp = TestDb.NewId("PY")
+        Bnk = TestDb.NewId("B")
         TestDb.Exec("INSERT INTO ame_mt_cus (var_id, var_name, var_cur) VALUES (@p0, 'Customer', 'USD')", Cus)
-        TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES (@p0, 'Fees', 'USD')", Acc)
+        TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES (@p0, 'Fees', 'USD'), (@p1, 'Bank', 'USD')", Acc, Bnk)
         TestDb.Exec("INSERT INTO ame_mt_cla (var_id, var_name) VALUES (@p0, 'Class')", Cla)
         TestDb.Exec("INSERT INTO ame_ar_in (var_id, var_cusid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
                     "(@p0, @p2, 'USD', '2024-03-01', 300, 300), (@p1, @p2, 'USD', '2024-03-02', 400, 400)", Inv, Inv2, Cus)
         TestDb.Exec("INSERT INTO ame_ar_in_det (var_id, int_poline, var_itemid, dou_amt) VALUES (@p0, 1, 'IT-A', 100), (@p0, 2, 'IT-B', 200)", Inv)
         TestDb.Exec("INSERT INTO ame_ar_cn (var_id, var_cusid, var_cur, dat_date, dou_amt, dou_net) VALUES (@p0, @p1, 'USD', '2024-03-03', 120, 120)", Crn, Cus)
-        TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, var_status, dou_amt, dou_net) VALUES " &
-                    "(@p0, 'Prepayment', @p2, @p3, @p4, 'USD', '2024-02-01', 'Posted', 200, 200), " &
-                    "(@p1, 'Apply to Sale Invoice', @p2, @p3, @p4, 'USD', '2024-03-10', 'Open', 50, 90)", Pre, Rcp, Cus, Cla, Acc)
+        TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, var_status, dou_amt, dou_net, var_prefix) VALUES " &
+                    "(@p0, 'Prepayment', @p2, @p3, @p4, 'USD', '2024-02-01', 'Posted', 200, 200, 'PY'), " &
+                    "(@p1, 'Apply to Sale Invoice', @p2, @p3, @p4, 'USD', '2024-03-10', 'Open', 50, 90, 'PY')", Pre, Rcp, Cus, Cla, Bnk)
         TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt, dou_app) VALUES " &
                     "(@p0, 1, @p1, @p3, 50, 0), (@p0, 2, @p2, @p3, 0, 40), (@p4, 1, @p5, @p3, 200, 0)", Rcp, Inv, Inv2, Cla, Pre, Acc)
         TestDb.Exec("INSERT INTO ame_ar_py_app VALUES (@p0, 1, @p1, 'Prepayment', @p2, @p3, '', 40, 40, 1)", Rcp, Inv2, Pre, Cla)
@@ -34,7 +36,11 @@ Public Class ArPyAppTests
     End Function
 
     Private Function Menu(Frm As Form, Name As String) As ToolStripItem
-        Return Frm.Controls.OfType(Of ToolStrip).SelectMany(Function(m) m.Items.Find(Name, True)).Single
+        Return Frm.Controls.OfType(Of ToolStrip).SelectMany(Function(m) Items(m.Items)).Single(Function(i) i.Name = Name)
+    End Function
+
+    Private Function Items(Coll As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+        Return Coll.Cast(Of ToolStripItem).SelectMany(Function(i) {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, Items(CType(i, ToolStripDropDownItem).DropDownItems), {})))
     End Function
 
     ' The row of Grid whose cell Col holds Key.
@@ -46,24 +52,24 @@ Public Class ArPyAppTests
     Private Function ShowReceipt(Id As String, Optional Frm As AR_PY = Nothing) As AR_PY
         If Frm Is Nothing Then Frm = New AR_PY With {.MdiParent = CustomModule.F} : Frm.Show()
         CustomModule.ARR_INDEX(21) = CustomModule.INDEX_NUM("ame_ar_py", Id, "")
-        Assert.Equal(0, TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK))
+        Assert.True(TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK) = 0, TestDb.LastShown)
         Return Frm
     End Function
 
-    ' Runs Job; the modal windows it opens go in turn to Acts (the last repeats), each run from the window's own message
-    ' loop so that it may click buttons that open further windows. Returns their captions and message texts.
+    ' Runs Job; the modal windows it opens go in turn to Acts (then they are answered OK), each act run from the window's
+    ' own message loop so that it may click buttons that open further windows. Returns their captions and message texts.
     Private Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
         Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
         Using T As New Timer With {.Interval = 50}
             AddHandler T.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
-                                       Dim Act = Acts(Math.Min(Texts.Count, Acts.Length - 1))
-                                       Texts.Add(f.Text & ": " & f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
-                                       f.BeginInvoke(Sub()
+                                   For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
+                                       Dim Act = If(Texts.Count < Acts.Length, Acts(Texts.Count), Ok)
+                                       Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
+                                       W.BeginInvoke(Sub()
                                                          Try
-                                                             Act(f)
+                                                             Act(W)
                                                          Catch ex As Exception
-                                                             Err = ex : f.DialogResult = DialogResult.Cancel
+                                                             Err = ex : W.DialogResult = DialogResult.Cancel
                                                          End Try
                                                      End Sub)
                                    Next
@@ -71,9 +77,14 @@ Public Class ArPyAppTests
             T.Start()
             Job()
         End Using
-        If Err IsNot Nothing Then Throw New Exception("In a dialog", Err)
+        If Err IsNot Nothing Then Throw New Exception(String.Join(" | ", Texts), Err)
         Return Texts
     End Function
+
+    ' Drive for a job that opens one dialog, and no message.
+    Private Sub Dialog(Job As Action, Act As Action(Of Form))
+        Assert.Single(Drive(Job, Act))
+    End Sub
 
     <Fact> Public Sub CreditAndGlAccountOnAnInvoiceSavedAndReopened()
         NewData()
@@ -81,11 +92,11 @@ Public Class ArPyAppTests
         Try
             Grid.CurrentCell = Row(Grid, Inv).Cells(0)
             Dim Due As String() = Nothing, Bal As String = Nothing
-            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
                       Dim D1 = C(Of DataGridView)(f, "DGV1"), D2 = C(Of DataGridView)(f, "DGV2")
                       ' What is free: the prepayment less this receipt's 40 on Inv2.
-                      Due = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells(1).Value & " " & r.Cells(6).FormattedValue).ToArray
+                      Due = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value & " " & r.Cells(6).FormattedValue)).ToArray
                       Row(D1, Crn, 1).Cells(10).Value = True
                       D2.Rows.Add(Acc, "Fees", Cla, "fee")
                       D2(4, 0).Value = 30.0
@@ -98,7 +109,7 @@ Public Class ArPyAppTests
             Assert.Equal(150.0, CDbl(Row(Grid, Inv).Cells(11).Value))
             Assert.Equal(40.0, CDbl(Row(Grid, Inv2).Cells(11).Value))
 
-            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
             Dim Saved = TestDb.Scalar("SELECT GROUP_CONCAT(var_num, ' ', var_doctype, ' ', var_docid, ' ', dou_app ORDER BY var_num = @p1, int_line) FROM ame_ar_py_app WHERE var_id = @p0", Rcp, Inv2)
             Assert.Equal(Inv & " Credit Note " & Crn & " 120," & Inv & " Apply to GL Account " & Acc & " 30," & Inv2 & " Prepayment " & Pre & " 40", Saved)
 
@@ -106,7 +117,7 @@ Public Class ArPyAppTests
             Assert.Equal(150.0, CDbl(Row(Grid, Inv).Cells(11).Value))
             Dim Lines As String() = Nothing
             Grid.CurrentCell = Row(Grid, Inv).Cells(0)
-            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
                       Lines = {NullOK(Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(9).FormattedValue),
                                String.Join(" ", C(Of DataGridView)(f, "DGV2").Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) x.FormattedValue))}
@@ -147,7 +158,7 @@ Public Class ArPyAppTests
                       D2(4, 0).Value = 251.0                          ' more than the 250 due after the cash
                       Try_()
                       C(Of Button)(f, "B_CANCEL").PerformClick()
-                  End Sub, Ok)
+                  End Sub)
             Assert.Equal({True, True, True, True, True, True}, Open)
             Assert.Equal(7, Texts.Count)
             Assert.Contains("Amount Due", Texts(6))
@@ -187,7 +198,7 @@ Public Class ArPyAppTests
             Dim R = Row(Grid, Inv)
             Assert.Equal({120.0, 10.0, 90.0}, {CDbl(R.Cells(11).Value), CDbl(R.Cells(8).Value), CDbl(R.Cells(9).Value)})
 
-            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
             Assert.Equal("1 IT-A 0 10 90,2 IT-B 120 0 0", TestDb.Scalar("SELECT GROUP_CONCAT(int_poline, ' ', var_itemid, ' ', dou_app, ' ', dou_disc, ' ', dou_amt ORDER BY int_poline) FROM ame_ar_py_ite WHERE var_id = @p0 AND var_num = @p1", Rcp, Inv))
             Assert.Equal("2 Credit Note " & Crn & " 120", TestDb.Scalar("SELECT GROUP_CONCAT(int_poline, ' ', var_doctype, ' ', var_docid, ' ', dou_app) FROM ame_ar_py_ite_app WHERE var_id = @p0", Rcp))
             ' Inv2's credit stays.
@@ -196,7 +207,7 @@ Public Class ArPyAppTests
             ShowReceipt(Rcp, Frm)
             Grid.CurrentCell = Row(Grid, Inv).Cells(0)
             Dim Lines As String() = Nothing, Split As String = Nothing
-            Drive(Sub() Menu(Frm, "M_INVOICE").PerformClick(),
+            Texts = Drive(Sub() Menu(Frm, "M_INVOICE").PerformClick(),
                   Sub(f)
                       Dim D1 = C(Of DataGridView)(f, "DGV1")
                       Lines = D1.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join(" ", {8, 9, 10}.Select(Function(i) x.Cells(i).FormattedValue))).ToArray
@@ -208,6 +219,7 @@ Public Class ArPyAppTests
                       Split = NullOK(Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(9).FormattedValue)
                       C(Of Button)(f, "B_CANCEL").PerformClick()
                   End Sub)
+            Assert.Equal(2, Texts.Count)
             Assert.Equal({"0.00 10.00 90.00", "120.00 0.00 0.00"}, Lines)
             Assert.Equal("120.00", Split)
         Finally
@@ -218,13 +230,13 @@ Public Class ArPyAppTests
     <Fact> Public Sub PrepaymentAppliedToAGlAccountSavedAndReopened()
         NewData()
         Dim P2 = TestDb.NewId("PP")
-        TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
-                    "(@p0, 'Prepayment', @p1, @p2, @p3, 'USD', '2024-03-10', 200, 200)", P2, Cus, Cla, Acc)
+        TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, dou_amt, dou_net, var_prefix) VALUES " &
+                    "(@p0, 'Prepayment', @p1, @p2, @p3, 'USD', '2024-03-10', 200, 200, 'PY')", P2, Cus, Cla, Bnk)
         TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt) VALUES (@p0, 1, @p1, @p2, 200)", P2, Acc, Cla)
         Dim Frm = ShowReceipt(P2)
         Try
             Dim Tabs As Integer, Free As String = Nothing
-            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
                       Tabs = C(Of TabControl)(f, "T").TabCount
                       Free = C(Of Label)(f, "L_7").Text
@@ -235,12 +247,12 @@ Public Class ArPyAppTests
                   End Sub)
             Assert.Equal(1, Tabs)
             Assert.Equal("200.00", Free)
-            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
             Assert.Equal(P2 & " Apply to GL Account " & Acc & " 60", TestDb.Scalar("SELECT GROUP_CONCAT(var_num, ' ', var_doctype, ' ', var_docid, ' ', dou_app) FROM ame_ar_py_app WHERE var_id = @p0", P2))
 
             ShowReceipt(P2, Frm)
             Dim Line As String = Nothing
-            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
                       Line = String.Join(" ", C(Of DataGridView)(f, "DGV2").Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) x.FormattedValue))
                       C(Of Button)(f, "B_CANCEL").PerformClick()
@@ -256,7 +268,7 @@ Public Class ArPyAppTests
         Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
             Grid.CurrentCell = Row(Grid, Inv).Cells(0)
-            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
                       Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(10).Value = True
                       Dim D2 = C(Of DataGridView)(f, "DGV2")
@@ -264,22 +276,22 @@ Public Class ArPyAppTests
                       D2(4, 0).Value = 30.0
                       C(Of Button)(f, "B_OK").PerformClick()
                   End Sub)
-            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
-            Drive(Sub() Menu(Frm, "M_ACTION_1").PerformClick(), Ok)
+            Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
+            Drive(Sub() Menu(Frm, "M_ACTION_1").PerformClick())
             Assert.Equal("Posted", TestDb.Scalar("SELECT var_status FROM ame_ar_py WHERE var_id = @p0", Rcp))
             Assert.Equal(30.0, TestDb.Scalar("SELECT SUM(D.dou_debit) FROM ame_ar_py P JOIN ame_gl_je_det D ON D.int_jid = P.int_jid WHERE P.var_id = @p0 AND D.var_accid = @p1", Rcp, Acc))
 
             ' The next receipt of the customer: the credit note is used up, the prepayment has 160 left.
             Dim Rcp2 = TestDb.NewId("PY")
-            TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
-                        "(@p0, 'Apply to Sale Invoice', @p1, @p2, @p3, 'USD', '2024-03-11', 10, 10)", Rcp2, Cus, Cla, Acc)
+            TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, var_claid, var_accid, var_cur, dat_date, dou_amt, dou_net, var_prefix) VALUES " &
+                        "(@p0, 'Apply to Sale Invoice', @p1, @p2, @p3, 'USD', '2024-03-11', 10, 10, 'PY')", Rcp2, Cus, Cla, Bnk)
             TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt) VALUES (@p0, 1, @p1, @p2, 10)", Rcp2, Inv2, Cla)
             ShowReceipt(Rcp2, Frm)
             Grid.CurrentCell = Row(Grid, Inv2).Cells(0)
             Dim Due As String() = Nothing
-            Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
-                      Due = C(Of DataGridView)(f, "DGV1").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value & " " & r.Cells(6).FormattedValue).ToArray
+                      Due = C(Of DataGridView)(f, "DGV1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value & " " & r.Cells(6).FormattedValue)).ToArray
                       C(Of Button)(f, "B_CANCEL").PerformClick()
                   End Sub)
             Assert.Equal({Pre & " 160.00"}, Due)
@@ -293,10 +305,10 @@ Public Class ArPyAppTests
         Dim Frm = ShowReceipt(Pre)
         Try
             Dim Rows As String() = Nothing, Totals As String() = Nothing
-            Drive(Sub() C(Of Button)(Frm, "B_PAID").PerformClick(),
+            Dialog(Sub() C(Of Button)(Frm, "B_PAID").PerformClick(),
                   Sub(f)
                       Dim D1 = C(Of DataGridView)(f, "DGV1")
-                      Rows = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells("Entry No").Value & " " & r.Cells(D1.ColumnCount - 1).FormattedValue).ToArray
+                      Rows = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells("Entry No").Value & " " & r.Cells(D1.ColumnCount - 1).FormattedValue)).ToArray
                       Totals = {C(Of Label)(f, "L_6").Text, C(Of Label)(f, "L_7").Text, C(Of Label)(f, "L_11").Text}
                       CType(f, AR_PY_HIS_2).CellDoubleClick(D1, New DataGridViewCellEventArgs(1, 0))
                   End Sub)
@@ -309,10 +321,10 @@ Public Class ArPyAppTests
             CustomModule.ARR_INDEX(14) = CustomModule.INDEX_NUM("ame_ar_in", Inv, "")
             Assert.Equal(0, TestDb.Answer(Sub() Inv1.B_N.PerformClick(), DialogResult.OK))
             ShowReceipt(Pre, Frm)
-            Drive(Sub() Menu(Inv1, "M_PY_HIS").PerformClick(),
+            Dialog(Sub() Menu(Inv1, "M_PY_HIS").PerformClick(),
                   Sub(f)
                       Dim D1 = C(Of DataGridView)(f, "DGV1")
-                      Rows = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells("Status").Value).ToArray
+                      Rows = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells("Status").Value)).ToArray
                       Totals = {"L_7", "L_8", "L_9", "L_10", "L_11"}.Select(Function(l) C(Of Label)(f, l).Text).ToArray
                       CType(f, AR_PY_HIS_1).CellDoubleClick(D1, New DataGridViewCellEventArgs(0, 0))
                   End Sub)

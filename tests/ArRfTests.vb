@@ -35,14 +35,14 @@ Public Class ArRfTests
         Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
         Using T As New Timer With {.Interval = 50}
             AddHandler T.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
+                                   For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
                                        Dim Act = Acts(Math.Min(Texts.Count, Acts.Length - 1))
-                                       Texts.Add(f.Text & ": " & f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
-                                       f.BeginInvoke(Sub()
+                                       Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
+                                       W.BeginInvoke(Sub()
                                                          Try
-                                                             Act(f)
+                                                             Act(W)
                                                          Catch ex As Exception
-                                                             Err = ex : f.DialogResult = DialogResult.Cancel
+                                                             Err = ex : W.DialogResult = DialogResult.Cancel
                                                          End Try
                                                      End Sub)
                                    Next
@@ -88,7 +88,7 @@ Public Class ArRfTests
         NewData()
         Dim Py = ShowPrepayment(), Rf As AR_RF = Nothing
         Try
-            Menu(Py, "M_T1").PerformClick()
+            CType(Menu(Py, "M_T"), ToolStripMenuItem).DropDownItems("M_T1").PerformClick()
             Rf = CType(CustomModule.GetChild("AR_RF", "AR_RF"), AR_RF)
             Dim Shown = {"T_ID", "T_CUS", "T_CUS_NAME", "T_CUR", "T_RATE", "T_PY", "T_DUE", "T_AMT"}.Select(Function(n) C(Of TextBox)(Rf, n).Text)
             Assert.Equal({"***NEW***", Cus, "Customer", "USD", "1", Pre, "800.00", "800.00"}, Shown)
@@ -119,6 +119,26 @@ Public Class ArRfTests
         End Try
     End Sub
 
+    <Fact> Public Sub AnUnknownClassAfterALineWithoutClassIsRefused()
+        NewData()
+        Dim Rf = NewRefund()
+        Try
+            Dim Texts = Drive(Sub() Menu(Rf, "M_GL").PerformClick(),
+                              Sub(f)
+                                  Dim G = C(Of DataGridView)(f, "DGV2")
+                                  G.Rows.Add(Acc, "Fees", "", "a", 10.0)
+                                  G.Rows.Add(Acc, "Fees", "NO-SUCH-CLASS", "b", 10.0)
+                                  C(Of Button)(f, "B_OK").PerformClick()
+                                  C(Of Button)(f, "B_CANCEL").PerformClick()
+                              End Sub, Ok)
+            Assert.Equal(2, Texts.Count)
+            Assert.Contains("Invalid Class", Texts(1))
+            Assert.Equal(0, C(Of DataGridView)(Rf, "DGV").Rows.Count)
+        Finally
+            Rf.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub SavedRefundIsShownByTheMovesAndCountsInThePrepaymentsBalance()
         NewData()
         Dim Rf = NewRefund(), Py As AR_PY = Nothing
@@ -134,13 +154,13 @@ Public Class ArRfTests
                                        "FROM ame_ar_rf T JOIN ame_ar_rf_app D ON D.var_id = T.var_id WHERE T.var_pyid = @p0", Pre))
             Assert.False(Menu(Rf, "M_SAVE").Enabled)
             ' The other moves show the first and the last refund.
-            For Each m In {"B_F:MIN", "B_L:MAX"}
-                C(Of Button)(Rf, m.Split(":")(0)).PerformClick()
-                Assert.Equal(TestDb.Scalar("SELECT " & m.Split(":")(1) & "(var_id) FROM ame_ar_rf"), C(Of TextBox)(Rf, "T_ID").Text)
+            For Each Mv As String In {"B_F:MIN", "B_L:MAX"}
+                C(Of Button)(Rf, Mv.Split(":")(0)).PerformClick()
+                Assert.Equal(TestDb.Scalar("SELECT " & Mv.Split(":")(1) & "(var_id) FROM ame_ar_rf"), C(Of TextBox)(Rf, "T_ID").Text)
             Next
 
-            Rf.Close()
-            ' 200 applied by Rcp and 800 refunded: nothing is left of the prepayment.
+            Rf.Close() : Rf = Nothing
+            ' 200 applied by Rcp and 800 refunded: the whole prepayment is used.
             Assert.Equal(1000.0, CDbl(TestDb.Scalar("SELECT AME_FUN_AP_PY_PAID('AR-PY', @p0, 2)", Pre)))
             Py = ShowPrepayment()
             Dim Row As String = Nothing, Bal As String = Nothing
@@ -148,11 +168,11 @@ Public Class ArRfTests
                   Sub(f)
                       Dim G = C(Of DataGridView)(f, "DGV1"), R = G.Rows.Cast(Of DataGridViewRow).Single(Function(x) NullOK(x.Cells(0).Value) = "AR-RF")
                       Row = R.Cells("Entry No").Value & " " & R.Cells(G.ColumnCount - 1).FormattedValue
-                      Bal = C(Of Label)(f, "L_11").Text
+                      Bal = C(Of Label)(f, "L_7").Text
                       CType(f, AR_PY_HIS_2).CellDoubleClick(G, New DataGridViewCellEventArgs(0, R.Index))
                   End Sub)
             Assert.Equal(Num & " 800.00", Row)
-            Assert.Equal("0.00", Bal)
+            Assert.Equal("1,000.00", Bal)
             Rf = CType(CustomModule.GetChild("AR_RF", "AR_RF"), AR_RF)
             Assert.Equal(Num, C(Of TextBox)(Rf, "T_ID").Text)
         Finally
