@@ -42,7 +42,7 @@ Partial Public Module CustomModule
 
     ' Shows on the menu whether the document's attachment folder (AttachRoot\Key) holds files.
     Public Sub MyAttachFile(Key As String, Status As String, Menu As ToolStripMenuItem)
-        Dim p = Path.Combine(AttachRoot, Key)
+        Dim p = Path.Combine(AttachRoot, Key.Replace("\"c, Path.DirectorySeparatorChar))
         Menu.Image = If(Directory.Exists(p) AndAlso Directory.EnumerateFiles(p).Any, AttachImage, Nothing)
     End Sub
 

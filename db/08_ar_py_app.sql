@@ -5,13 +5,15 @@ DROP PROCEDURE IF EXISTS AME_PRO_LOAD_PY_APP_PRESS;
 DROP PROCEDURE IF EXISTS AME_PRO_LOAD_PY_HIS;
 DELIMITER $$
 -- What is used of credit P2 of type P1 ('Credit Note', 'Sale Return', 'Prepayment') by receipts other than P3 (not
--- deleted), on invoices and on invoice lines; a prepayment also by its own GL applications. (Refunds: issue 9.)
+-- deleted), on invoices and on invoice lines; a prepayment also by its own GL applications and by its refunds
+-- (AME_FUN_AR_RF_PAID, db/09_ar_rf.sql).
 CREATE FUNCTION AME_FUN_AR_PY_APP_USED(P1 VARCHAR(50), P2 VARCHAR(50), P3 VARCHAR(50)) RETURNS DOUBLE READS SQL DATA
   RETURN (SELECT COALESCE(SUM(T1.dou_app), 0) FROM
            (SELECT var_id, dou_app FROM ame_ar_py_app WHERE var_doctype = P1 AND var_docid = P2
             UNION ALL SELECT var_id, dou_app FROM ame_ar_py_ite_app WHERE var_doctype = P1 AND var_docid = P2
             UNION ALL SELECT var_id, dou_app FROM ame_ar_py_app WHERE P1 = 'Prepayment' AND var_id = P2) T1
-          JOIN ame_ar_py T2 ON T2.var_id = T1.var_id WHERE T1.var_id <> P3 AND T2.var_status <> 'Deleted')$$
+          JOIN ame_ar_py T2 ON T2.var_id = T1.var_id WHERE T1.var_id <> P3 AND T2.var_status <> 'Deleted')
+         + IF(P1 = 'Prepayment', AME_FUN_AR_RF_PAID(P2, ''), 0)$$
 -- For customer P1, receipt P2 and invoice P3 (in a prepayment, P3 = P2), amounts rounded to P5 decimals, in the grid's
 -- order (the dialogs add the rows by position and change the named columns):
 -- P4 'AR-PY': the customer's credit notes, sale returns and prepayments (other than P2, in the invoice's currency)
@@ -48,7 +50,7 @@ BEGIN
 END$$
 -- P1 'AR-IN': the receipts paid against invoice P2 (the last three columns applied, discount, cash).
 -- P1 'AR-PY': what has been applied out of receipt P2 (a prepayment): by other receipts on invoices and invoice lines,
---   and to GL accounts by itself (the last column the amount). (Refunds 'AR-RF': issue 9.)
+--   to GL accounts by itself, and by its refunds ('AR-RF', ame_ar_rf: db/09_ar_rf.sql); the last column the amount.
 CREATE PROCEDURE AME_PRO_LOAD_PY_HIS(P1 VARCHAR(20), P2 VARCHAR(50))
 BEGIN
   IF P1 = 'AR-IN' THEN
@@ -57,14 +59,17 @@ BEGIN
     FROM ame_ar_py_det T2 JOIN ame_ar_py T1 ON T1.var_id = T2.var_id
     WHERE T2.var_num = P2 AND T1.var_type = 'Apply to Sale Invoice' ORDER BY T1.dat_date, T1.var_id, T2.int_line;
   ELSE
-    SELECT 'AR-PY' AS `Type`, T1.var_id AS `Entry No`, T1.dat_date AS `Date`, T2.var_num AS `Applied To`,
-           COALESCE(T2.var_desc, '') AS `Description`, T1.var_status AS `Status`, T2.dou_app AS `Applied`
-    FROM (SELECT var_id, var_num, var_desc, dou_app, int_line FROM ame_ar_py_app
-          WHERE var_doctype = 'Prepayment' AND var_docid = P2 AND var_id <> P2
-          UNION ALL SELECT var_id, var_num, var_desc, dou_app, int_line FROM ame_ar_py_ite_app
-          WHERE var_doctype = 'Prepayment' AND var_docid = P2 AND var_id <> P2
-          UNION ALL SELECT var_id, var_docid, var_desc, dou_app, int_line FROM ame_ar_py_app WHERE var_id = P2) T2
-    JOIN ame_ar_py T1 ON T1.var_id = T2.var_id ORDER BY T1.dat_date, T1.var_id, T2.int_line;
+    SELECT `Type`, `Entry No`, `Date`, `Applied To`, `Description`, `Status`, `Applied` FROM
+      (SELECT 'AR-PY' AS `Type`, T1.var_id AS `Entry No`, T1.dat_date AS `Date`, T2.var_num AS `Applied To`,
+              COALESCE(T2.var_desc, '') AS `Description`, T1.var_status AS `Status`, T2.dou_app AS `Applied`, T2.int_line
+       FROM (SELECT var_id, var_num, var_desc, dou_app, int_line FROM ame_ar_py_app
+             WHERE var_doctype = 'Prepayment' AND var_docid = P2 AND var_id <> P2
+             UNION ALL SELECT var_id, var_num, var_desc, dou_app, int_line FROM ame_ar_py_ite_app
+             WHERE var_doctype = 'Prepayment' AND var_docid = P2 AND var_id <> P2
+             UNION ALL SELECT var_id, var_docid, var_desc, dou_app, int_line FROM ame_ar_py_app WHERE var_id = P2) T2
+       JOIN ame_ar_py T1 ON T1.var_id = T2.var_id
+       UNION ALL SELECT 'AR-RF', var_id, dat_date, var_accid, var_desc, var_status, dou_net, 0 FROM ame_ar_rf WHERE var_pyid = P2) T
+    ORDER BY `Date`, `Entry No`, int_line;
   END IF;
 END$$
 DELIMITER ;

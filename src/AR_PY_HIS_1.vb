@@ -82,9 +82,10 @@ Public Class AR_PY_HIS_1
       .BringToFront()
       .MdiParent = CustomClass.CustomModule.F
       .Show()
-      ' The index is set before B_N is clicked, so the click sees the chosen payment from cell 0.
+      ' The index is set before B_N is clicked, so the click sees the chosen payment from cell 0. B_N's handler is
+      ' called directly: while this window is modal, Mono disables the others and PerformClick does nothing.
       ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", r.Cells(0).Value, "")
-      .B_N.PerformClick()
+      .Pagination_Click(.B_N, EventArgs.Empty)
     End With
     Me.DialogResult = Windows.Forms.DialogResult.OK
   End Sub

@@ -63,8 +63,9 @@ Public Class AR_PY_HIS_2
                     If IsNothing(frm) Then obj = New AR_PY Else obj = frm
                     With obj
                         .BringToFront() : .MdiParent = F : .Show()
-                        ' The index is set before B_N is clicked so the click sees the new value.
-                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", r.Cells("Entry No").Value, "") : .B_N.PerformClick()
+                        ' The index is set before B_N is clicked so the click sees the new value (its handler called
+                        ' directly: while this window is modal, Mono disables the others and PerformClick does nothing).
+                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", r.Cells("Entry No").Value, "") : .Pagination_Click(.B_N, EventArgs.Empty)
                     End With
                 Case "AR-RF"
                     If MyPermission(FrmRep.NONE, Permission.UserView, "AR_RF") Then Exit Sub

@@ -259,10 +259,10 @@ Public Class AR_PY_ITE
             Dim Discount As Double = ToDouble(R.Cells(9).Value, P_DEC_AMT_FOR)
 
             If ColInd = 11 Then
-                ' Checked pays the rest in cash. Example: due 1000, applied 300, discount 50 gives
-                ' cash 650 and balance 0.
+                ' Checked pays the rest in cash (none when nothing is left). Example: due 1000, applied
+                ' 300, discount 50 gives cash 650 and balance 0.
                 If R.Cells(ColInd).Value = True Then
-                    R.Cells(10).Value = ToDouble(Original_Amt - Discount - Applied_Rec, P_DEC_AMT_FOR)
+                    R.Cells(10).Value = ToDouble(Math.Max(Original_Amt - Discount - Applied_Rec, 0), P_DEC_AMT_FOR)
                 Else
                     R.Cells(10).Value = 0.0
                 End If

@@ -174,14 +174,17 @@ Public Class ArPyAppTests
         Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
             Grid.CurrentCell = Row(Grid, Inv).Cells(0)
-            Dim Refused As Boolean, Due As String = Nothing
+            Dim Refused As Boolean, Due As String = Nothing, Cash As Object = Nothing
             Dim Texts = Drive(Sub() Menu(Frm, "M_INVOICE").PerformClick(),
                   Sub(f)
                       Dim D1 = C(Of DataGridView)(f, "DGV1"), B = C(Of Button)(f, "B_OK")
                       Row(D1, "1").Cells(9).Value = 101.0       ' a discount above the line's 100 due
+                      Row(D1, "1").Cells(11).Value = True       ' leaves nothing to pay in cash
+                      Cash = Row(D1, "1").Cells(10).Value
                       B.PerformClick()
                       Refused = f.Visible
                       Row(D1, "1").Cells(9).Value = 10.0
+                      Row(D1, "1").Cells(11).Value = False
                       Row(D1, "1").Cells(11).Value = True       ' the rest of line 1 in cash
                       D1.CurrentCell = Row(D1, "2").Cells(8)
                       CType(f, AR_PY_ITE).DGV1_CellDoubleClick(D1, New DataGridViewCellEventArgs(8, D1.CurrentCell.RowIndex))
@@ -192,6 +195,7 @@ Public Class ArPyAppTests
                       Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(10).Value = True
                       C(Of Button)(f, "B_OK").PerformClick()
                   End Sub)
+            Assert.Equal(0.0, Cash)
             Assert.True(Refused)
             Assert.Equal(3, Texts.Count)
             Assert.Equal("IT-B -  200.00", Due)
