@@ -120,6 +120,8 @@ Partial Public Class AR_PY
 
                     DeleteTable("ame_ar_py_ite", {"var_id", "=", T_ID.Text.Trim})
                     InsertTable("ame_ar_py_ite", {"var_id", T_ID.Text.Trim, "int_line", 1, "var_itemid", row.Cells(0).Value})
+                    ' The form's copy follows, so that the next save writes the item back.
+                    Da(2).SelectCommand.Parameters("@var_id").Value = T_ID.Text.Trim : DT_APP_ITE_1.Rows.Clear() : Da(2).Fill(DT_APP_ITE_1)
                     MsgBox("Successfully Saved.", MsgBoxStyle.Information, AppMsg)
                 End If
             End With

@@ -168,8 +168,9 @@ Partial Public Class AR_PY
 
         '//Saving detail discount
         Select Case C_TYPE.Text.Trim
-            ' Other transaction types save only the main detail table.
-            Case "Apply to Sale Invoice", "Prepayment"
+            ' Every type writes its tables anew (the delete above took them): a GL or prepayment
+            ' receipt keeps its selected item in ame_ar_py_ite.
+            Case Else
                 ' AcceptChanges clears earlier changes on the rows. The rows are then stamped with
                 ' Num, and the second AcceptChanges makes Num part of their original values. After
                 ' int_status is set, Update sees every row as Modified.
@@ -181,7 +182,6 @@ Partial Public Class AR_PY
                 cmdo = New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(1))
                 Da(1).Update(DT_TEMP)
 
-                If C_TYPE.Text.Trim = "Apply to Sale Invoice" Then
                     '//Save detail detail of apply to invoice
                     DT_APP_ITE_1.AcceptChanges()
                     DT_APP_ITE_1.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.var_id) = Num)
@@ -191,6 +191,7 @@ Partial Public Class AR_PY
                     cmdo = New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(2))
                     Da(2).Update(DT_APP_ITE_1)
 
+                If C_TYPE.Text.Trim = "Apply to Sale Invoice" Then
                     '//Save detail detail of apply to credit
                     DT_APP_ITE_2.AcceptChanges()
                     DT_APP_ITE_2.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.var_id) = Num)

@@ -153,19 +153,14 @@ Partial Public Class AR_PY
                                                                          Format(CDec(r.Item("Pre_bal")), P_DEC_AMT_FOR), ''AppLeft
                                                                          "False")
                                                                  End Sub)
-                Case "Apply to GL Account"
-                    L_PMT.Text = ""
-                Case "Prepayment"
+                Case "Apply to GL Account", "Prepayment"
                     DS.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                      DGV.Rows.Add(
                                                                         r.Item("var_id_gle"), ''cbo_id_col_1
                                                                          r.Item("var_num"), ''cbo_num
                                                                          r.Item("ame_num"), ''str_num
-                                                                         Format(CDec(r.Item("ame_cas_amo")), P_DEC_AMT_FOR), ''dbl_amt
-                                                                         Format(CDec(r.Item("ame_cas_amo")), P_DEC_AMT_FOR), ''dbl_amt2
-                                                                         r.Item("ame_gid"),
-                                                                         r.Item("ame_gid1"),
-                                                                         r.Item("ame_gid2"))
+                                                                         r.Item("var_desc"),
+                                                                         ToDouble(r.Item("ame_cas_amo"), P_DEC_AMT_FOR)) ''dbl_amt
                                                                  End Sub)
             End Select
 

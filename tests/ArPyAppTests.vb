@@ -19,6 +19,7 @@ Public Class ArPyAppTests
         TestDb.Exec("INSERT INTO ame_mt_cus (var_id, var_name, var_cur) VALUES (@p0, 'Customer', 'USD')", Cus)
         TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES (@p0, 'Fees', 'USD'), (@p1, 'Bank', 'USD')", Acc, Bnk)
         TestDb.Exec("INSERT INTO ame_mt_cla (var_id, var_name) VALUES (@p0, 'Class')", Cla)
+        TestDb.Exec("INSERT IGNORE INTO ame_mt_acc (var_id, var_name) SELECT var_accid, 'Cash' FROM ame_sys_def_acc WHERE var_id = 'CASH-RCP'")
         TestDb.Exec("INSERT INTO ame_ar_in (var_id, var_cusid, var_cur, dat_date, dou_amt, dou_net) VALUES " &
                     "(@p0, @p2, 'USD', '2024-03-01', 300, 300), (@p1, @p2, 'USD', '2024-03-02', 400, 400)", Inv, Inv2, Cus)
         TestDb.Exec("INSERT INTO ame_ar_in_det (var_id, int_poline, var_itemid, dou_amt) VALUES (@p0, 1, 'IT-A', 100), (@p0, 2, 'IT-B', 200)", Inv)
@@ -86,62 +87,94 @@ Public Class ArPyAppTests
         Assert.Single(Drive(Job, Act))
     End Sub
 
+    ' A new receipt of Cus as SYSMAIN opens AR_PY (the customer through B_CUS), both invoices ticked: cash 50 on Inv
+    ' (250 due after Rcp's 50), none on Inv2 (360 due).
+    Private Function NewReceipt() As AR_PY
+        Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
+        Frm.Show()
+        Menu(Frm, "M_NEW").PerformClick()
+        C(Of Control)(Frm, "T_CUS").Text = Cus
+        Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick()))
+        Dim Grid = C(Of DataGridView)(Frm, "DGV")
+        For Each Pay In {(Inv, "50"), (Inv2, "0")}
+            Row(Grid, Pay.Item1).Cells(10).Value = True
+            Type(Row(Grid, Pay.Item1).Cells(9), Pay.Item2)
+        Next
+        Return Frm
+    End Function
+
+    ' Types Text into Cell as the user does.
+    Private Sub Type(Cell As DataGridViewCell, Text As String)
+        Cell.DataGridView.CurrentCell = Cell
+        Cell.DataGridView.BeginEdit(True)
+        Cell.DataGridView.EditingControl.Text = Text
+        Cell.DataGridView.EndEdit()
+    End Sub
+
+    ' Credit and GL Acc. on invoice Inv of Frm's receipt, the dialog handed to Act.
+    Private Sub OnInvoice(Frm As AR_PY, Inv As String, Act As Action(Of Form))
+        Dim Grid = C(Of DataGridView)(Frm, "DGV")
+        Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+        Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(), Act)
+    End Sub
+
     <Fact> Public Sub CreditAndGlAccountOnAnInvoiceSavedAndReopened()
         NewData()
-        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Dim Frm = NewReceipt(), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
-            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            OnInvoice(Frm, Inv2, Sub(f)
+                                     Type(Row(C(Of DataGridView)(f, "DGV1"), Pre, 1).Cells(9), "40")
+                                     C(Of Button)(f, "B_OK").PerformClick()
+                                 End Sub)
             Dim Due As String() = Nothing, Bal As String = Nothing
-            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
-                  Sub(f)
-                      Dim D1 = C(Of DataGridView)(f, "DGV1"), D2 = C(Of DataGridView)(f, "DGV2")
-                      ' What is free: the prepayment less this receipt's 40 on Inv2.
-                      Due = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value & " " & r.Cells(6).FormattedValue)).ToArray
-                      Row(D1, Crn, 1).Cells(10).Value = True
-                      D2.Rows.Add(Acc, "Fees", Cla, "fee")
-                      D2(4, 0).Value = 30.0
-                      Bal = C(Of Label)(f, "L_11").Text
-                      C(Of Button)(f, "B_OK").PerformClick()
-                  End Sub)
-            Assert.Equal({"Prepayment " & Pre & " 160.00", "Credit Note " & Crn & " 120.00"}, Due)
-            ' 300 due less 50 cash, 120 credit and 30 to the account.
-            Assert.Equal("100.00", Bal)
-            Assert.Equal(150.0, CDbl(Row(Grid, Inv).Cells(11).Value))
-            Assert.Equal(40.0, CDbl(Row(Grid, Inv2).Cells(11).Value))
+            OnInvoice(Frm, Inv, Sub(f)
+                                    Dim D1 = C(Of DataGridView)(f, "DGV1"), D2 = C(Of DataGridView)(f, "DGV2")
+                                    Due = D1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value & " " & r.Cells(6).FormattedValue)).ToArray
+                                    Row(D1, Crn, 1).Cells(10).Value = True
+                                    D2.Rows.Add(Acc, "Fees", Cla, "fee")
+                                    D2(4, 0).Value = 30.0
+                                    Bal = C(Of Label)(f, "L_11").Text
+                                    C(Of Button)(f, "B_OK").PerformClick()
+                                End Sub)
+            ' Free of the prepayment: 200 less Rcp's 40 and this receipt's 40 on Inv2.
+            Assert.Equal({"Prepayment " & Pre & " 120.00", "Credit Note " & Crn & " 120.00"}, Due)
+            ' 250 due less 50 cash, 120 credit and 30 to the account.
+            Assert.Equal("50.00", Bal)
+            Assert.Equal({150.0, 40.0}, {CDbl(Row(Grid, Inv).Cells(11).Value), CDbl(Row(Grid, Inv2).Cells(11).Value)})
 
             Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
-            Dim Saved = TestDb.Scalar("SELECT GROUP_CONCAT(var_num, ' ', var_doctype, ' ', var_docid, ' ', dou_app ORDER BY var_num = @p1, int_line) FROM ame_ar_py_app WHERE var_id = @p0", Rcp, Inv2)
+            Dim Id = C(Of Control)(Frm, "T_ID").Text
+            Dim Saved = TestDb.Scalar("SELECT GROUP_CONCAT(var_num, ' ', var_doctype, ' ', var_docid, ' ', dou_app ORDER BY var_num = @p1, int_line) FROM ame_ar_py_app WHERE var_id = @p0", Id, Inv2)
             Assert.Equal(Inv & " Credit Note " & Crn & " 120," & Inv & " Apply to GL Account " & Acc & " 30," & Inv2 & " Prepayment " & Pre & " 40", Saved)
 
-            ShowReceipt(Rcp, Frm)
+            ShowReceipt(Id, Frm)
             Assert.Equal(150.0, CDbl(Row(Grid, Inv).Cells(11).Value))
             Dim Lines As String() = Nothing
-            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
-            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
-                  Sub(f)
-                      Lines = {NullOK(Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(9).FormattedValue),
-                               String.Join(" ", C(Of DataGridView)(f, "DGV2").Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) x.FormattedValue))}
-                      C(Of Button)(f, "B_CANCEL").PerformClick()
-                  End Sub)
+            OnInvoice(Frm, Inv, Sub(f)
+                                    Lines = {NullOK(Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(9).FormattedValue),
+                                             String.Join(" ", C(Of DataGridView)(f, "DGV2").Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) x.FormattedValue))}
+                                    C(Of Button)(f, "B_CANCEL").PerformClick()
+                                End Sub)
             Assert.Equal({"120.00", Acc & " Fees " & Cla & " fee 30.00"}, Lines)
         Finally
             Frm.Close()
         End Try
     End Sub
+
     <Fact> Public Sub CreditAndGlAccountOkRefusals()
         NewData()
         Dim Eur = TestDb.NewId("A")
         TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES (@p0, 'Euro bank', 'EUR')", Eur)
-        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Dim Frm = NewReceipt(), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
             Grid.CurrentCell = Row(Grid, Inv).Cells(0)
-            Dim Open As New List(Of Boolean)
+            Dim Result As New List(Of DialogResult)
             Dim Texts = Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
                   Sub(f)
                       Dim D1 = C(Of DataGridView)(f, "DGV1"), D2 = C(Of DataGridView)(f, "DGV2"), B = C(Of Button)(f, "B_OK")
                       Dim Try_ = Sub()
                                      B.PerformClick()
-                                     Open.Add(f.Visible)
+                                     Result.Add(f.DialogResult)
                                  End Sub
                       Row(D1, Crn, 1).Cells(9).Value = 121.0          ' above the credit's 120
                       Try_()
@@ -155,15 +188,15 @@ Public Class ArPyAppTests
                       Try_()
                       D2(0, 0).Value = Acc : D2(4, 0).Value = 0.0     ' a zero line
                       Try_()
-                      D2(4, 0).Value = 251.0                          ' more than the 250 due after the cash
+                      D2(4, 0).Value = 200.01                         ' more than the 200 left after the cash
                       Try_()
-                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                      D2(4, 0).Value = 200.0
+                      Try_()
                   End Sub)
-            Assert.Equal({True, True, True, True, True, True}, Open)
+            Assert.Equal(Enumerable.Repeat(DialogResult.None, 6).Append(DialogResult.OK), Result)
             Assert.Equal(7, Texts.Count)
             Assert.Contains("Amount Due", Texts(6))
-            Assert.Equal(0.0, CDbl(Row(Grid, Inv).Cells(11).Value))
-            Assert.Single(Frm.DT_TEMP.Rows)
+            Assert.Equal(200.0, CDbl(Row(Grid, Inv).Cells(11).Value))
         Finally
             Frm.Close()
         End Try
@@ -182,7 +215,7 @@ Public Class ArPyAppTests
                       Row(D1, "1").Cells(11).Value = True       ' leaves nothing to pay in cash
                       Cash = Row(D1, "1").Cells(10).Value
                       B.PerformClick()
-                      Refused = f.Visible
+                      Refused = f.DialogResult = DialogResult.None
                       Row(D1, "1").Cells(9).Value = 10.0
                       Row(D1, "1").Cells(11).Value = False
                       Row(D1, "1").Cells(11).Value = True       ' the rest of line 1 in cash
@@ -269,21 +302,20 @@ Public Class ArPyAppTests
 
     <Fact> Public Sub PostingPostsTheApplications()
         NewData()
-        Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
+        Dim Frm = NewReceipt()
         Try
-            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
-            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
-                  Sub(f)
-                      Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(10).Value = True
-                      Dim D2 = C(Of DataGridView)(f, "DGV2")
-                      D2.Rows.Add(Acc, "Fees", Cla, "fee")
-                      D2(4, 0).Value = 30.0
-                      C(Of Button)(f, "B_OK").PerformClick()
-                  End Sub)
+            OnInvoice(Frm, Inv, Sub(f)
+                                    Row(C(Of DataGridView)(f, "DGV1"), Crn, 1).Cells(10).Value = True
+                                    Dim D2 = C(Of DataGridView)(f, "DGV2")
+                                    D2.Rows.Add(Acc, "Fees", Cla, "fee")
+                                    D2(4, 0).Value = 30.0
+                                    C(Of Button)(f, "B_OK").PerformClick()
+                                End Sub)
             Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
+            Dim Id = C(Of Control)(Frm, "T_ID").Text
             Drive(Sub() Menu(Frm, "M_ACTION_1").PerformClick())
-            Assert.Equal("Posted", TestDb.Scalar("SELECT var_status FROM ame_ar_py WHERE var_id = @p0", Rcp))
-            Assert.Equal(30.0, TestDb.Scalar("SELECT SUM(D.dou_debit) FROM ame_ar_py P JOIN ame_gl_je_det D ON D.int_jid = P.int_jid WHERE P.var_id = @p0 AND D.var_accid = @p1", Rcp, Acc))
+            Assert.Equal("Posted", TestDb.Scalar("SELECT var_status FROM ame_ar_py WHERE var_id = @p0", Id))
+            Assert.Equal(30.0, TestDb.Scalar("SELECT SUM(D.dou_debit) FROM ame_ar_py P JOIN ame_gl_je_det D ON D.int_jid = P.int_jid WHERE P.var_id = @p0 AND D.var_accid = @p1", Id, Acc))
 
             ' The next receipt of the customer: the credit note is used up, the prepayment has 160 left.
             Dim Rcp2 = TestDb.NewId("PY")
@@ -291,13 +323,11 @@ Public Class ArPyAppTests
                         "(@p0, 'Apply to Sale Invoice', @p1, @p2, @p3, 'USD', '2024-03-11', 10, 10, 'PY')", Rcp2, Cus, Cla, Bnk)
             TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, var_claid, dou_amt) VALUES (@p0, 1, @p1, @p2, 10)", Rcp2, Inv2, Cla)
             ShowReceipt(Rcp2, Frm)
-            Grid.CurrentCell = Row(Grid, Inv2).Cells(0)
             Dim Due As String() = Nothing
-            Dialog(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
-                  Sub(f)
-                      Due = C(Of DataGridView)(f, "DGV1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value & " " & r.Cells(6).FormattedValue)).ToArray
-                      C(Of Button)(f, "B_CANCEL").PerformClick()
-                  End Sub)
+            OnInvoice(Frm, Inv2, Sub(f)
+                                     Due = C(Of DataGridView)(f, "DGV1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value & " " & r.Cells(6).FormattedValue)).ToArray
+                                     C(Of Button)(f, "B_CANCEL").PerformClick()
+                                 End Sub)
             Assert.Equal({Pre & " 160.00"}, Due)
         Finally
             Frm.Close()
