@@ -78,6 +78,39 @@ Public Class ArPyPostTests
         Return CStr(TestDb.Scalar("SELECT var_pmtstatus FROM ame_ar_in WHERE var_id = @p0", Inv))
     End Function
 
+    ' Picks the row of a DIALOG whose first cell is Id.
+    Private Function Pick(Id As String) As Action(Of Form)
+        Return Sub(f)
+                   CType(f, DIALOG).dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) NullOK(r.Cells(0).Value) = Id).Selected = True
+                   f.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+    ' Event On<Name> of Ctl (a key, Leave, a double-click), raised as Windows Forms raises it.
+    Private Sub Raise(Ctl As Control, Name As String, Args As EventArgs)
+        Ctl.GetType.GetMethod("On" & Name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {Args.GetType}, Nothing).Invoke(Ctl, {Args})
+    End Sub
+
+    ' Types Text into cell Col of the grid's first line as the user does.
+    Private Sub Type(Grid As DataGridView, Col As Integer, Text As String)
+        Grid.CurrentCell = Grid(Col, 0)
+        Grid.BeginEdit(True)
+        Grid.EditingControl.Text = Text
+        Grid.EndEdit()
+    End Sub
+
+    ' A new receipt of type "Apply to GL Account" into Acc for Customer (picked through B_CUS), opened as SYSMAIN opens it.
+    Private Function NewGlReceipt(Customer As String) As AR_PY
+        Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
+        Frm.Show()
+        Menu(Frm, "M_NEW").PerformClick()
+        C(Of ComboBox)(Frm, "C_TYPE").SelectedIndex = 1
+        C(Of TextBox)(Frm, "T_ACC").Text = Acc
+        C(Of TextBox)(Frm, "T_CUS").Text = Customer
+        Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick(), Ok))
+        Return Frm
+    End Function
+
     <Fact> Public Sub PostViewRepostUnpostRoundTrip()
         NewData()
         Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV"), Act1 = Menu(Frm, "M_ACTION_1")
@@ -111,26 +144,6 @@ Public Class ArPyPostTests
             Frm.Close()
         End Try
     End Sub
-    ' Picks the row of a DIALOG whose first cell is Id.
-    Private Function Pick(Id As String) As Action(Of Form)
-        Return Sub(f)
-                   CType(f, DIALOG).dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) NullOK(r.Cells(0).Value) = Id).Selected = True
-                   f.DialogResult = DialogResult.OK
-               End Sub
-    End Function
-
-    ' Event On<Name> of Ctl (a key, Leave, a double-click), raised as Windows Forms raises it.
-    Private Sub Raise(Ctl As Control, Name As String, Args As EventArgs)
-        Ctl.GetType.GetMethod("On" & Name, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {Args.GetType}, Nothing).Invoke(Ctl, {Args})
-    End Sub
-
-    ' Types Text into cell Col of the grid's first line as the user does.
-    Private Sub Type(Grid As DataGridView, Col As Integer, Text As String)
-        Grid.CurrentCell = Grid(Col, 0)
-        Grid.BeginEdit(True)
-        Grid.EditingControl.Text = Text
-        Grid.EndEdit()
-    End Sub
 
     ' A GL receipt entered line by line: F5 and F12 lookups in the grid, the Description editor, the total; saved and posted.
     <Fact> Public Sub GlAccountReceiptEnteredSavedAndPosted()
@@ -138,14 +151,8 @@ Public Class ArPyPostTests
         Dim Gla = TestDb.NewId("A"), Cla = TestDb.NewId("K")
         TestDb.Exec("INSERT INTO ame_mt_acc (var_id, var_name) VALUES (@p0, 'Fees')", Gla)
         TestDb.Exec("INSERT INTO ame_mt_cla (var_id, var_name) VALUES (@p0, 'Shop')", Cla)
-        Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}, Grid = C(Of DataGridView)(Frm, "DGV")
-        Frm.Show()
+        Dim Frm = NewGlReceipt(Cus), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
-            Menu(Frm, "M_NEW").PerformClick()
-            C(Of ComboBox)(Frm, "C_TYPE").SelectedIndex = 1
-            C(Of TextBox)(Frm, "T_ACC").Text = Acc
-            C(Of TextBox)(Frm, "T_CUS").Text = Cus
-            Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick(), Ok))
             Grid.CurrentCell = Grid(0, 0)
             Assert.Single(Drive(Sub() Raise(Grid, "KeyDown", New KeyEventArgs(Keys.F5)), Pick(Gla)))
             Grid.CurrentCell = Grid(2, 0)
@@ -154,10 +161,11 @@ Public Class ArPyPostTests
             Raise(Grid.EditingControl, "KeyDown", New KeyEventArgs(Keys.F12))
             Grid.EndEdit()
             Grid.CurrentCell = Grid(3, 0)
-            Assert.Single(Drive(Sub() Raise(Grid, "KeyDown", New KeyEventArgs(Keys.F5)), Sub(f)
-                                                                 CType(f, DESC).T_DESC.Text = "card fee"
-                                                                 f.DialogResult = DialogResult.OK
-                                                             End Sub))
+            Assert.Single(Drive(Sub() Raise(Grid, "KeyDown", New KeyEventArgs(Keys.F5)),
+                                Sub(f)
+                                    CType(f, DESC).T_DESC.Text = "card fee"
+                                    f.DialogResult = DialogResult.OK
+                                End Sub))
             Type(Grid, 4, "150")
             Assert.Equal({Gla, "Fees", Cla, "card fee", "150"}, Grid.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(x) CStr(x.Value)).ToArray)
             Assert.Equal("150.00", C(Of CustomTextBox)(Frm, "T_TOTAL_FUN").T_1.Text)
@@ -191,6 +199,8 @@ Public Class ArPyPostTests
             Frm.Close()
         End Try
     End Sub
+
+    ' Post is refused in a locked period and without the right; unpost of a prepayment that another receipt applies.
     <Fact> Public Sub PostAndUnpostRefusals()
         NewData("1999-01-05")
         Dim Pre = TestDb.NewId("PP"), Lock = "DELETE FROM ame_sys_lock_period WHERE dat_from = '1999-01-01' AND dat_to = '1999-01-31'"
@@ -284,15 +294,9 @@ Public Class ArPyPostTests
         TestDb.Exec("INSERT INTO ame_mt_cur (var_id, var_name, int_decamt, int_decrate) VALUES (@p0, 'Test', 2, 4)", Cur)
         TestDb.Exec("INSERT INTO ame_mt_exc_rat VALUES (@p0, 'AR', '2024-06-01', 4.5)", Cur)
         TestDb.Exec("INSERT INTO ame_mt_cus (var_id, var_name, var_cur) VALUES (@p0, 'Foreign', @p1)", Fc, Cur)
-        Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}, Grid = C(Of DataGridView)(Frm, "DGV"), D_DATE = C(Of DateTimePicker)(Frm, "D_DATE")
-        Frm.Show()
+        Dim Frm = NewGlReceipt(Fc), Grid = C(Of DataGridView)(Frm, "DGV"), D_DATE = C(Of DateTimePicker)(Frm, "D_DATE")
         Try
-            Menu(Frm, "M_NEW").PerformClick()
-            C(Of ComboBox)(Frm, "C_TYPE").SelectedIndex = 1
             D_DATE.Value = #5/2/2024#
-            C(Of TextBox)(Frm, "T_ACC").Text = Acc
-            C(Of TextBox)(Frm, "T_CUS").Text = Fc
-            Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick(), Ok)
             Drive(Sub() C(Of Button)(Frm, "B_RATE").PerformClick(), Sub(f)
                                                                         CType(f, MT.MT_EXC_RAT).T_RATE.Text = "4.1"
                                                                         CType(f, MT.MT_EXC_RAT).M_SAVE.PerformClick()
@@ -322,6 +326,7 @@ Public Class ArPyPostTests
             Frm.Close()
         End Try
     End Sub
+
     ' Saving a GL line refuses an unknown account, an account kept in another currency and a zero amount; a prepayment
     ' may not come to less than what has been applied out of it.
     <Fact> Public Sub GlAndPrepaymentSaveRefusals()
@@ -331,15 +336,9 @@ Public Class ArPyPostTests
         TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_prefix, var_type, var_accid, var_cusid, var_cur, dat_date, dou_amt) VALUES (@p0, 'PY', 'Prepayment', @p1, @p2, 'USD', '2024-02-01', 200)", Pre, Acc, Cus)
         TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, dou_amt) VALUES (@p0, 1, @p1, 200)", Pre, Acc)
         TestDb.Exec("INSERT INTO ame_ar_py_app (var_id, int_line, var_num, var_doctype, var_docid, dou_app) VALUES (@p0, 1, @p1, 'Prepayment', @p2, 40)", Rcp, Inv, Pre)
-        Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}, Grid = C(Of DataGridView)(Frm, "DGV")
-        Frm.Show()
+        Dim Frm = NewGlReceipt(Cus), Grid = C(Of DataGridView)(Frm, "DGV")
         Dim Refused = Function(Text As String) Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok).Single.Contains(Text)
         Try
-            Menu(Frm, "M_NEW").PerformClick()
-            C(Of ComboBox)(Frm, "C_TYPE").SelectedIndex = 1
-            C(Of TextBox)(Frm, "T_ACC").Text = Acc
-            C(Of TextBox)(Frm, "T_CUS").Text = Cus
-            Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick(), Ok)
             Type(Grid, 0, "NOPE")
             Type(Grid, 4, "10")
             Assert.True(Refused("Invalid Account"))
