@@ -127,6 +127,13 @@ Public Class CustomDataGridView
         MyBase.OnKeyDown(e)
     End Sub
 
+    ' Mono raises CellValueChanged for each value that Rows.Add or Rows.Insert puts into a new row; Windows Forms
+    ' does not, and the forms' handlers expect it so: those are not passed on.
+    Protected Overrides Sub OnCellValueChanged(e As DataGridViewCellEventArgs)
+        If New Diagnostics.StackTrace().GetFrames.Any(Function(f) f.GetMethod.DeclaringType Is GetType(DataGridViewRowCollection)) Then Exit Sub
+        MyBase.OnCellValueChanged(e)
+    End Sub
+
     Protected Overrides Sub OnRowPostPaint(e As DataGridViewRowPostPaintEventArgs)
         MyBase.OnRowPostPaint(e)
         If Not IsDisplayRowNumber Then Return

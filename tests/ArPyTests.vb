@@ -253,7 +253,8 @@ Public Class ArPyTests
 
             T_ID.Text = R2
             Assert.Empty(Drive(Sub() Press(T_ID, New KeyPressEventArgs(ChrW(13))), Ok))
-            Assert.Equal({R2, Inv2}, {T_ID.Text, Grid(0, 0).Value})
+            ' A part payment shows the cash as saved.
+            Assert.Equal({R2, Inv2, "50.00"}, {T_ID.Text, Grid(0, 0).Value, CStr(Grid(9, 0).FormattedValue)})
             ' The moves go over every receipt (others' may be of other types): only the id shown is checked.
             Dim Near = Function(Sql As String) CStr(TestDb.Scalar(Sql, R2))
             Dim Moves = {("B_P", Near("SELECT COALESCE(MAX(var_id), @p0) FROM ame_ar_py WHERE var_id < @p0")),
