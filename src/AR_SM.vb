@@ -828,8 +828,7 @@ Public Class AR_SM
     End Sub
     Private Sub DGV_Changed(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV.CellValueChanged
         If Not e.ColumnIndex = -1 And Not e.RowIndex = -1 Then
-            ' Only the tick of the current cell (a click) counts: under Mono, Rows.Add also raises this event.
-            If e.ColumnIndex = 11 AndAlso DGV.CurrentCell Is DGV.Rows(e.RowIndex).Cells(11) Then
+            If e.ColumnIndex = 11 Then
                 Dim r As DataGridViewRow = DGV.Rows(e.RowIndex)
                 If r.Cells(11).Value = True Then
                     ' Ticking column 11 fills the remaining quantities: sold (5) minus shipped
