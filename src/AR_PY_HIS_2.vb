@@ -74,7 +74,7 @@ Public Class AR_PY_HIS_2
                     If IsNothing(frm) Then obj = New AR_RF Else obj = frm
                     With obj
                         .StartPosition = FormStartPosition.Manual : .BringToFront() : .MdiParent = F : .Show()
-                        ARR_INDEX(22) = INDEX_NUM("ame_ar_rf", r.Cells("Entry No").Value, "") : .B_N.PerformClick()
+                        ARR_INDEX(22) = INDEX_NUM("ame_ar_rf", r.Cells("Entry No").Value, "") : .Pagination_Click(.B_N, EventArgs.Empty)
                     End With
             End Select
             ' A permission Exit Sub skips this, leaving the dialog open.

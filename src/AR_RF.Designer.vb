@@ -27,7 +27,7 @@ Partial Class AR_RF
         Me.M_CLOSE = New System.Windows.Forms.ToolStripMenuItem()
         Me.B_F = New System.Windows.Forms.Button()
         Me.B_P = New System.Windows.Forms.Button()
-        Me.B_N = New NavButton()
+        Me.B_N = New System.Windows.Forms.Button()
         Me.B_L = New System.Windows.Forms.Button()
         Me.L_Id = New System.Windows.Forms.Label()
         Me.T_ID = New System.Windows.Forms.TextBox()
@@ -231,7 +231,7 @@ Partial Class AR_RF
     Friend WithEvents M_CLOSE As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents B_F As System.Windows.Forms.Button
     Friend WithEvents B_P As System.Windows.Forms.Button
-    Public WithEvents B_N As NavButton
+    Public WithEvents B_N As System.Windows.Forms.Button
     Friend WithEvents B_L As System.Windows.Forms.Button
     Friend WithEvents L_Id As System.Windows.Forms.Label
     Friend WithEvents T_ID As System.Windows.Forms.TextBox

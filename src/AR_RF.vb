@@ -166,15 +166,6 @@ Public Class AR_RF
         End If
     End Sub
 
-    ' AR_PY_HIS_2 clicks B_N while its modal window is up, when Mono has disabled the other windows and a plain
-    ' PerformClick does nothing: this B_N shows the record all the same.
-    Public Class NavButton
-        Inherits Button
-        Public Shadows Sub PerformClick()
-            OnClick(EventArgs.Empty)
-        End Sub
-    End Class
-
     Sub B_ACC_Click(sender As Object, e As EventArgs) Handles B_ACC.Click
         Dim DIA As New DIALOG With {.Pro_ProcedureName = "AME_PRO_DIALOG_MT_ACC"}
         DIA.Pro_Param.AddRange({T_ACC.Text.Trim, "TRUE"})
