@@ -57,31 +57,6 @@ Public Class ArPyAppTests
         Return Frm
     End Function
 
-    ' Runs Job; the modal windows it opens go in turn to Acts (then they are answered OK), each act run from the window's
-    ' own message loop so that it may click buttons that open further windows. Returns their captions and message texts.
-    Private Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
-        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
-        Using T As New Timer With {.Interval = 50}
-            AddHandler T.Tick, Sub()
-                                   For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
-                                       Dim Act = If(Texts.Count < Acts.Length, Acts(Texts.Count), Ok)
-                                       Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
-                                       W.BeginInvoke(Sub()
-                                                         Try
-                                                             Act(W)
-                                                         Catch ex As Exception
-                                                             Err = ex : W.DialogResult = DialogResult.Cancel
-                                                         End Try
-                                                     End Sub)
-                                   Next
-                               End Sub
-            T.Start()
-            Job()
-        End Using
-        If Err IsNot Nothing Then Throw New Exception(String.Join(" | ", Texts), Err)
-        Return Texts
-    End Function
-
     ' Drive for a job that opens one dialog, and no message.
     Private Sub Dialog(Job As Action, Act As Action(Of Form))
         Assert.Single(Drive(Job, Act))

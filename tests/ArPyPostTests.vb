@@ -39,31 +39,6 @@ Public Class ArPyPostTests
         Return Frm
     End Function
 
-    ' Runs Job; the modal windows it opens go in turn to Acts (the last repeats; one that fails cancels its window and
-    ' the failure is thrown after). Returns their captions and texts.
-    Private Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
-        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
-        Using T As New Timer With {.Interval = 50}
-            AddHandler T.Tick, Sub()
-                                   For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
-                                       Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(W))
-                                       Dim Act = Acts(Math.Min(Texts.Count - 1, Acts.Length - 1))
-                                       W.BeginInvoke(Sub()
-                                                         Try
-                                                             Act(W)
-                                                         Catch ex As Exception
-                                                             Err = ex : W.DialogResult = DialogResult.Cancel
-                                                         End Try
-                                                     End Sub)
-                                   Next
-                               End Sub
-            T.Start()
-            Job()
-        End Using
-        If Err IsNot Nothing Then Throw New Exception("In a window", Err)
-        Return Texts
-    End Function
-
     ' The lines of receipt Id's journal: "account debit credit", in line order.
     Private Function Journal(Id As String) As String
         Return CStr(TestDb.Scalar("SELECT GROUP_CONCAT(D.var_accid, ' ', D.dou_debit, ' ', D.dou_credit ORDER BY D.int_line SEPARATOR ', ') " &

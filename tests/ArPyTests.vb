@@ -44,24 +44,6 @@ Public Class ArPyTests
         Grid.EndEdit()
     End Sub
 
-    ' Runs Job; the modal windows it opens go in turn to Acts (the last repeats). Returns their captions and texts.
-    Private Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
-        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String)
-        Using T As New Timer With {.Interval = 50}
-            AddHandler T.Tick, Sub()
-                                   ' (A loop variable named F would be CustomModule.F.)
-                                   For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
-                                       Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(W))
-                                       Dim Act = Acts(Math.Min(Texts.Count - 1, Acts.Length - 1))
-                                       W.BeginInvoke(Sub() Act(W))
-                                   Next
-                               End Sub
-            T.Start()
-            Job()
-        End Using
-        Return Texts
-    End Function
-
     ' A new receipt in AR_PY opened as SYSMAIN opens it; with Customer, picked through B_CUS.
     Private Function NewReceipt(Optional Customer As String = Nothing) As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}

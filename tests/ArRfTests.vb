@@ -29,31 +29,6 @@ Public Class ArRfTests
         Return Frm.Controls.OfType(Of ToolStrip).SelectMany(Function(m) m.Items.Find(Name, True)).Single
     End Function
 
-    ' Runs Job; each modal window it opens is given in turn to the next of Acts (the last repeats), run from the
-    ' window's own message loop. Returns the windows' captions and message texts.
-    Private Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
-        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
-        Using T As New Timer With {.Interval = 50}
-            AddHandler T.Tick, Sub()
-                                   For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
-                                       Dim Act = Acts(Math.Min(Texts.Count, Acts.Length - 1))
-                                       Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
-                                       W.BeginInvoke(Sub()
-                                                         Try
-                                                             Act(W)
-                                                         Catch ex As Exception
-                                                             Err = ex : W.DialogResult = DialogResult.Cancel
-                                                         End Try
-                                                     End Sub)
-                                   Next
-                               End Sub
-            T.Start()
-            Job()
-        End Using
-        If Err IsNot Nothing Then Throw New Exception("In a dialog", Err)
-        Return Texts
-    End Function
-
     Private ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
 
     ' Prepayment Pre in AR_PY, as AR_PY_HIS_2 opens it.
