@@ -62,6 +62,8 @@ INSERT INTO ame_sys_prefix_user VALUES ('ADMIN', 'AR-PY', 'PY');
 -- Default accounts by use: the account (master data, ame_mt_acc) a new receipt starts with.
 CREATE TABLE ame_sys_def_acc (var_id VARCHAR(20) NOT NULL PRIMARY KEY, var_accid VARCHAR(50) NOT NULL);
 INSERT INTO ame_sys_def_acc VALUES ('CASH-RCP', 'CASH'), ('CASH-RCP-PRE', 'PREPAY');
+-- The accounts the defaults name.
+INSERT IGNORE INTO ame_mt_acc (var_id, var_name) VALUES ('CASH', 'Cash'), ('PREPAY', 'Customer Prepayments');
 
 DROP PROCEDURE IF EXISTS AME_PRO_SYS_PREFIX_CUSTOM;
 DROP PROCEDURE IF EXISTS AME_LOAD_DEF_ACC;

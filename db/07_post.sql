@@ -3,6 +3,7 @@
 -- The default accounts (ame_sys_def_acc, db/06_ar_py.sql) the journal takes: 'AR' the customers' receivable,
 -- 'DISC-RCP' the discount allowed on invoices.
 INSERT IGNORE INTO ame_sys_def_acc VALUES ('AR', 'AR'), ('DISC-RCP', 'DISC');
+INSERT IGNORE INTO ame_mt_acc (var_id, var_name) VALUES ('AR', 'Accounts Receivable'), ('DISC', 'Discount Allowed');
 
 DROP PROCEDURE IF EXISTS AME_PRO_AR_PY_JE;
 DROP PROCEDURE IF EXISTS AME_PRO_POST_AR_PY_1;
