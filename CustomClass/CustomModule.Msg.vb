@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 ' Messages, rights, the audit log and the checks that refuse with a message.
 Partial Public Module CustomModule
     ' The text of each message key; {0}, {1} take the arguments in order.
@@ -61,9 +62,12 @@ Partial Public Module CustomModule
     End Function
 
     ' True refuses (with a message): an account of the list is kept in a currency other than Currency
-    ' (an account without currency takes any). QuotedAccountList is a ready SQL list: 'a','b'.
+    ' (an account without currency takes any). QuotedAccountList is a quoted list, 'a','b' (a quote doubled or
+    ' escaped by a backslash); its ids are passed as parameters.
     Public Function MyDisallowMultiCurrency(People As Enum_People, Currency As String, QuotedAccountList As String) As Boolean
-        Dim DT = GetTable("ame_mt_acc", "var_id, var_cur", Nothing, {"var_id IN (" & QuotedAccountList & ") AND var_cur <> '' AND var_cur", "<>", Currency})
+        Dim Ids = From m As Match In Regex.Matches(QuotedAccountList, "'((?:''|\\.|[^'\\])*)'")
+                  Select Regex.Replace(m.Groups(1).Value, "''|\\(.)", Function(x) If(x.Value = "''", "'", x.Groups(1).Value))
+        Dim DT = GetTable("ame_mt_acc", "var_id, var_cur", Nothing, {"var_id", "IN", Ids.ToArray, "AND", "var_cur", "<>", "", "AND", "var_cur", "<>", Currency})
         If DT.Rows.Count = 0 Then Return False
         Return Refuse(Nothing, "account currency", "The account '" & DT(0)(0) & "' is kept in " & DT(0)(1) & ", not in " & Currency & ".")
     End Function

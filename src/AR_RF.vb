@@ -103,7 +103,7 @@ Public Class AR_RF
     Function Permission_Save() As Boolean
         If InvalidTextBoxDatabase(T_PY, {"Prepayment"}, "ame_ar_py", "var_id", "var_id", "=", T_PY.Text, "AND", "var_type", "=", "Prepayment", "AND", "var_status", "=", "Posted") Then Return True
         If InvalidTextBoxDatabase(T_ACC, {"Account"}, "ame_mt_acc", "var_id", "var_id", "=", T_ACC.Text.Trim, "AND", "tin_inactive", "=", 0) Then Return True
-        If MyDisallowMultiCurrency(Enum_People.CUS, T_CUR.Text, "'" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(T_ACC.Text.Trim) & "'") Then Return True
+        If MyDisallowMultiCurrency(Enum_People.CUS, T_CUR.Text, "'" & T_ACC.Text.Trim & "'") Then Return True
         If SysLockPeriod("refund", T_ID.Text, D_DATE.Value) Then Return True
         Dim Amt As Double = ToDouble(T_AMT.Text, P_DEC_AMT_FOR), Total As Double = ToDouble(Amt + ToDouble(T_APP.Text, P_DEC_AMT_FOR), P_DEC_AMT_FOR)
         If Amt < 0 OrElse Total = 0 Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.A23) : T_AMT.Focus() : Return True

@@ -103,7 +103,7 @@ Public Class AR_RF_APP
         DT_ACC = GetTable("ame_mt_cla", "var_id", Nothing, {"tin_inactive", "=", 0})
         DT_ACC.PrimaryKey = {DT_ACC.Columns(0)}
         Blank = DGV2.Rows.Cast(Of DataGridViewRow) _
-            .Where(Function(r) Not r.IsNewRow And IsNothing(DT_ACC.Rows.Find(r.Cells(2).Value)) And SysClass(NullOK(r.Cells(2).Value))) _
+            .Where(Function(r) Not r.IsNewRow And IsNothing(DT_ACC.Rows.Find(r.Cells(2).Value))) _
             .Select(Function(r) r.Cells(2)).FirstOrDefault
         If Not IsNothing(Blank) Then
             ' A class missing from the active list is rejected only when SysClass returns True for

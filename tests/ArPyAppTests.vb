@@ -67,7 +67,7 @@ Public Class ArPyAppTests
     Private Function NewReceipt() As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
         Frm.Show()
-        Menu(Frm, "M_NEW").PerformClick()
+        Drive(Sub() Menu(Frm, "M_NEW").PerformClick())
         C(Of Control)(Frm, "T_CUS").Text = Cus
         Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick()))
         Dim Grid = C(Of DataGridView)(Frm, "DGV")

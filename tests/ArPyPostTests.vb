@@ -78,7 +78,7 @@ Public Class ArPyPostTests
     Private Function NewGlReceipt(Customer As String) As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
         Frm.Show()
-        Menu(Frm, "M_NEW").PerformClick()
+        Drive(Sub() Menu(Frm, "M_NEW").PerformClick())
         C(Of ComboBox)(Frm, "C_TYPE").SelectedIndex = 1
         C(Of TextBox)(Frm, "T_ACC").Text = Acc
         C(Of TextBox)(Frm, "T_CUS").Text = Customer
@@ -97,7 +97,7 @@ Public Class ArPyPostTests
             Assert.Equal(Acc & " 200 0, DISC 10 0, AR 0 210", Journal(Rcp))
             Assert.Equal("Partially Paid", PmtStatus())
 
-            Menu(Frm, "M_VIEW").PerformClick()
+            Drive(Sub() Menu(Frm, "M_VIEW").PerformClick())
             Dim Je = CType(CustomModule.GetChild("GL_JE", "GL_JE"), GL_JE)
             Assert.Equal({CStr(J), "AR-PY", Rcp, "210.00", "210.00"}, {Je.T_ID.Text, Je.T_SRC.Text, Je.T_DOC.Text, Je.T_DEBIT.Text, Je.T_CREDIT.Text})
             Je.Close()

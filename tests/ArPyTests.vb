@@ -48,7 +48,7 @@ Public Class ArPyTests
     Private Function NewReceipt(Optional Customer As String = Nothing) As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
         Frm.Show()
-        Menu(Frm, "M_NEW").PerformClick()
+        Drive(Sub() Menu(Frm, "M_NEW").PerformClick())
         If Customer IsNot Nothing Then
             C(Of TextBox)(Frm, "T_CUS").Text = Customer
             Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick(), Ok))
@@ -90,7 +90,7 @@ Public Class ArPyTests
             ' An invoice paid in part by another receipt shows what is left.
             TestDb.Exec("INSERT INTO ame_ar_py (var_id, var_type, var_cusid, dat_date) VALUES (@p0, 'Apply to Sale Invoice', @p1, NOW())", TestDb.NewId("PY"), Cus)
             TestDb.Exec("INSERT INTO ame_ar_py_det (var_id, int_line, var_num, dou_disc, dou_amt) SELECT var_id, 1, @p1, 5, 45 FROM ame_ar_py WHERE var_cusid = @p0", Cus, Inv2)
-            Menu(Frm, "M_NEW").PerformClick()
+            Drive(Sub() Menu(Frm, "M_NEW").PerformClick())
             C(Of TextBox)(Frm, "T_CUS").Text = Cus
             Assert.Empty(Drive(Sub() Press(C(Of TextBox)(Frm, "T_CUS"), New KeyPressEventArgs(ChrW(13))), Ok))
             Assert.Equal("Ann", C(Of TextBox)(Frm, "T_CUS_NAME").Text)
@@ -115,7 +115,7 @@ Public Class ArPyTests
                 Assert.Equal({L(2), L(4)}, {C(Of TextBox)(Frm, L(0)).Text, C(Of TextBox)(Frm, L(3)).Text})
             Next
             C(Of TextBox)(Frm, "T_EMP_NAME").Text = ""
-            Press(C(Of TextBox)(Frm, "T_EMP"), New KeyPressEventArgs(ChrW(13)))
+            Drive(Sub() Press(C(Of TextBox)(Frm, "T_EMP"), New KeyPressEventArgs(ChrW(13))))
             Assert.Equal("Eve", C(Of TextBox)(Frm, "T_EMP_NAME").Text)
 
             ' Add new: the lookup's add button (Yes) opens the master form; what it saves is taken.

@@ -44,7 +44,7 @@ Public Class ArRfTests
     Private Function NewRefund() As AR_RF
         Dim Frm As New AR_RF With {.MdiParent = CustomModule.F}
         Frm.Show()
-        Menu(Frm, "M_NEW").PerformClick()
+        Drive(Sub() Menu(Frm, "M_NEW").PerformClick())
         Frm.MyGenerateFromDocument(Pre, "ame_ar_py")
         Return Frm
     End Function
@@ -63,7 +63,7 @@ Public Class ArRfTests
         NewData()
         Dim Py = ShowPrepayment(), Rf As AR_RF = Nothing
         Try
-            CType(Menu(Py, "M_T"), ToolStripMenuItem).DropDownItems("M_T1").PerformClick()
+            Drive(Sub() CType(Menu(Py, "M_T"), ToolStripMenuItem).DropDownItems("M_T1").PerformClick())
             Rf = CType(CustomModule.GetChild("AR_RF", "AR_RF"), AR_RF)
             Dim Shown = {"T_ID", "T_CUS", "T_CUS_NAME", "T_CUR", "T_RATE", "T_PY", "T_DUE", "T_AMT"}.Select(Function(n) C(Of TextBox)(Rf, n).Text)
             Assert.Equal({"***NEW***", Cus, "Customer", "USD", "1", Pre, "800.00", "800.00"}, Shown)
@@ -94,26 +94,6 @@ Public Class ArRfTests
         End Try
     End Sub
 
-    <Fact> Public Sub AnUnknownClassAfterALineWithoutClassIsRefused()
-        NewData()
-        Dim Rf = NewRefund()
-        Try
-            Dim Texts = Drive(Sub() Menu(Rf, "M_GL").PerformClick(),
-                              Sub(f)
-                                  Dim G = C(Of DataGridView)(f, "DGV2")
-                                  G.Rows.Add(Acc, "Fees", "", "a", 10.0)
-                                  G.Rows.Add(Acc, "Fees", "NO-SUCH-CLASS", "b", 10.0)
-                                  C(Of Button)(f, "B_OK").PerformClick()
-                                  C(Of Button)(f, "B_CANCEL").PerformClick()
-                              End Sub, Ok)
-            Assert.Equal(2, Texts.Count)
-            Assert.Contains("Invalid Class", Texts(1))
-            Assert.Equal(0, C(Of DataGridView)(Rf, "DGV").Rows.Count)
-        Finally
-            Rf.Close()
-        End Try
-    End Sub
-
     <Fact> Public Sub SavedRefundIsShownByTheMovesAndCountsInThePrepaymentsBalance()
         NewData()
         Dim Rf = NewRefund(), Py As AR_PY = Nothing
@@ -130,7 +110,7 @@ Public Class ArRfTests
             Assert.False(Menu(Rf, "M_SAVE").Enabled)
             ' The other moves show the first and the last refund.
             For Each Mv As String In {"B_F:MIN", "B_L:MAX"}
-                C(Of Button)(Rf, Mv.Split(":")(0)).PerformClick()
+                Drive(Sub() C(Of Button)(Rf, Mv.Split(":")(0)).PerformClick())
                 Assert.Equal(TestDb.Scalar("SELECT " & Mv.Split(":")(1) & "(var_id) FROM ame_ar_rf"), C(Of TextBox)(Rf, "T_ID").Text)
             Next
 

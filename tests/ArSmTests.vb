@@ -24,43 +24,22 @@ Public Class ArSmTests
         Return Frm.Controls.Find(Name, True).Single
     End Function
 
-    Private Sub Click(Frm As Lib2.AR_SM, Name As String, ParamArray Steps() As Func(Of Form, DialogResult))
-        Drive(Sub() Frm.MAIN.Items(Name).PerformClick(), Steps)
-    End Sub
+    ' Clicks menu item Name; the windows it opens go to Acts (TestDb.Drive). Returns their texts.
+    Private Function Click(Frm As Lib2.AR_SM, Name As String, ParamArray Acts() As Action(Of Form)) As List(Of String)
+        Return Drive(Sub() Frm.MAIN.Items(Name).PerformClick(), Acts)
+    End Function
 
-    ' Runs Job; the n-th modal window it opens goes to Steps(n) (the last repeats), which fills it and returns the
-    ' answer. Each window's caption and message land in TestDb.Shown.
-    Private Sub Drive(Job As Action, ParamArray Steps() As Func(Of Form, DialogResult))
-        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), n = 0
-        Dim T As New Windows.Forms.Timer With {.Interval = 50}
-        AddHandler T.Tick, Sub()
-                               For Each W As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If Known.Contains(W) OrElse Not W.Modal OrElse Not W.Visible Then Continue For
-                                   Known.Add(W)
-                                   TestDb.Shown.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
-                                   Dim R = Steps(Math.Min(n, Steps.Length - 1))(W) : n += 1
-                                   If W.Visible Then W.DialogResult = R
-                               Next
-                           End Sub
-        T.Start()
-        Try
-            Job()
-        Finally
-            T.Dispose()
-        End Try
-    End Sub
-
-    Private Shared ReadOnly Ok As Func(Of Form, DialogResult) = Function(W) DialogResult.OK
+    Private Shared ReadOnly Ok As Action(Of Form) = Sub(W) W.DialogResult = DialogResult.OK
 
     ' New, customer and delivery person typed, the invoice picked in Select Documents.
     Private Sub NewWithInvoice(Frm As Lib2.AR_SM)
         Click(Frm, "M_NEW", Ok)
         Ctl(Frm, "T_CUS").Text = Cus : Ctl(Frm, "T_EMP").Text = Emp
-        Click(Frm, "M_GEN", Function(W)
+        Click(Frm, "M_GEN", Sub(W)
                                 Dim G = CType(W, SYS_GEN)
                                 G.DGV.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(1).Value) = Inv).Cells(0).Value = True
-                                Return DialogResult.OK
-                            End Function)
+                                W.DialogResult = DialogResult.OK
+                            End Sub)
     End Sub
 
     ' A shipment saved under a typed number, shipping line 1 of the invoice in full (10 + 2 FOC).
@@ -106,7 +85,7 @@ Public Class ArSmTests
             Click(Frm, "M_NEW", Ok)
             ' Enter in T_CUS with the customer's id: the one row is taken at once.
             Ctl(Frm, "T_CUS").Text = Cus
-            Frm.TextBox_KeyPress(Ctl(Frm, "T_CUS"), New KeyPressEventArgs(Chr(13)))
+            Drive(Sub() Frm.TextBox_KeyPress(Ctl(Frm, "T_CUS"), New KeyPressEventArgs(Chr(13))))
             Assert.Equal("Ship Customer", Ctl(Frm, "T_CUS_NAME").Text)
             ' B_EMP's list picks the employee.
             Ctl(Frm, "T_EMP").Text = Emp
@@ -114,32 +93,31 @@ Public Class ArSmTests
             Assert.Equal("Driver", Ctl(Frm, "T_EMP_NAME").Text)
             ' "Add new" employee: saved as a sales person and taken.
             Dim NewEmp = TestDb.NewId("E")
-            Drive(Sub() CType(Ctl(Frm, "B_EMP"), Button).PerformClick(), Function(W) DialogResult.Yes,
-                  Function(W)
+            Drive(Sub() CType(Ctl(Frm, "B_EMP"), Button).PerformClick(), Sub(W) W.DialogResult = DialogResult.Yes,
+                  Sub(W)
                       Dim E = CType(W, MT.MT_EMP)
                       E.T_ID.Text = NewEmp : E.T_NAME.Text = "New Driver" : E.M_SAVE.PerformClick()
-                      Return DialogResult.Yes
-                  End Function)
+                  End Sub)
             Assert.Equal(NewEmp, Ctl(Frm, "T_EMP").Text)
             Assert.Equal(1, CInt(TestDb.Scalar("SELECT tin_rep FROM ame_mt_emp WHERE var_id = @p0", NewEmp)))
             ' "Add new" ship address twice: numbered 1 and 2 for the customer, the second made default alone.
             For Each Name In {"Main", "Dock"}
-                Drive(Sub() CType(Ctl(Frm, "B_SA"), Button).PerformClick(), Function(W) DialogResult.Yes,
-                      Function(W)
+                Drive(Sub() CType(Ctl(Frm, "B_SA"), Button).PerformClick(), Sub(W) W.DialogResult = DialogResult.Yes,
+                      Sub(W)
                           Dim A = CType(W, MT.MT_SHIP_ADDR)
                           A.T_ADDR_NAME.Text = Name : A.T_ADDR.Text = Name & " street" : A.K_SHIP.Checked = True
-                          Return DialogResult.OK
-                      End Function)
+                          W.DialogResult = DialogResult.OK
+                      End Sub)
             Next
             Assert.Equal("Dock street", Ctl(Frm, "T_SA_NAME").Text)
             Assert.Equal("2", TestDb.Scalar("SELECT GROUP_CONCAT(var_id) FROM ame_mt_ship_addr WHERE var_num = @p0 AND tin_default = 1", Cus))
             ' B_SA lists what T_SA holds: "Main" alone.
             Ctl(Frm, "T_SA").Text = "Main"
             Dim Listed = -1
-            Drive(Sub() CType(Ctl(Frm, "B_SA"), Button).PerformClick(), Function(W)
-                                                                        Listed = CType(W, DIALOG).dgv.RowCount
-                                                                        Return DialogResult.OK
-                                                                    End Function)
+            Drive(Sub() CType(Ctl(Frm, "B_SA"), Button).PerformClick(), Sub(W)
+                                                                   Listed = CType(W, DIALOG).dgv.RowCount
+                                                                   W.DialogResult = DialogResult.OK
+                                                               End Sub)
             Assert.Equal(1, Listed)
             Assert.Equal("Main street", Ctl(Frm, "T_SA_NAME").Text)
         Finally
@@ -168,8 +146,7 @@ Public Class ArSmTests
         Dim Frm = Open()
         Try
             Dim Refused = Sub(Expect As String)
-                              Click(Frm, "M_SAVE", Ok)
-                              Assert.Contains(Expect, TestDb.LastShown)
+                              Assert.Contains(Expect, Click(Frm, "M_SAVE", Ok).Last)
                               Assert.Equal("***NEW***", Ctl(Frm, "T_ID").Text)
                           End Sub
             Click(Frm, "M_NEW", Ok)
@@ -237,7 +214,7 @@ Public Class ArSmTests
             Assert.Equal(2, Frm.DGV.RowCount)
             ' Enter in T_ID with B's number takes the one row found.
             Ctl(Frm, "T_ID").Text = B
-            Frm.TextBox_KeyPress(Ctl(Frm, "T_ID"), New KeyPressEventArgs(Chr(13)))
+            Drive(Sub() Frm.TextBox_KeyPress(Ctl(Frm, "T_ID"), New KeyPressEventArgs(Chr(13))))
             Assert.Equal("AR-RET", Ctl(Frm, "C_TYPE").Text)
             For Each E In {({"B_F", "MIN"}), ({"B_L", "MAX"})}
                 Drive(Sub() CType(Ctl(Frm, E(0)), Button).PerformClick(), Ok)
@@ -253,9 +230,9 @@ Public Class ArSmTests
         Try
             Dim Id = Saved(Frm)
             Assert.Equal("Partially Shipped", Status("SELECT var_shipstatus FROM ame_ar_in WHERE var_id = @p0"))
-            Click(Frm, "M_DELETE", Function(W) DialogResult.No)
+            Click(Frm, "M_DELETE", Sub(W) W.DialogResult = DialogResult.No)
             Assert.Equal("In Progress", Ctl(Frm, "L_STATUS").Text)
-            Click(Frm, "M_DELETE", Function(W) DialogResult.Yes, Ok)
+            Click(Frm, "M_DELETE", Sub(W) W.DialogResult = DialogResult.Yes, Ok)
             Assert.Equal("Deleted", TestDb.Scalar("SELECT var_status FROM ame_ar_sm WHERE var_id = @p0", Id))
             Assert.Equal({Id, "Deleted"}, {Ctl(Frm, "T_ID").Text, Ctl(Frm, "L_STATUS").Text})
             Assert.Equal(0, Frm.DGV.RowCount)
@@ -270,18 +247,18 @@ Public Class ArSmTests
         Dim Frm = Open()
         Try
             Dim Id = Saved(Frm), Printed As Rep1.RPT_SM = Nothing
-            Click(Frm, "M_PRINT", Function(W)
+            Click(Frm, "M_PRINT", Sub(W)
                                       Printed = W
-                                      Return DialogResult.Cancel
-                                  End Function)
+                                      W.DialogResult = DialogResult.Cancel
+                                  End Sub)
             Assert.Contains(Id, Printed.Head(0))
             Assert.Equal(2, Printed.Lines.Rows.Count)
             Dim File = IO.Path.GetTempFileName
-            Click(Frm, "M_ATTACH", Function(W)
+            Click(Frm, "M_ATTACH", Sub(W)
                                        Dim U = CType(W, MT.MT_UPLOAD)
                                        U.T_FILE.Text = File : U.M_ADD.PerformClick()
-                                       Return DialogResult.OK
-                                   End Function)
+                                       W.DialogResult = DialogResult.OK
+                                   End Sub)
             Assert.NotNull(Frm.MAIN.Items("M_ATTACH").Image)
         Finally
             Frm.Close()
@@ -301,13 +278,12 @@ Public Class ArSmTests
             Dim Seen As String() = Nothing
             ' Sold 17, shipped 12 (line 1 with its FOC); a double-click on the shipment opens it in AR_SM.
             Drive(Sub() Doc.MainMenuStrip.Items("M_SM_HIS").PerformClick(),
-                  Function(W)
+                  Sub(W)
                       Seen = {"L_6", "L_7", "L_8", "L_9"}.Select(Function(n) Ctl(W, n).Text).ToArray
                       Dim G = CType(Ctl(W, "DGV2"), DataGridView)
                       G.CurrentCell = G.Rows(0).Cells(0)
                       CType(W, Lib2.AR_SM_HIS).DGV_CellDoubleClick(G, New DataGridViewCellEventArgs(0, 0))
-                      Return DialogResult.OK
-                  End Function)
+                  End Sub)
             Assert.Equal({ToDoubleFormat(17, Dec), ToDoubleFormat(12, Dec), ToDoubleFormat(5, Dec), "Partially Shipped"}, Seen)
             Frm = CustomModule.GetChild("AR_SM", "AR_SM")
             Assert.Equal(Id, Ctl(Frm, "T_ID").Text)
@@ -315,11 +291,10 @@ Public Class ArSmTests
             Tick(Frm, 1)
             Click(Frm, "M_SAVE", Ok)
             Drive(Sub() Doc.MainMenuStrip.Items("M_SM_HIS").PerformClick(),
-                  Function(W)
+                  Sub(W)
                       Seen = {Ctl(W, "L_9").Text}
                       CType(W, Lib2.AR_SM_HIS).DGV_CellDoubleClick(Ctl(W, "DGV1"), New DataGridViewCellEventArgs(0, 0))
-                      Return DialogResult.OK
-                  End Function)
+                  End Sub)
             Assert.Equal({"Fully Shipped"}, Seen)
             Assert.Same(Doc, CustomModule.F.ActiveMdiChild)
             Assert.Contains("Fully Shipped", Doc.Controls.Cast(Of Control).Select(Function(c) c.Text))

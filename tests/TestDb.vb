@@ -71,8 +71,8 @@ Public Module TestDb
     End Function
 
     ' Runs a job; the modal windows it opens go in turn to Acts (then they are answered OK), each act run from the
-    ' window's own message loop, so that it may click buttons that open further windows. Returns their captions and
-    ' message texts.
+    ' window's own message loop, so that it may click buttons that open further windows. A window that its act leaves
+    ' open fails the test with its text, and is closed. Returns their captions and message texts.
     Public Function Drive(Job As Action, ParamArray Acts() As Action(Of Form)) As List(Of String)
         Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)), Texts As New List(Of String), Err As Exception = Nothing
         Using T As New Windows.Forms.Timer With {.Interval = 50}
@@ -80,11 +80,14 @@ Public Module TestDb
                                    For Each W As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Known.Add(x)).ToList
                                        Dim Act = If(Texts.Count < Acts.Length, Acts(Texts.Count), Sub(x As Form) x.DialogResult = DialogResult.OK)
                                        Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
+                                       Dim Text = Texts.Last
                                        W.BeginInvoke(Sub()
                                                          Try
                                                              Act(W)
+                                                             If W.Visible AndAlso W.DialogResult = DialogResult.None Then Throw New Exception("Left open: " & Text)
                                                          Catch ex As Exception
-                                                             Err = ex : W.DialogResult = DialogResult.Cancel
+                                                             If Err Is Nothing Then Err = ex
+                                                             W.DialogResult = DialogResult.Cancel
                                                          End Try
                                                      End Sub)
                                    Next
