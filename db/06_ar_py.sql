@@ -109,14 +109,14 @@ CREATE FUNCTION AME_FUN_AR_PY_OTHERS(P1 VARCHAR(50), P2 VARCHAR(50)) RETURNS DOU
           WHERE T1.var_num = P1 AND T1.var_id <> P2 AND T2.var_type = 'Apply to Sale Invoice' AND T2.var_status <> 'Deleted')$$
 -- Customer P1's invoices still open for receipt P2 ('***NEW***' for a new one), amounts rounded to P4 decimals.
 -- Table 0 comes in the grid's order (Load_Press adds it by position, under the names it reads): 0 invoice, 1 its
--- rate, 2 date, 3 original amount, 4 amount and 5 amount due (open before this receipt), 6 balance, 7 description,
--- 8 discount, 9 cash, 10 tick, 11 applied; then var_id and Balance for Permission_Save. Tables 1-3 (credit notes,
+-- rate, 2 date, 3 original amount, 4 what the row settles, 5 amount due (open before this receipt), 6 balance,
+-- 7 description, 8 discount, 9 cash, 10 tick, 11 applied; then var_id and Balance for Permission_Save. Tables 1-3 (credit notes,
 -- prepayments, other documents) are not offered here: credits are applied through AR_PY_APP.
 CREATE PROCEDURE AME_PRO_LOAD_PY_PRESS(P1 VARCHAR(50), P2 VARCHAR(50), P3 VARCHAR(20), P4 INT)
 BEGIN
   DECLARE v_tick BOOLEAN DEFAULT FALSE;
   SELECT var_id AS var_gid_sal, dou_rate AS ame_doc, dat_date AS ame_ite_dat, ROUND(dou_net, P4) AS ame_due_dat,
-         due AS ame_amo, due AS ame_pmt_amo, due AS ame_dis_amo, var_desc AS ame_pay, 0e0 AS ame_bal,
+         0e0 AS ame_amo, due AS ame_pmt_amo, due AS ame_dis_amo, var_desc AS ame_pay, 0e0 AS ame_bal,
          0e0 AS ame_gid_sal, v_tick AS ame_gid_sal1, 0e0 AS ame_gid_sal2, var_id, due AS `Balance`
   FROM (SELECT T1.*, ROUND(T1.dou_net - AME_FUN_AR_PY_OTHERS(T1.var_id, P2), P4) AS due FROM ame_ar_in T1
         WHERE T1.var_cusid = P1 AND T1.var_status <> 'Deleted') T
@@ -127,12 +127,12 @@ BEGIN
          0e0 AS Bal, '' AS var_gid, '' AS var_gid1, '' AS var_gid2 LIMIT 0;
 END$$
 -- Receipt P1 of type P2 as Pagination reads it: table 0 the header; for "Apply to Sale Invoice" table 1 its invoice
--- lines (the columns of AME_PRO_LOAD_PY_PRESS's table 0, as saved), table 2 the flag of a receipt made at a sale,
+-- lines (the columns of AME_PRO_LOAD_PY_PRESS's table 0, as saved, unticked), table 2 the flag of a receipt made at a sale,
 -- return, credit note or prepayment (1-4, no row otherwise), tables 3-4 credit notes and prepayments (none); for the
 -- other types table 1 its lines: account, account name, class, amount, description.
 CREATE PROCEDURE AME_PRO_LOAD_PY(P1 VARCHAR(50), P2 VARCHAR(50), P3 VARCHAR(20))
 BEGIN
-  DECLARE v_tick BOOLEAN DEFAULT TRUE;
+  DECLARE v_tick BOOLEAN DEFAULT FALSE;
   SELECT T1.var_status AS ame_sta, T1.var_id, T1.dat_date AS ame_dat, T1.var_type AS ame_typ, T1.var_prefix AS var_pre,
          T1.dou_amt AS ame_cas_amo, T1.var_cusid AS var_id_buy, COALESCE(T2.var_name, '') AS ame_cus, T1.var_desc AS ame_not,
          T1.var_pmtstatus AS ame_pmt, T1.var_accid AS var_id_acc, COALESCE(T3.var_name, '') AS var_gle,
@@ -141,7 +141,7 @@ BEGIN
   FROM ame_ar_py T1 LEFT JOIN ame_mt_cus T2 ON T2.var_id = T1.var_cusid LEFT JOIN ame_mt_acc T3 ON T3.var_id = T1.var_accid
   WHERE T1.var_id = P1;
   IF P2 = 'Apply to Sale Invoice' THEN
-    SELECT var_num AS var_gid_sal, dou_rate AS ame_doc, dat_date AS ame_ite_dat, dou_net AS ame_due_dat, due AS ame_amo,
+    SELECT var_num AS var_gid_sal, dou_rate AS ame_doc, dat_date AS ame_ite_dat, dou_net AS ame_due_dat, dou_disc + dou_amt + dou_app AS ame_amo,
            due AS ame_pmt_amo, due - dou_disc - dou_amt - dou_app AS ame_dis_amo, var_desc AS ame_pay, dou_disc AS ame_bal,
            dou_amt AS ame_gid_sal, v_tick AS ame_gid_sal1, dou_app AS ame_gid_sal2
     FROM (SELECT T1.*, T2.dou_rate, T2.dat_date, T2.dou_net, T2.dou_net - AME_FUN_AR_PY_OTHERS(T1.var_num, P1) AS due

@@ -217,6 +217,7 @@ Partial Public Class AR_PY
                                     Row.Cells(11).Value = ToDouble(frm_ite.L_8.Text, P_DEC_AMT_FOR)
                                     Row.Cells(8).Value = ToDouble(frm_ite.L_9.Text, P_DEC_AMT_FOR)
                                     Row.Cells(9).Value = ToDouble(frm_ite.L_10.Text, P_DEC_AMT_FOR)
+                                    Calculate_Detail(9, Row.Index)
 
                                     DT_APP_ITE_1.Rows.Cast(Of DataRow)() _
                                         .Where(Function(z) z!var_num = Row.Cells(0).Value).ToList.ForEach(

@@ -2,8 +2,9 @@ Imports CustomClass.CustomModule
 
 Partial Public Class AR_PY
     Inherits System.Windows.Forms.Form
-    ' Grid keys of the invoice layout (0 invoice, 1 rate, 4 amount, 5 amount due, 10 tick) and the GL layout (0 account,
-    ' 2 class, 4 amount); C_COL and C_CUS name the invoice's columns in ame_ar_in and AME_PRO_LOAD_PY_PRESS.
+    ' Grid keys of the invoice layout (0 invoice, 1 rate, 4 what the row settles, 5 amount due, 10 tick) and the GL
+    ' layout (0 account, 2 class, 4 amount); C_COL and C_CUS name the invoice's columns in ame_ar_in and
+    ' AME_PRO_LOAD_PY_PRESS. The receipt's lines are the rows whose amount (4) is not zero.
     Const C_COL_NO = 0, C_RATE = 1, C_AMT = 4, C_BAL = 5, C_SEL = 10, C_ACCID = 0, C_CLAID = 2, C_COL = "var_id", C_CUS = "var_cusid"
 
     ''' <summary>
@@ -52,10 +53,10 @@ Partial Public Class AR_PY
                 '// validate balance
                 Dim DT_Ba As DataTable = GetProcedure("AME_PRO_LOAD_PY_PRESS", "P1", T_CUS.Text.Trim, "P2", T_ID.Text.Trim, "P3", "AR-PY", "P4", P_DEC_AMT_FOR).Tables(0)
                 DT_Ba.PrimaryKey = {DT_Ba.Columns(0)}
-                ' Only rows whose invoice appears in the procedure result are compared. Both sides
-                ' are rounded to P_DEC_AMT_FOR first, so a difference smaller than that precision
-                ' passes.
-                CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso DT_Ba.Select(C_COL & "='" & RW.Cells(C_COL_NO).Value & "'").Length > 0 AndAlso ToDouble(RW.Cells(C_BAL).Value, P_DEC_AMT_FOR) > ToDouble(DT_Ba.Select(C_COL & "='" & RW.Cells(C_COL_NO).Value & "'")(0).Item("Balance"), P_DEC_AMT_FOR) Select RW.Cells(C_BAL)).FirstOrDefault
+                ' What a row settles is compared with what the invoice still has open, only for rows
+                ' whose invoice appears in the procedure result. Both sides are rounded to
+                ' P_DEC_AMT_FOR first, so a difference smaller than that precision passes.
+                CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso DT_Ba.Select(C_COL & "='" & RW.Cells(C_COL_NO).Value & "'").Length > 0 AndAlso ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) > ToDouble(DT_Ba.Select(C_COL & "='" & RW.Cells(C_COL_NO).Value & "'")(0).Item("Balance"), P_DEC_AMT_FOR) Select RW.Cells(C_AMT)).FirstOrDefault
                 If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 13) : DGV.CurrentCell = CELL : Return True
                 '// Check Bal For Fully
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_BAL).Value, P_DEC_AMT_FOR) <> ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) AndAlso (ToDouble(RW.Cells(C_SEL).Value, P_DEC_AMT_FOR) = 1) Select RW.Cells(C_BAL)).FirstOrDefault
@@ -68,7 +69,7 @@ Partial Public Class AR_PY
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_RATE).Value, 4) <= 0).Select(Function(RW) RW.Cells(C_RATE)).FirstOrDefault
                 If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 14) : DGV.CurrentCell = CELL : Return True
                 '//Check Blank Receipt
-                If (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_SEL).Value, P_DEC_AMT_FOR) = 1).Sum(Function(x) ToDouble(x.Cells(C_AMT).Value, P_DEC_AMT_FOR)) = 0 Then Loading_Message(MSG_TYPE.Warning, 23) : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
+                If (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).Sum(Function(x) ToDouble(x.Cells(C_AMT).Value, P_DEC_AMT_FOR)) = 0 Then Loading_Message(MSG_TYPE.Warning, 23) : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
             End With
         Else
             With Me
@@ -142,12 +143,12 @@ Partial Public Class AR_PY
         Select Case C_TYPE.Text.Trim
             Case "Apply to Sale Invoice"
                 '//==>> Get data grid date into array
-                Dim ListINLst As List(Of DataGridViewRow) = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_SEL).Value, P_DEC_AMT_FOR) = 1).ToList
-                ' Only selected invoices count toward the home-currency net.
+                Dim ListINLst As List(Of DataGridViewRow) = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) <> 0).ToList
+                ' Only the invoices the receipt settles something of count toward the home-currency net.
                 Dim ArrINLst() As Object = (From RW As DataGridViewRow In ListINLst Select RW.Cells(C_COL_NO).Value).ToArray
                 Dim DT_INLst As DataTable = GetTable(Tbl.ame_ar_in + " T1", "T1.var_id, T1.dou_rate", "T1.var_id", {"T1.var_id", "IN", ArrINLst}, Nothing, Nothing)
                 DT_INLst.PrimaryKey = {DT_INLst.Columns(0)}
-                ' Each selected invoice gives a line (aq.ar, AR_PY2.vb) and adds what it settles, at the
+                ' Each such invoice gives a line (aq.ar, AR_PY2.vb) and adds what it settles, at the
                 ' invoice's own rate, to FUN_AR_NET.
                 Dim AR As New aq.ar With {.abr = DT_INLst, .acc = Q}
                 ListINLst.ForEach(AddressOf AR.acd)

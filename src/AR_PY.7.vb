@@ -359,6 +359,8 @@ Partial Public Class AR_PY
                         ' The row remainder is amount - discount - cash - applied. For example,
                         ' 1000 - 50 - 200 - 300 = 450.
                         .Cells(6).Value = (ToDouble(MyAmount - MyDiscount - MyCash - ToDouble(.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR))
+                        ' Cell 4 is what the row settles: discount + applied + cash.
+                        .Cells(4).Value = (ToDouble(MyDiscount + MyCash + ToDouble(.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR))
                     End If
                 End With
             Case Else

@@ -62,8 +62,8 @@ Public Class ArPyAppTests
         Assert.Single(Drive(Job, Act))
     End Sub
 
-    ' A new receipt of Cus as SYSMAIN opens AR_PY (the customer through B_CUS), both invoices ticked: cash 50 on Inv
-    ' (250 due after Rcp's 50), none on Inv2 (360 due).
+    ' A new receipt of Cus as SYSMAIN opens AR_PY (the customer through B_CUS): cash 50 typed on Inv (250 due after
+    ' Rcp's 50), none on Inv2 (360 due).
     Private Function NewReceipt() As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
         Frm.Show()
@@ -72,7 +72,6 @@ Public Class ArPyAppTests
         Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_CUS").PerformClick()))
         Dim Grid = C(Of DataGridView)(Frm, "DGV")
         For Each Pay In {(Inv, "50"), (Inv2, "0")}
-            Row(Grid, Pay.Item1).Cells(10).Value = True
             Type(Row(Grid, Pay.Item1).Cells(9), Pay.Item2)
         Next
         Return Frm
@@ -208,9 +207,13 @@ Public Class ArPyAppTests
             Assert.Equal(3, Texts.Count)
             Assert.Equal("IT-B -  200.00", Due)
             Dim R = Row(Grid, Inv)
-            Assert.Equal({120.0, 10.0, 90.0}, {CDbl(R.Cells(11).Value), CDbl(R.Cells(8).Value), CDbl(R.Cells(9).Value)})
+            Assert.Equal({120.0, 10.0, 90.0, 80.0}, {11, 8, 9, 6}.Select(Function(i) CDbl(R.Cells(i).Value)))
+            Assert.Equal({"10.00", "90.00", "160.00"}, {"T_DISC", "T_CASH", "T_APP"}.Select(Function(n) C(Of CustomTextBox)(Frm, n).T_1.Text))
 
             Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
+            ' The header equals its lines.
+            Assert.Equal("10 90 160 10 90 160", TestDb.Scalar("SELECT CONCAT_WS(' ', T.dou_disc, T.dou_amt, T.dou_app, SUM(D.dou_disc), SUM(D.dou_amt), SUM(D.dou_app)) " &
+                                                             "FROM ame_ar_py T JOIN ame_ar_py_det D ON D.var_id = T.var_id WHERE T.var_id = @p0", Rcp))
             Assert.Equal("1 IT-A 0 10 90,2 IT-B 120 0 0", TestDb.Scalar("SELECT GROUP_CONCAT(int_poline, ' ', var_itemid, ' ', dou_app, ' ', dou_disc, ' ', dou_amt ORDER BY int_poline) FROM ame_ar_py_ite WHERE var_id = @p0 AND var_num = @p1", Rcp, Inv))
             Assert.Equal("2 Credit Note " & Crn & " 120", TestDb.Scalar("SELECT GROUP_CONCAT(int_poline, ' ', var_doctype, ' ', var_docid, ' ', dou_app) FROM ame_ar_py_ite_app WHERE var_id = @p0", Rcp))
             ' Inv2's credit stays.

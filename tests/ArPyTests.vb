@@ -168,7 +168,8 @@ Public Class ArPyTests
         End Try
     End Sub
 
-    <Fact> Public Sub AutoPaymentSpreadsInGridOrder()
+    ' The spread rows are saved, unticked, as the receipt's lines, and reload so.
+    <Fact> Public Sub AutoPaymentSpreadsInGridOrderAndSaves()
         NewData()
         Dim Frm = NewReceipt(Cus), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
@@ -180,6 +181,13 @@ Public Class ArPyTests
             Assert.Equal({100.0, 50.0}, Cells(Grid, 9).Select(Function(x) CDbl(x)).ToArray)
             Assert.Equal({0.0, 200.5}, Cells(Grid, 6).Select(Function(x) CDbl(x)).ToArray)
             Assert.Equal({"0.00", "150.00", "0.00", "150.00"}, Totals(Frm))
+            Assert.Contains("success", Assert.Single(Drive(Sub() Menu(Frm, "M_SAVE").PerformClick())))
+            Dim T_ID = C(Of TextBox)(Frm, "T_ID")
+            Assert.Equal("150 " & Inv1 & " 100," & Inv2 & " 50", TestDb.Scalar("SELECT CONCAT(T.dou_amt, ' ', GROUP_CONCAT(CONCAT_WS(' ', D.var_num, D.dou_amt) ORDER BY D.int_line)) " &
+                                                                   "FROM ame_ar_py T JOIN ame_ar_py_det D ON D.var_id = T.var_id WHERE T.var_id = @p0", T_ID.Text))
+            Assert.Empty(Drive(Sub() Press(T_ID, New KeyPressEventArgs(ChrW(13)))))
+            Assert.Equal({100.0, 50.0}, Cells(Grid, 9).Select(Function(x) CDbl(x)).ToArray)
+            Assert.Equal({"0.00", "150.00", "0.00", "150.00"}, Totals(Frm))
         Finally
             Frm.Close()
         End Try
@@ -189,7 +197,6 @@ Public Class ArPyTests
         Dim Frm = NewReceipt(Cus), Grid = C(Of DataGridView)(Frm, "DGV")
         Try
             Grid(10, 0).Value = True
-            Grid(10, 1).Value = True
             Type(Grid, 1, 9, "50")
             Dim Texts = Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
             Dim Id = C(Of TextBox)(Frm, "T_ID").Text
@@ -229,7 +236,7 @@ Public Class ArPyTests
             Assert.Single(Drive(Sub() C(Of Button)(Frm, "B_ID").PerformClick(), Ok))
             Assert.Equal({R1, Cus, "Ann", "Open", "2024-02-01"}, {T_ID.Text, C(Of TextBox)(Frm, "T_CUS").Text, C(Of TextBox)(Frm, "T_CUS_NAME").Text,
                          C(Of Label)(Frm, "L_STATUS").Text, C(Of DateTimePicker)(Frm, "D_DATE").Value.ToString("yyyy-MM-dd")})
-            Assert.Equal({Inv1, "100.00", "0.00", "paid", "5.00", "95.00", "True"}, {0, 5, 6, 7, 8, 9, 10}.Select(Function(i) CStr(Grid(i, 0).FormattedValue)).ToArray)
+            Assert.Equal({Inv1, "100.00", "0.00", "paid", "5.00", "95.00", "False"}, {0, 5, 6, 7, 8, 9, 10}.Select(Function(i) CStr(Grid(i, 0).FormattedValue)).ToArray)
             Assert.Equal({"5.00", "95.00", "0.00", "100.00"}, Totals(Frm))
             Assert.True(Menu(Frm, "M_DELETE").Enabled)
 
@@ -295,10 +302,11 @@ Public Class ArPyTests
             Grid(10, 0).Value = False
             Assert.True(Refused("0.00 value"))
             Grid(10, 0).Value = True
-            ' Another receipt has meanwhile settled 35 of Inv1's 100.
-            SavedReceipt(Inv1, 30)
+            ' Inv2's 250.50 ticked, its cash typed up to 300.
+            Grid(10, 1).Value = True
+            Type(Grid, 1, 9, "300")
             Assert.True(Refused("bigger than the balance"))
-            Assert.Equal(1L, TestDb.Scalar("SELECT COUNT(*) FROM ame_ar_py WHERE var_cusid = @p0", Cus))
+            Assert.Equal(0L, TestDb.Scalar("SELECT COUNT(*) FROM ame_ar_py WHERE var_cusid = @p0", Cus))
         Finally
             Frm.Close()
         End Try
