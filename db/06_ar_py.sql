@@ -156,9 +156,9 @@ BEGIN
     FROM ame_ar_py_det T1 LEFT JOIN ame_mt_acc T2 ON T2.var_id = T1.var_num WHERE T1.var_id = P1 ORDER BY T1.int_line;
   END IF;
 END$$
--- What has been applied out of prepayment P2 by other receipts (not deleted) and refunded, rounded to P3 decimals.
+-- What has been applied out of prepayment P2 by receipts (not deleted), itself included, and refunded, rounded to P3 decimals.
 CREATE FUNCTION AME_FUN_AP_PY_PAID(P1 VARCHAR(20), P2 VARCHAR(50), P3 INT) RETURNS DOUBLE READS SQL DATA
-  RETURN ROUND(AME_FUN_AR_PY_APP_USED('Prepayment', P2, P2), P3)$$
+  RETURN ROUND(AME_FUN_AR_PY_APP_USED('Prepayment', P2, ''), P3)$$
 -- The receipts (one a line) that apply prepayment P2: always for an unpost (P4 = 1), and for a save (P4 = 0) only when
 -- the customer P3 differs from the one saved; '' when none.
 CREATE FUNCTION AME_FUN_EDIT_VEN_CUS(P1 VARCHAR(20), P2 VARCHAR(50), P3 VARCHAR(50), P4 INT) RETURNS VARCHAR(4000) READS SQL DATA

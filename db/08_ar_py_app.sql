@@ -5,15 +5,15 @@ DROP PROCEDURE IF EXISTS AME_PRO_LOAD_PY_APP_PRESS;
 DROP PROCEDURE IF EXISTS AME_PRO_LOAD_PY_HIS;
 DELIMITER $$
 -- What is used of credit P2 of type P1 ('Credit Note', 'Sale Return', 'Prepayment') by receipts other than P3 (not
--- deleted), on invoices and on invoice lines; a prepayment also by its own GL applications and by its refunds
--- (AME_FUN_AR_RF_PAID, db/09_ar_rf.sql).
+-- deleted), on invoices and on invoice lines; a prepayment also by its own GL applications and by its refunds other
+-- than P3 (AME_FUN_AR_RF_PAID, db/09_ar_rf.sql).
 CREATE FUNCTION AME_FUN_AR_PY_APP_USED(P1 VARCHAR(50), P2 VARCHAR(50), P3 VARCHAR(50)) RETURNS DOUBLE READS SQL DATA
   RETURN (SELECT COALESCE(SUM(T1.dou_app), 0) FROM
            (SELECT var_id, dou_app FROM ame_ar_py_app WHERE var_doctype = P1 AND var_docid = P2
             UNION ALL SELECT var_id, dou_app FROM ame_ar_py_ite_app WHERE var_doctype = P1 AND var_docid = P2
             UNION ALL SELECT var_id, dou_app FROM ame_ar_py_app WHERE P1 = 'Prepayment' AND var_id = P2) T1
           JOIN ame_ar_py T2 ON T2.var_id = T1.var_id WHERE T1.var_id <> P3 AND T2.var_status <> 'Deleted')
-         + IF(P1 = 'Prepayment', AME_FUN_AR_RF_PAID(P2, ''), 0)$$
+         + IF(P1 = 'Prepayment', AME_FUN_AR_RF_PAID(P2, P3), 0)$$
 -- For customer P1, receipt P2 and invoice P3 (in a prepayment, P3 = P2), amounts rounded to P5 decimals, in the grid's
 -- order (the dialogs add the rows by position and change the named columns):
 -- P4 'AR-PY': the customer's credit notes, sale returns and prepayments (other than P2, in the invoice's currency)

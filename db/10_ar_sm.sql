@@ -35,7 +35,8 @@ CREATE OR REPLACE VIEW ame_v_ar_sm_ship AS
 DELIMITER $$
 -- P1 AR-SM-IN/-RET/-CN (or ''), P2 the documents as 'a','b', P3 this shipment, P4 the currency (not needed for
 -- quantities). One row per document line in AR_SM's grid order: item, item name, description, location, UOM,
--- sold, FOC sold, shipped and FOC shipped by other shipments, this shipment's quantity and FOC, tick, Num, Line.
+-- sold, FOC sold, shipped and FOC shipped by other shipments, this shipment's quantity and FOC, tick, Num, Line; the
+-- description is this shipment's own where it has saved the line.
 DROP PROCEDURE IF EXISTS AME_PRO_LOAD_ORDER$$
 CREATE PROCEDURE AME_PRO_LOAD_ORDER(P1 VARCHAR(20), P2 TEXT, P3 VARCHAR(50), P4 VARCHAR(10))
 BEGIN
@@ -46,7 +47,8 @@ BEGIN
     var_uomid VARCHAR(50), dou_purqty DOUBLE, dou_purfoc DOUBLE, dou_orderqty DOUBLE, dou_orderfoc DOUBLE,
     dou_qty DOUBLE, dou_foc DOUBLE, tin_tick TINYINT(1), var_id VARCHAR(50), int_poline INT);
   INSERT INTO tmp_ar_sm_order
-    SELECT D.var_itemid, COALESCE(I.var_name, ''), D.var_desc, D.var_locid, D.var_uomid, D.dou_qty, D.dou_foc,
+    SELECT D.var_itemid, COALESCE(I.var_name, ''), COALESCE((SELECT L.var_desc FROM ame_ar_sm_det L WHERE L.var_id = P3
+           AND L.var_poid = D.var_id AND L.int_poline = D.int_poline), D.var_desc), D.var_locid, D.var_uomid, D.dou_qty, D.dou_foc,
            COALESCE(SUM(IF(S.var_smid <> P3, S.dou_qty, 0)), 0), COALESCE(SUM(IF(S.var_smid <> P3, S.dou_foc, 0)), 0),
            COALESCE(SUM(IF(S.var_smid = P3, S.dou_qty, 0)), 0), COALESCE(SUM(IF(S.var_smid = P3, S.dou_foc, 0)), 0),
            0, D.var_id, D.int_poline

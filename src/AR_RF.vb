@@ -82,7 +82,8 @@ Public Class AR_RF
                 .DT_TEMP = Ds.Tables(0).Copy
                 .L_1.Text = T_ID.Text : .L_2.Text = T_CUS.Text & If(T_CUS_NAME.Text = "", "", " - " & T_CUS_NAME.Text)
                 .L_3.Text = T_PY.Text : .L_4.Text = D_DATE.Value.ToString("dd-MMM-yyyy") : .L_5.Text = P_CLA
-                .L_6.Text = T_DUE.Text : .L_7.Text = T_DUE.Text : .L_10.Text = ToDoubleFormat(T_AMT.Text, P_DEC_AMT_FOR)
+                .L_6.Text = ToDoubleFormat(GetTable("ame_ar_py", "COALESCE(SUM(dou_amt), 0)", Nothing, {"var_id", "=", T_PY.Text})(0)(0), P_DEC_AMT_FOR)
+                .L_7.Text = T_DUE.Text : .L_10.Text = ToDoubleFormat(T_AMT.Text, P_DEC_AMT_FOR)
                 For Each l In {.L_CUR1, .L_CUR2, .L_CUR3, .L_CUR5, .L_CUR6} : l.Text = T_CUR.Text : Next
                 If .ShowDialog = DialogResult.OK Then
                     Ds.Tables(0).Rows.Clear() : DGV.Rows.Clear()

@@ -309,6 +309,25 @@ Public Class ArPyAppTests
         End Try
     End Sub
 
+    ' Pre's own GL application of 30 counts with Rcp's 40: the window and the history agree on 70 used.
+    <Fact> Public Sub APrepaymentsOwnGlApplicationCountsInItsTotalApplied()
+        NewData()
+        TestDb.Exec("INSERT INTO ame_ar_py_app VALUES (@p0, 1, @p0, 'Apply to GL Account', @p1, @p2, '', 30, 30, 1)", Pre, Acc, Cla)
+        Dim Frm = ShowReceipt(Pre), His As String() = Nothing
+        Try
+            Dim Shown = {"T_PAID", "T_BAL"}.Select(Function(n) C(Of CustomTextBox)(Frm, n).T_1.Text).ToArray
+            Dialog(Sub() C(Of Button)(Frm, "B_PAID").PerformClick(),
+                   Sub(f)
+                       His = {C(Of Label)(f, "L_7").Text, C(Of Label)(f, "L_11").Text}
+                       f.DialogResult = DialogResult.Cancel
+                   End Sub)
+            Assert.Equal({"70.00", "130.00"}, Shown)
+            Assert.Equal(Shown, His)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub HistoriesOfAPrepaymentAndAnInvoiceOpenTheReceipt()
         NewData()
         Dim Frm = ShowReceipt(Pre)

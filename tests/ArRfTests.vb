@@ -114,6 +114,25 @@ Public Class ArRfTests
         End Try
     End Sub
 
+    ' AR_RF_APP's Original Amount is the prepayment's 1000; the saved refund of 300 shows the 800 free before it.
+    <Fact> Public Sub OriginalAmountIsThePrepaymentsAndASavedRefundLeavesItselfOutOfItsDue()
+        NewData()
+        Dim Rf = NewRefund(), Orig As String = Nothing
+        Try
+            C(Of TextBox)(Rf, "T_AMT").Text = "300"
+            C(Of TextBox)(Rf, "T_ACC").Text = Bank
+            Drive(Sub() Menu(Rf, "M_GL").PerformClick(),
+                  Sub(f)
+                      Orig = C(Of Label)(f, "L_6").Text
+                      C(Of Button)(f, "B_CANCEL").PerformClick()
+                  End Sub)
+            Drive(Sub() Menu(Rf, "M_SAVE").PerformClick(), Ok)
+            Assert.Equal({"1,000.00", "800.00"}, {Orig, C(Of TextBox)(Rf, "T_DUE").Text})
+        Finally
+            Rf.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub SavedRefundIsShownByTheMovesAndCountsInThePrepaymentsBalance()
         NewData()
         Dim Rf = NewRefund(), Py As AR_PY = Nothing

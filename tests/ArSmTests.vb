@@ -218,6 +218,19 @@ Public Class ArSmTests
         End Try
     End Sub
 
+    ' A line description edited and saved comes back with the shipment, not the invoice line's text.
+    <Fact> Public Sub SavedLineDescriptionComesBack()
+        Dim Frm = Open()
+        Try
+            Saved(Frm)
+            Frm.DGV.Rows(0).Cells(2).Value = "Widget blue - fragile"
+            TestDb.Drive(Sub() Frm.MAIN.Items("M_SAVE").PerformClick())
+            Assert.Equal("Widget blue - fragile", Frm.DGV.Rows(0).Cells(2).Value)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub FindAndMove()
         Dim Frm = Open()
         Try
