@@ -195,6 +195,19 @@ Public Class ArSmTests
         End Try
     End Sub
 
+    ' A line description edited and saved comes back with the shipment, not the invoice line's text.
+    <Fact> Public Sub SavedLineDescriptionComesBack()
+        Dim Frm = Open()
+        Try
+            Saved(Frm)
+            Frm.DGV.Rows(0).Cells(2).Value = "Widget blue - fragile"
+            Click(Frm, "M_SAVE")
+            Assert.Equal("Widget blue - fragile", Frm.DGV.Rows(0).Cells(2).Value)
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub FindAndMove()
         Dim Frm = Open()
         Try
