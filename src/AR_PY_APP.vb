@@ -262,10 +262,7 @@ Public Class AR_PY_APP
     Public Sub BTN_OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles B_OK.Click
         Try
             If Permission_Save() = True Then
-                ' B_OK carries DialogResult Cancel from the designer, and the form takes that
-                ' value before this handler runs. Setting None keeps the dialog open after a
-                ' failed check. If an exception is caught below, the result stays Cancel and the
-                ' dialog closes as cancelled.
+                ' B_OK's own DialogResult is None: a failed check keeps the dialog open with its entries.
                 Me.DialogResult = Windows.Forms.DialogResult.None
                 Return
             End If
@@ -273,6 +270,7 @@ Public Class AR_PY_APP
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             Loading_Message(MSG_TYPE.Erorr, MSG_KEY.A5, ex.Message)
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
     Public Sub BTN_GRID_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_GRID_1.Click, BTN_GRID_2.Click

@@ -199,8 +199,7 @@ Public Class AR_PY_ITE
     Sub BTN_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_OK.Click
         Try
             If Permission_Save() = True Then
-                ' None keeps the dialog open. B_OK's own DialogResult is Cancel, so if an
-                ' exception is caught here, the dialog closes as Cancel.
+                ' B_OK's own DialogResult is None: a failed check keeps the dialog open with its entries.
                 Me.DialogResult = Windows.Forms.DialogResult.None
             Else
                 Insert_Detail(L_1.Text.Trim)
@@ -208,6 +207,7 @@ Public Class AR_PY_ITE
             End If
         Catch ex As Exception
             Loading_Message(MSG_TYPE.Dia, MSG_KEY.ErrorMessage, ex.Message)
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
 

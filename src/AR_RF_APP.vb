@@ -174,9 +174,7 @@ Public Class AR_RF_APP
         Try
             'Check Permission
             If Permission_Save() Then
-                ' B_OK is set to DialogResult.Cancel in the designer, so a click would close the
-                ' dialog as canceled. Setting None keeps it open after a failed check; an
-                ' exception caught below leaves Cancel, so the dialog closes without OK.
+                ' B_OK's own DialogResult is None: a failed check keeps the dialog open with its entries.
                 Me.DialogResult = Windows.Forms.DialogResult.None
                 Exit Sub
             End If
@@ -186,6 +184,7 @@ Public Class AR_RF_APP
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             Loading_Message(, , ex.Message)
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
     ''' <summary>

@@ -177,6 +177,33 @@ Public Class ArPyAppTests
         End Try
     End Sub
 
+    ' A refused OK (a GL line of 0.00) leaves the dialog open with its line; OK after the amount is typed applies it.
+    <Fact> Public Sub CreditAndGlAccountRefusedOkKeepsTheLines()
+        NewData()
+        Dim Frm = NewReceipt(), Grid = C(Of DataGridView)(Frm, "DGV"), Kept As String = Nothing
+        Try
+            Grid.CurrentCell = Row(Grid, Inv).Cells(0)
+            Dim Texts = Drive(Sub() Menu(Frm, "M_CREDIT_GLACC").PerformClick(),
+                  Sub(f)
+                      Dim D2 = C(Of DataGridView)(f, "DGV2")
+                      D2.Rows.Add(Acc, "Fees", Cla, "fee")
+                      C(Of Button)(f, "B_OK").PerformClick()
+                      ' Run from the dialog's loop after the refusal.
+                      f.BeginInvoke(Sub()
+                                        Kept = f.Visible & " " & D2(0, 0).Value
+                                        D2(4, 0).Value = 30.0
+                                        C(Of Button)(f, "B_OK").PerformClick()
+                                    End Sub)
+                  End Sub)
+            Assert.Equal(2, Texts.Count)
+            Assert.Contains("0.00 value", Texts(1))
+            Assert.Equal("True " & Acc, Kept)
+            Assert.Equal(30.0, CDbl(Row(Grid, Inv).Cells(11).Value))
+        Finally
+            Frm.Close()
+        End Try
+    End Sub
+
     <Fact> Public Sub ReceiveByItemWithALineSplitOverACredit()
         NewData()
         Dim Frm = ShowReceipt(Rcp), Grid = C(Of DataGridView)(Frm, "DGV")
