@@ -81,14 +81,18 @@ Public Module TestDb
                                        Dim Act = If(Texts.Count < Acts.Length, Acts(Texts.Count), Sub(x As Form) x.DialogResult = DialogResult.OK)
                                        Texts.Add(W.Text & ": " & W.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(W))
                                        Dim Text = Texts.Last
+                                       Dim Fail = Sub(ex As Exception)
+                                                      If Err Is Nothing Then Err = ex
+                                                      W.DialogResult = DialogResult.Cancel
+                                                  End Sub
                                        W.BeginInvoke(Sub()
                                                          Try
                                                              Act(W)
-                                                             If W.Visible AndAlso W.DialogResult = DialogResult.None Then Throw New Exception("Left open: " & Text)
                                                          Catch ex As Exception
-                                                             If Err Is Nothing Then Err = ex
-                                                             W.DialogResult = DialogResult.Cancel
+                                                             Fail(ex) : Return
                                                          End Try
+                                                         ' Checked after what the act itself left to the window's loop.
+                                                         If W.Visible Then W.BeginInvoke(Sub() If W.Visible AndAlso W.DialogResult = DialogResult.None Then Fail(New Exception("Left open: " & Text)))
                                                      End Sub)
                                    Next
                                End Sub
