@@ -14,6 +14,8 @@ Public Class MAIN
         Dim M_AR As New ToolStripMenuItem("AR")
         M_AR.DropDownItems.Add(New ToolStripMenuItem("Receive Payment", Nothing, Sub() Open("AR_PY", Function() New Lib2.AR_PY)) With {.Name = "M_AR_PY"})
         M_AR.DropDownItems.Add(New ToolStripMenuItem("Sales Shipment", Nothing, Sub() Open("AR_SM", Function() New Lib2.AR_SM)) With {.Name = "M_AR_SM"})
+        M_AR.DropDownItems.Add(New ToolStripMenuItem("Sales Return", Nothing, Sub() Open("AR_RET", Function() New Lib2.AR_RET)) With {.Name = "M_AR_RET"})
+        M_AR.DropDownItems.Add(New ToolStripMenuItem("Credit Note", Nothing, Sub() Open("AR_CN", Function() New Lib2.AR_CN)) With {.Name = "M_AR_CN"})
         Menu.Items.Add(M_AR)
         MainMenuStrip = Menu
         Controls.Add(Menu)

@@ -50,6 +50,7 @@ Partial Class AR_IN
         '
         'MAIN
         '
+        Me.MAIN.AllowMerge = False
         Me.MAIN.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.M_PY, Me.M_PY_HIS, Me.M_SM_HIS, Me.M_CLOSE})
         Me.MAIN.Name = "MAIN"
         Me.M_PY.Name = "M_PY"

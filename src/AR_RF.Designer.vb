@@ -61,6 +61,7 @@ Partial Class AR_RF
         '
         'MAIN
         '
+        Me.MAIN.AllowMerge = False
         Me.MAIN.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.M_NEW, Me.M_SAVE, Me.M_GL, Me.M_CLOSE})
         Me.MAIN.Name = "MAIN"
         Me.M_NEW.Name = "M_NEW"

@@ -54,6 +54,38 @@ Public Class WindowTests
         End Try
     End Sub
 
+    <Fact> Public Sub MenuOpensReturnAndItsShipmentHistory()
+        TestDb.Init()
+        Dim Ret = TestDb.NewId("RT"), Sm = TestDb.NewId("SM"), Cus = NewDoc("ame_ar_ret", Ret)
+        TestDb.Exec("INSERT INTO ame_ar_sm (var_id, var_type, var_cusid) VALUES (@p0, 'AR-RET', @p1)", Sm, Cus)
+        TestDb.Exec("INSERT INTO ame_ar_sm_det (var_id, int_line, var_itemid, var_poid, int_poline, dou_qty) VALUES (@p0, 1, 'IT-A', @p1, 1, 2)", Sm, Ret)
+        Dim M As New SYSMAIN.MAIN
+        Dim Old = CustomModule.F
+        CustomModule.F = M
+        M.Show()
+        Try
+            Assert.Equal(0, TestDb.Answer(Sub() CType(M.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems("M_AR_RET").PerformClick(), DialogResult.OK))
+            Dim Frm As Lib2.AR_IN = CustomModule.GetChild("AR_RET", "AR_RET")
+            CustomModule.ARR_INDEX(17) = CustomModule.INDEX_NUM("ame_ar_ret", Ret, "")
+            Assert.Equal(0, TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK))
+            Assert.Equal(Ret, Frm.T_ID.Text)
+            ' The history lists the return's shipment; a double-click on it opens the shipment in AR_SM.
+            Dim Listed As String = Nothing
+            TestDb.Drive(Sub() Frm.MainMenuStrip.Items("M_SM_HIS").PerformClick(),
+                         Sub(W)
+                             Dim G = CType(Ctl(W, "DGV2"), DataGridView)
+                             Listed = CStr(G.Rows(0).Cells(0).Value)
+                             G.CurrentCell = G.Rows(0).Cells(0)
+                             CType(W, Lib2.AR_SM_HIS).DGV_CellDoubleClick(G, New DataGridViewCellEventArgs(0, 0))
+                         End Sub)
+            Assert.Equal(Sm, Listed)
+            Assert.Equal(Sm, Ctl(CustomModule.GetChild("AR_SM", "AR_SM"), "T_ID").Text)
+        Finally
+            M.Close()
+            CustomModule.F = Old
+        End Try
+    End Sub
+
     <Fact> Public Sub InvoiceShowsHeaderAndLines()
         TestDb.Init()
         Dim Id = TestDb.NewId("IN"), Cus = NewDoc("ame_ar_in", Id)
