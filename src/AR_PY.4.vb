@@ -253,19 +253,20 @@ Partial Public Class AR_PY
     End Sub
     Public Sub Click_Preview()
         If MyPermission(FrmRep.AR_PY, Permission.Report, UCase(Name)) Then Exit Sub
-        Dim frm As New Rep1.RPT_PY
-        With frm
-            .Text = "Receive Payment"
-            ' RPT_PY reads Param by position 0 to 5. "AR-PY" at position 3 is the source code this
-            ' form also passes to AME_FUN_AP_PY_PAID.
-            .Param.Add(T_ID.Text.Trim) ''====0
-            .Param.Add(C_TYPE.Text.Trim)
-            .Param.Add(T_CUS.Text.Trim)
-            .Param.Add("AR-PY")
-            .Param.Add(T_CUR.Text.Trim)
-            .Param.Add(P_DEC_AMT_FOR) '' ===== 5
-            .ShowDialog()
-        End With
+        Using frm As New Rep1.RPT_PY
+            With frm
+                .Text = "Receive Payment"
+                ' RPT_PY reads Param by position 0 to 5. "AR-PY" at position 3 is the source code this
+                ' form also passes to AME_FUN_AP_PY_PAID.
+                .Param.Add(T_ID.Text.Trim) ''====0
+                .Param.Add(C_TYPE.Text.Trim)
+                .Param.Add(T_CUS.Text.Trim)
+                .Param.Add("AR-PY")
+                .Param.Add(T_CUR.Text.Trim)
+                .Param.Add(P_DEC_AMT_FOR) '' ===== 5
+                .ShowDialog()
+            End With
+        End Using
     End Sub
 
 End Class

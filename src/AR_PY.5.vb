@@ -65,7 +65,7 @@ Partial Public Class AR_PY
                     ' since this method does not set it.
                     UpdateTable("ame_ar_py", {"var_id", "=", T_ID.Text.Trim}, {"var_type", C_TYPE.Text.Trim, "var_accid", T_ACC.Text.Trim, "var_cusid", T_CUS.Text.Trim, "var_empid", T_EMP.Text.Trim, "var_claid", T_CLA.Text.Trim, "var_ref", T_REF.Text.Trim, "var_desc", T_REM.Text.Trim, "var_pmttype", T_METH.Text.Trim,
                                  "var_pmtref", T_PMT_REF.Text.Trim, "var_modify", UID, "dat_modify", Now, "dat_date", D_DATE.Value.Date.Add(Now.TimeOfDay),
-                                 "dou_disc", CDbl(T_DISC.T_1.Text.Trim), "dou_app", CDbl(T_APP.T_1.Text.Trim), "dou_amt", CDbl(T_CASH.T_1.Text.Trim), "dou_net", ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR),
+                                 "dou_disc", ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_app", ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_amt", ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_net", ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR),
                                  "var_cur", T_CUR.Text.Trim, "dou_rate", ToDoubleNoRound(T_RATE1.Text.Trim), "dou_rate1", ToDouble(T_RATE2.Text.Trim, P_DEC_RATE_FOR),
                                  "dou_fundisc", DIS, "dou_funamt", PAY, "dou_funapp", APP, "dou_funnet", NET, "dou_funar", FUN_AR_NET})
 

@@ -64,9 +64,9 @@ Partial Public Class AR_PY
                 '// Check Rate
                 Dim R1 As List(Of DataGridViewRow) = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso (ToDouble(RW.Cells(C_SEL).Value, P_DEC_AMT_FOR) = 1)).ToList
                 CELL = (From RW As DataGridViewRow In R1 Where (ToDouble(RW.Cells(C_RATE).Value, 4)) <= 0).Select(Function(RW) RW.Cells(C_RATE)).FirstOrDefault
-                ' This check covers every non-new row, selected or not. The rate is rounded to 4
-                ' places, so any rate below 0.00005 counts as zero.
-                CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_RATE).Value, 4) <= 0).Select(Function(RW) RW.Cells(C_RATE)).FirstOrDefault
+                ' This check covers every row the receipt settles something of, ticked or not. The
+                ' rate is rounded to 4 places, so any rate below 0.00005 counts as zero.
+                CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) <> 0 AndAlso ToDouble(RW.Cells(C_RATE).Value, 4) <= 0).Select(Function(RW) RW.Cells(C_RATE)).FirstOrDefault
                 If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 14) : DGV.CurrentCell = CELL : Return True
                 '//Check Blank Receipt
                 If (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).Sum(Function(x) ToDouble(x.Cells(C_AMT).Value, P_DEC_AMT_FOR)) = 0 Then Loading_Message(MSG_TYPE.Warning, 23) : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
@@ -156,7 +156,7 @@ Partial Public Class AR_PY
                 '//==>> Get data grid amount into total
                 Dim AT As New aq.at With {.acg = Q}
                 Call (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).ToList.ForEach(AddressOf AT.ach)
-                FUN_AR_NET = ToDouble(FUN_AR_NET * ToDoubleNoRound(T_RATE1.Text.Trim), P_DEC_AMT_FUN)
+                FUN_AR_NET = ToDouble(FUN_AR_NET * RATE, P_DEC_AMT_FUN)
         End Select
 
         '//Delete Table

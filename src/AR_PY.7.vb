@@ -339,17 +339,17 @@ Partial Public Class AR_PY
             Case "Apply to Sale Invoice"
                 With DGV.Rows(RowInd)
                     If Not .IsNewRow Then
-                        ' Cell 5 is the amount, cell 8 the discount and cell 11 the cash, each
-                        ' rounded with P_DEC_AMT_FOR before use.
+                        ' Cell 5 is the amount, cell 8 the discount and cell 11 the applied amount
+                        ' (credits, GL accounts, lines), each rounded with P_DEC_AMT_FOR before use.
                         Dim MyAmount As Double = ToDouble(.Cells(5).Value, P_DEC_AMT_FOR)
                         Dim MyDiscount As Double = ToDouble(.Cells(8).Value, P_DEC_AMT_FOR)
                         Dim MyCash As Double = ToDouble(.Cells(11).Value, P_DEC_AMT_FOR)
-                        ' Only an edit of column 10 rewrites the applied amount in cell 9. Edits
+                        ' Only an edit of column 10 rewrites the cash amount in cell 9. Edits
                         ' to other columns keep whatever cell 9 holds and only recompute the
                         ' remainder.
                         If ColInd = 10 Then
                             If .Cells(10).Value = True Then
-                                ' When ticked, the row applies everything still open. For example,
+                                ' When ticked, the row pays in cash everything still open. For example,
                                 ' 1000 - 50 - 200 sets cell 9 to 750, and cell 6 then becomes 0.
                                 .Cells(9).Value = (ToDouble(MyAmount - MyDiscount - MyCash, P_DEC_AMT_FOR))
                             Else

@@ -51,8 +51,8 @@ Partial Class AR_PY
                 Case Else
                     If DGV.RowCount > 0 Then
                         DGV.CurrentCell = DGV.Rows(DGV.RowCount - 1).Cells(0)
-                        Exit Sub
                     End If
+                    Exit Sub
             End Select
 
             With TEMP_FORM
@@ -224,9 +224,9 @@ Partial Class AR_PY
             Case Keys.Enter
                 Exit Sub
             Case Keys.Delete
-                ' Delete recalculates the current cell, so a grid with no current cell cannot take
-                ' this key.
-                Calculate_Detail(DGV.CurrentCell.ColumnIndex, DGV.CurrentCell.RowIndex)
+                ' Delete recalculates the current cell; a grid with no current cell has nothing to
+                ' recalculate.
+                If Not IsNothing(DGV.CurrentCell) Then Calculate_Detail(DGV.CurrentCell.ColumnIndex, DGV.CurrentCell.RowIndex)
         End Select
     End Sub
     Public Sub DGV_Changed(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DGV.CellValueChanged

@@ -196,42 +196,45 @@ Public Class AR_RF_APP
             Dim R As DataGridViewRow = DGV2.Rows(DGV2.CurrentCell.RowIndex)
             Select Case BTN_GRID_2.Tag
                 Case "Account Id"
-                    Dim _DIALOG As New DIALOG
-                    With _DIALOG
-                        .Pro_ProcedureName = "AME_PRO_DIALOG_MT_ACC"
-                        .Pro_Param.Add(R.Cells(0).Value)
-                        .Pro_Param.Add("TRUE")
-                        ' 1 is DialogResult.OK.
-                        If .ShowDialog = 1 Then
-                            Dim DIALOG_R As DataGridViewRow = .dgv.SelectedRows(0)
-                            R.Cells("Account Id").Value = DIALOG_R.Cells(0).Value
-                            R.Cells("Account Name").Value = DIALOG_R.Cells(1).Value
-                            'Copy Class
-                            If R.Index = 0 Then
-                                R.Cells("Class Id").Value = L_5.Text.Trim
-                            Else
-                                Dim R2 As DataGridViewRow = DGV2.Rows(DGV2.CurrentCell.RowIndex - 1)
-                                R.Cells("Class Id").Value = R2.Cells("Class Id").Value
+                    Using _DIALOG As New DIALOG
+                        With _DIALOG
+                            .Pro_ProcedureName = "AME_PRO_DIALOG_MT_ACC"
+                            .Pro_Param.Add(R.Cells(0).Value)
+                            .Pro_Param.Add("TRUE")
+                            ' 1 is DialogResult.OK.
+                            If .ShowDialog = 1 Then
+                                Dim DIALOG_R As DataGridViewRow = .dgv.SelectedRows(0)
+                                R.Cells("Account Id").Value = DIALOG_R.Cells(0).Value
+                                R.Cells("Account Name").Value = DIALOG_R.Cells(1).Value
+                                'Copy Class
+                                If R.Index = 0 Then
+                                    R.Cells("Class Id").Value = L_5.Text.Trim
+                                Else
+                                    Dim R2 As DataGridViewRow = DGV2.Rows(DGV2.CurrentCell.RowIndex - 1)
+                                    R.Cells("Class Id").Value = R2.Cells("Class Id").Value
+                                End If
                             End If
-                        End If
-                    End With
+                        End With
+                    End Using
                 Case "Description"
                     Dim Cell As DataGridViewCell = DGV2.Rows(DGV2.CurrentCell.RowIndex).Cells("Description")
-                    Dim _DIALOG As New DESC(NullOK(Cell.Value).TrimEnd)
-                    If _DIALOG.ShowDialog = 1 Then
-                        Cell.Value = _DIALOG.T_DESC.Text.TrimEnd
-                    End If
-                Case "Class Id"
-                    Dim _DIALOG As New DIALOG
-                    With _DIALOG
-                        .Pro_ProcedureName = "AME_PRO_DIALOG_MT_CLA"
-                        .Pro_Param.Add(R.Cells(2).Value)
-                        .Pro_Param.Add("TRUE")
-                        If .ShowDialog = 1 Then
-                            Dim DIALOG_R As DataGridViewRow = .dgv.SelectedRows(0)
-                            R.Cells(2).Value = DIALOG_R.Cells(0).Value
+                    Using _DIALOG As New DESC(NullOK(Cell.Value).TrimEnd)
+                        If _DIALOG.ShowDialog = 1 Then
+                            Cell.Value = _DIALOG.T_DESC.Text.TrimEnd
                         End If
-                    End With
+                    End Using
+                Case "Class Id"
+                    Using _DIALOG As New DIALOG
+                        With _DIALOG
+                            .Pro_ProcedureName = "AME_PRO_DIALOG_MT_CLA"
+                            .Pro_Param.Add(R.Cells(2).Value)
+                            .Pro_Param.Add("TRUE")
+                            If .ShowDialog = 1 Then
+                                Dim DIALOG_R As DataGridViewRow = .dgv.SelectedRows(0)
+                                R.Cells(2).Value = DIALOG_R.Cells(0).Value
+                            End If
+                        End With
+                    End Using
             End Select
             DGV2.Select()
         Catch ex As Exception

@@ -360,7 +360,7 @@ Public Class AR_SM
             Dt = GetTable("ame_ar_in T1", "T1.var_id, T1.var_cusid", Nothing, New Object() {"T1.var_id", "IN", arr}, Nothing, Nothing)
             Dt.PrimaryKey = New DataColumn() {Dt.Columns(0), Dt.Columns(1)}
 
-            Dim rTemp As DataGridViewCell = (From r As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where (Not r.IsNewRow And IsNothing(Dt.Rows.Find(New Object() {r.Cells("Num").Value, T_CUS.Text.Trim}))) Select r.Cells("Num")).FirstOrDefault
+            Dim rTemp As DataGridViewCell = (From r As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "" And IsNothing(Dt.Rows.Find(New Object() {r.Cells("Num").Value, T_CUS.Text.Trim}))) Select r.Cells("Num")).FirstOrDefault
 
             If Not IsNothing(rTemp) Then
                 MsgBox("The customer you chosen is not exist invoice: '" & rTemp.Value & "'. Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)

@@ -272,6 +272,12 @@ Public Class ArPyPostTests
         Dim Frm = NewGlReceipt(Fc), Grid = C(Of DataGridView)(Frm, "DGV"), D_DATE = C(Of DateTimePicker)(Frm, "D_DATE")
         Try
             D_DATE.Value = #5/2/2024#
+            ' No rate for the date yet: the home amounts are taken at 1.
+            Raise(D_DATE, "Leave", EventArgs.Empty)
+            Type(Grid, 0, Acc)
+            Type(Grid, 4, "100")
+            Drive(Sub() Menu(Frm, "M_SAVE").PerformClick(), Ok)
+            Assert.Equal("0 100 100", TestDb.Scalar("SELECT CONCAT_WS(' ', dou_rate, dou_funamt, dou_funar) FROM ame_ar_py WHERE var_id = @p0", C(Of TextBox)(Frm, "T_ID").Text))
             Drive(Sub() C(Of Button)(Frm, "B_RATE").PerformClick(), Sub(f)
                                                                         CType(f, MT.MT_EXC_RAT).T_RATE.Text = "4.1"
                                                                         CType(f, MT.MT_EXC_RAT).M_SAVE.PerformClick()

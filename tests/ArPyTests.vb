@@ -163,6 +163,10 @@ Public Class ArPyTests
             Assert.Equal({"10.00", "150.00", "0.00", "160.00"}, Totals(Frm))
             Grid(10, 0).Value = False
             Assert.Equal({"10.00", "50.00", "0.00", "60.00"}, Totals(Frm))
+            ' Delete in a grid with no lines has nothing to recompute.
+            Frm.Close()
+            Frm = NewReceipt()
+            Press(C(Of DataGridView)(Frm, "DGV"), New KeyEventArgs(Keys.Delete))
         Finally
             Frm.Close()
         End Try
