@@ -138,8 +138,8 @@ Partial Public Class AR_PY
         ' would add to the previous total.
         FUN_AR_NET = 0
         Dim cmdo As MySql.Data.MySqlClient.MySqlCommandBuilder
-        ' The lines go into Ds.Tables(0) through aq's writers, their home amounts at RATE.
-        Dim Q As New aq With {.abn = Num, .abo = RATE, .abp = Me}
+        ' The lines go into Ds.Tables(0) through DetailWriter's classes, their home amounts at RATE.
+        Dim Writer As New DetailWriter With {.Num = Num, .Rate = RATE, .Owner = Me}
         Select Case C_TYPE.Text.Trim
             Case "Apply to Sale Invoice"
                 '//==>> Get data grid date into array
@@ -148,14 +148,14 @@ Partial Public Class AR_PY
                 Dim ArrINLst() As Object = (From RW As DataGridViewRow In ListINLst Select RW.Cells(C_COL_NO).Value).ToArray
                 Dim DT_INLst As DataTable = GetTable(Tbl.ame_ar_in + " T1", "T1.var_id, T1.dou_rate", "T1.var_id", {"T1.var_id", "IN", ArrINLst}, Nothing, Nothing)
                 DT_INLst.PrimaryKey = {DT_INLst.Columns(0)}
-                ' Each such invoice gives a line (aq.ar, AR_PY2.vb) and adds what it settles, at the
-                ' invoice's own rate, to FUN_AR_NET.
-                Dim AR As New aq.ar With {.abr = DT_INLst, .acc = Q}
-                ListINLst.ForEach(AddressOf AR.acd)
+                ' Each such invoice gives a line (DetailWriter.InvoiceLine, AR_PY2.vb) and adds what it
+                ' settles, at the invoice's own rate, to FUN_AR_NET.
+                Dim InvoiceLines As New DetailWriter.InvoiceLine With {.InvoiceRates = DT_INLst, .Writer = Writer}
+                ListINLst.ForEach(AddressOf InvoiceLines.Add)
             Case Else
                 '//==>> Get data grid amount into total
-                Dim AT As New aq.at With {.acg = Q}
-                Call (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).ToList.ForEach(AddressOf AT.ach)
+                Dim GlLines As New DetailWriter.GlLine With {.Writer = Writer}
+                Call (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).ToList.ForEach(AddressOf GlLines.Add)
                 FUN_AR_NET = ToDouble(FUN_AR_NET * RATE, P_DEC_AMT_FUN)
         End Select
 

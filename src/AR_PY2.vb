@@ -11,144 +11,144 @@ Imports System.Data.SqlClient
 Partial Public Class AR_PY
     Inherits System.Windows.Forms.Form
 
-    Partial Friend Class aq
-        Public abn As String, abo As Double, abp As AR_PY
+    Partial Friend Class DetailWriter
+        Public Num As String, Rate As Double, Owner As AR_PY
 
-        Partial Friend Class ar
+        Partial Friend Class InvoiceLine
 
-            Public abr As DataTable
-            Public abs, abt, abu As Double, abv As Double, abw As Double, abx As Double, aby As Double, abz As Double, aca As Integer, acb As Double
-            Public acc As aq
+            Public InvoiceRates As DataTable
+            Public Applied, Cash, Discount As Double, Total As Double, AppliedHome As Double, TotalHome As Double, CashHome As Double, DiscountHome As Double, Count As Integer, InvoiceRate As Double
+            Public Writer As DetailWriter
 
-            Public Sub acd(r As DataGridViewRow)
-                aca += 1
-                abu = ToDouble(r.Cells(8).Value, acc.abp.P_DEC_AMT_FOR)
-                abt = ToDouble(r.Cells(9).Value, acc.abp.P_DEC_AMT_FOR)
-                abs = ToDouble(r.Cells(11).Value, acc.abp.P_DEC_AMT_FOR)
-                abv = ToDouble((abu + abt + abs), acc.abp.P_DEC_AMT_FOR)
+            Public Sub Add(r As DataGridViewRow)
+                Count += 1
+                Discount = ToDouble(r.Cells(8).Value, Writer.Owner.P_DEC_AMT_FOR)
+                Cash = ToDouble(r.Cells(9).Value, Writer.Owner.P_DEC_AMT_FOR)
+                Applied = ToDouble(r.Cells(11).Value, Writer.Owner.P_DEC_AMT_FOR)
+                Total = ToDouble((Discount + Cash + Applied), Writer.Owner.P_DEC_AMT_FOR)
 
-                ' Rows.Find needs a primary key on abr and matches cell 0 against it. With no
-                ' matching row the rate is 1.0, so abx equals abv.
-                Dim currency As DataRow = abr.Rows.Find(r.Cells(0).Value)
-                acb = If(IsNothing(currency), 1.0, ToDouble(currency(1), acc.abp.P_DEC_RATE_FOR))
-                abx = ToDouble(abv * acb, acc.abp.P_DEC_AMT_FUN)
-                acc.abp.FUN_AR_NET = ToDouble(acc.abp.FUN_AR_NET + abx, acc.abp.P_DEC_AMT_FUN)
-                ' These split amounts are converted with acc.abo, while abx above uses the rate
+                ' Rows.Find needs a primary key on InvoiceRates and matches cell 0 against it. With no
+                ' matching row the rate is 1.0, so TotalHome equals Total.
+                Dim currency As DataRow = InvoiceRates.Rows.Find(r.Cells(0).Value)
+                InvoiceRate = If(IsNothing(currency), 1.0, ToDouble(currency(1), Writer.Owner.P_DEC_RATE_FOR))
+                TotalHome = ToDouble(Total * InvoiceRate, Writer.Owner.P_DEC_AMT_FUN)
+                Writer.Owner.FUN_AR_NET = ToDouble(Writer.Owner.FUN_AR_NET + TotalHome, Writer.Owner.P_DEC_AMT_FUN)
+                ' These split amounts are converted with Writer.Rate, while TotalHome above uses the rate
                 ' looked up for this row.
-                abz = ToDouble(abu * acc.abo, acc.abp.P_DEC_AMT_FUN)
-                aby = ToDouble(abt * acc.abo, acc.abp.P_DEC_AMT_FUN)
-                abw = ToDouble(abs * acc.abo, acc.abp.P_DEC_AMT_FUN)
+                DiscountHome = ToDouble(Discount * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
+                CashHome = ToDouble(Cash * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
+                AppliedHome = ToDouble(Applied * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
                 ' The line number is the grid index plus one, so detail lines start at 1.
-                acc.abp.Ds.Tables(0).Rows.Add(acc.abn, (r.Index + 1),
+                Writer.Owner.Ds.Tables(0).Rows.Add(Writer.Num, (r.Index + 1),
                                             r.Cells(0).Value,
-                                            acc.abp.T_CLA.Text.Trim, r.Cells(7).Value,
-                                            abu, abt, abs, abz, aby, abw)
+                                            Writer.Owner.T_CLA.Text.Trim, r.Cells(7).Value,
+                                            Discount, Cash, Applied, DiscountHome, CashHome, AppliedHome)
             End Sub
         End Class
 
-        Friend Class at
+        Friend Class GlLine
 
-            Public ace, acf As Double
+            Public Amount, AmountHome As Double
 
             Public Sub New()
 
             End Sub
 
             ''' <summary>
-            ''' acg is not copied, so set it before calling ach.
+            ''' Writer is not copied, so set it before calling Add.
             ''' </summary>
-            Public Sub New(other As at)
+            Public Sub New(other As GlLine)
                 If other Is Nothing Then Return
-                acf = other.acf
-                ace = other.ace
+                AmountHome = other.AmountHome
+                Amount = other.Amount
             End Sub
 
-            Public Sub ach(r As DataGridViewRow)
-                ace = ToDouble(r.Cells(4).Value, acg.abp.P_DEC_AMT_FOR)
-                ' The net here uses P_DEC_AMT_FOR, whereas acd adds to it with P_DEC_AMT_FUN.
-                acg.abp.FUN_AR_NET = ToDouble(acg.abp.FUN_AR_NET + ace, acg.abp.P_DEC_AMT_FOR)
-                acf = ToDouble(ace * acg.abo, acg.abp.P_DEC_AMT_FUN)
+            Public Sub Add(r As DataGridViewRow)
+                Amount = ToDouble(r.Cells(4).Value, Writer.Owner.P_DEC_AMT_FOR)
+                ' The net here uses P_DEC_AMT_FOR, whereas InvoiceLine.Add adds to it with P_DEC_AMT_FUN.
+                Writer.Owner.FUN_AR_NET = ToDouble(Writer.Owner.FUN_AR_NET + Amount, Writer.Owner.P_DEC_AMT_FOR)
+                AmountHome = ToDouble(Amount * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
                 ' Only the second amount and its converted value are set; the other amount columns
                 ' are zero.
-                acg.abp.Ds.Tables(0).Rows.Add(acg.abn, (r.Index + 1),
+                Writer.Owner.Ds.Tables(0).Rows.Add(Writer.Num, (r.Index + 1),
                                               r.Cells(0).Value,
                                               r.Cells(2).Value, r.Cells(3).Value,
-                                              0, ace, 0, 0, acf, 0)
+                                              0, Amount, 0, 0, AmountHome, 0)
             End Sub
-            Public acg As aq
+            Public Writer As DetailWriter
         End Class
-        Friend Class au
+        Friend Class LineNumber
 
-            Public aci As Integer
+            Public NextLine As Integer
 
             Public Sub New()
 
             End Sub
             ''' <summary>
-            ''' acj is not copied, so set it before calling ack or acl.
+            ''' Writer is not copied, so set it before calling SetKey or SetKeyAndLine.
             ''' </summary>
-            Public Sub New(other As au)
+            Public Sub New(other As LineNumber)
                 If other Is Nothing Then Return
-                aci = other.aci
+                NextLine = other.NextLine
             End Sub
 
-            Public Sub ack(r As DataRow)
-                r(0) = acj.abn
+            Public Sub SetKey(r As DataRow)
+                r(0) = Writer.Num
             End Sub
-            Public Sub acl(r As DataRow)
-                r(0) = acj.abn
-                r(1) = aci
-                ' Rows get aci, aci+1, … in call order; ack sets only the key.
-                aci += 1
+            Public Sub SetKeyAndLine(r As DataRow)
+                r(0) = Writer.Num
+                r(1) = NextLine
+                ' Rows get NextLine, NextLine+1, … in call order; SetKey sets only the key.
+                NextLine += 1
             End Sub
-            Public acj As aq
+            Public Writer As DetailWriter
         End Class
     End Class
-    Friend Class av
-        Public acm, acn, aco As Double
-        Public acp As AR_PY
+    Friend Class Totals
+        Public Applied, Cash, Discount As Double
+        Public Owner As AR_PY
         Public Sub New()
 
         End Sub
 
-        Public Sub New(other As av)
+        Public Sub New(other As Totals)
             If other Is Nothing Then Return
-            acn = other.acn
-            acm = other.acm
-            acp = other.acp
-            aco = other.aco
+            Cash = other.Cash
+            Applied = other.Applied
+            Owner = other.Owner
+            Discount = other.Discount
         End Sub
 
-        Public Sub acq(r As DataGridViewRow)
+        Public Sub AddInvoiceLine(r As DataGridViewRow)
             ' Totals keep growing across calls; use a new instance to restart from zero.
-            aco += ToDouble(r.Cells(8).Value, acp.P_DEC_AMT_FOR)
-            acm += ToDouble(r.Cells(11).Value, acp.P_DEC_AMT_FOR)
-            acn += ToDouble(r.Cells(9).Value, acp.P_DEC_AMT_FOR)
+            Discount += ToDouble(r.Cells(8).Value, Owner.P_DEC_AMT_FOR)
+            Applied += ToDouble(r.Cells(11).Value, Owner.P_DEC_AMT_FOR)
+            Cash += ToDouble(r.Cells(9).Value, Owner.P_DEC_AMT_FOR)
         End Sub
-        Public Sub acr(r As DataGridViewRow)
-            acn += ToDouble(r.Cells(4).Value, acp.P_DEC_AMT_FOR)
+        Public Sub AddGlLine(r As DataGridViewRow)
+            Cash += ToDouble(r.Cells(4).Value, Owner.P_DEC_AMT_FOR)
         End Sub
 
     End Class
-    Friend Class aw
+    Friend Class BalanceMatch
 
-        Public acs As Double()
-        Public act As AR_PY
+        Public Balance As Double()
+        Public Owner As AR_PY
 
         Public Sub New()
 
         End Sub
 
-        Public Sub New(other As aw)
+        Public Sub New(other As BalanceMatch)
             If other Is Nothing Then Return
-            acs = other.acs
-            act = other.act
+            Balance = other.Balance
+            Owner = other.Owner
         End Sub
 
-        Public Function acu(r As DataGridViewRow) As Boolean
-            ' Balance is cell 5 minus cells 8 and 11 (100 - 30 - 5 = 65), compared for exact
-            ' equality with acs(0) only, so acs needs at least one element.
-            Return (ToDouble((ToDouble(r.Cells(5).Value, act.P_DEC_AMT_FOR) - ToDouble(r.Cells(8).Value, act.P_DEC_AMT_FOR) - ToDouble(r.Cells(11).Value, act.P_DEC_AMT_FOR)), act.P_DEC_AMT_FOR) = ToDouble(acs(0), act.P_DEC_AMT_FOR))
+        Public Function Matches(r As DataGridViewRow) As Boolean
+            ' The row's open amount is cell 5 minus cells 8 and 11 (100 - 30 - 5 = 65), compared for exact
+            ' equality with Balance(0) only, so Balance needs at least one element.
+            Return (ToDouble((ToDouble(r.Cells(5).Value, Owner.P_DEC_AMT_FOR) - ToDouble(r.Cells(8).Value, Owner.P_DEC_AMT_FOR) - ToDouble(r.Cells(11).Value, Owner.P_DEC_AMT_FOR)), Owner.P_DEC_AMT_FOR) = ToDouble(Balance(0), Owner.P_DEC_AMT_FOR))
         End Function
     End Class
 
