@@ -97,22 +97,21 @@ Partial Class AR_PY
         PopUpWF.Close()
         Me.Refresh()
 
-        ' Uses the same CTRL mapping as the pick: T_EMP_DET adds a customer and T_MET_DET adds an
-        ' employee. T_ACC_DET and T_CLA_DET need a current grid row.
+        ' T_ACC_DET and T_CLA_DET need a current grid row.
         Select Case CTRL
-            Case CTRL_KEYPRESS.T_EMP_DET
+            Case CTRL_KEYPRESS.T_CUS
                 MyAddNewCustomer()
-            Case CTRL_KEYPRESS.T_MET_DET
+            Case CTRL_KEYPRESS.T_EMP
                 MyAddNewEmployee()
             Case CTRL_KEYPRESS.T_ACC_DET
                 MyAddNewAccount(DGV.Rows(DGV.CurrentCell.RowIndex))
             Case CTRL_KEYPRESS.T_CLA_DET
                 MyAddNewClass(DGV.Rows(DGV.CurrentCell.RowIndex))
-            Case CTRL_KEYPRESS.DGV_ACC_DET
+            Case CTRL_KEYPRESS.T_ACC
                 MyAddNewAccount(Nothing)
-            Case CTRL_KEYPRESS.DGV_CLA_DET
+            Case CTRL_KEYPRESS.T_CLA
                 MyAddNewClass(Nothing)
-            Case CTRL_KEYPRESS.DGV_MET_DET
+            Case CTRL_KEYPRESS.T_METH
                 MyAddNewMethod()
         End Select
 
@@ -131,17 +130,17 @@ Partial Class AR_PY
     Sub Temp_Form_Closing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
 
         Select Case CTRL
-            Case CTRL_KEYPRESS.T_CUS_DET
+            Case CTRL_KEYPRESS.T_ID
                 T_ID.Focus()
-            Case CTRL_KEYPRESS.T_EMP_DET
+            Case CTRL_KEYPRESS.T_CUS
                 T_CUS.Focus()
-            Case CTRL_KEYPRESS.T_MET_DET
+            Case CTRL_KEYPRESS.T_EMP
                 T_EMP.Focus()
-            Case CTRL_KEYPRESS.DGV_MET_DET
+            Case CTRL_KEYPRESS.T_METH
                 T_METH.Focus()
-            Case CTRL_KEYPRESS.DGV_ACC_DET
+            Case CTRL_KEYPRESS.T_ACC
                 T_ACC.Focus()
-            Case CTRL_KEYPRESS.DGV_CLA_DET
+            Case CTRL_KEYPRESS.T_CLA
                 T_CLA.Focus()
             Case Else
                 DGV.Focus()
@@ -157,15 +156,13 @@ Partial Class AR_PY
         ' With no selected row nothing is picked and the popup stays open.
         If GRID.SelectedRows.Count > 0 Then
             Dim Row As DataGridViewRow = GRID.SelectedRows(0)
-            ' CTRL names the field that gets focus back when the popup closes, not the field being
-            ' filled. T_EMP_DET fills the customer and T_MET_DET fills the employee.
             Select Case CTRL
-                Case CTRL_KEYPRESS.T_CUS_DET
+                Case CTRL_KEYPRESS.T_ID
                     ' ARR_INDEX(21) must be set before B_N is clicked.
                     ARR_INDEX(21) = INDEX_NUM("ame_ar_py", Row.Cells(0).Value, "")
                     B_N.PerformClick()
                     PopUpWF.Close()
-                Case CTRL_KEYPRESS.T_EMP_DET
+                Case CTRL_KEYPRESS.T_CUS
                     T_CUS.Text = Row.Cells(0).Value
                     T_CUS_NAME.Text = Row.Cells(1).Value
                     ' The customer lookup must return "Payment Method" and "Currency" columns.
@@ -177,14 +174,14 @@ Partial Class AR_PY
                     Load_Press(Row.Cells(0).Value, T_ID.Text.Trim)
                     Calculate_Master()
                     PopUpWF.Close()
-                Case CTRL_KEYPRESS.T_MET_DET
+                Case CTRL_KEYPRESS.T_EMP
                     T_EMP.Text = Row.Cells(0).Value
                     T_EMP_NAME.Text = Row.Cells(1).Value
                     PopUpWF.Close()
-                Case CTRL_KEYPRESS.DGV_MET_DET
+                Case CTRL_KEYPRESS.T_METH
                     T_METH.Text = Row.Cells(0).Value
                     PopUpWF.Close()
-                Case CTRL_KEYPRESS.DGV_ACC_DET
+                Case CTRL_KEYPRESS.T_ACC
                     T_ACC.Text = Row.Cells(0).Value
                     T_ACC_NAME.Text = Row.Cells(1).Value
                     PopUpWF.Close()
@@ -201,7 +198,7 @@ Partial Class AR_PY
                         rowline.Cells("Class Id").Value = rowline1.Cells("Class Id").Value
                     End If
                     PopUpWF.Close()
-                Case CTRL_KEYPRESS.DGV_CLA_DET
+                Case CTRL_KEYPRESS.T_CLA
                     T_CLA.Text = Row.Cells(0).Value
                     T_CLA_NAME.Text = Row.Cells(1).Value
                     PopUpWF.Close()

@@ -161,7 +161,5 @@ Partial Public Class AR_PY
         T_ACC = 5
         T_CLA = 6
         T_CLA_DET = 7
-        ' The names the popup handlers read (AR_PY.9.vb) for the fields set above.
-        T_CUS_DET = T_ID : T_EMP_DET = T_CUS : T_MET_DET = T_EMP : DGV_MET_DET = T_METH : DGV_ACC_DET = T_ACC : DGV_CLA_DET = T_CLA
     End Enum
 End Class
