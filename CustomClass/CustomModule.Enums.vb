@@ -1,8 +1,8 @@
 ' The enums and name holders of the shared library. Several names share one value: the forms call the same
-' message type, key, form or right under different names, and AR_SM calls them by number.
+' message type, key, form or right under different names.
 Partial Public Module CustomModule
     Public Enum MSG_TYPE
-        [Error] = 0 : ERROR_MSG = 0 : Stop_Error = 0 : Err = 0 : Erorr = 0 : Dia = 0 : No = 0 : Type1 = 0
+        [Error] = 0 : ERROR_MSG = 0 : Stop_Error = 0 : Err = 0 : Dia = 0 : Type1 = 0
         Information = 1 : Info = 1 : Alert = 1 : Type2 = 1 : MsgBox = 1
         Question = 2 : Message = 2
         Warning = 3 : Type8 = 3 : Mes = 3 : Show_Picture_Information = 3

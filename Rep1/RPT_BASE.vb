@@ -51,7 +51,7 @@ Public MustInherit Class RPT_BASE
             Printed = 0
             Doc.Print()
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
 

@@ -100,9 +100,9 @@ Public Class AR_SM_HIS
                     If IsNothing(CHILD) Then FRM = New AR_IN Else FRM = CHILD
                     With FRM
                         .BringToFront() : .MdiParent = F : .Show() : .WindowState = FormWindowState.Normal
-                        ' Each document form has its own ARR_INDEX slot (14, 17, 18, 20). The slot
+                        ' Each document form has its own ARR_INDEX slot (FrmRep). The slot
                         ' is set after Show and before B_N is clicked.
-                        ARR_INDEX(14) = INDEX_NUM("ame_ar_in", L_1.Text.Trim, "")
+                        ARR_INDEX(FrmRep.AR_IN) = INDEX_NUM("ame_ar_in", L_1.Text.Trim, "")
                         .B_N.PerformClick() : FRM = Nothing
                     End With
                 Case "AR-RET"
@@ -110,7 +110,7 @@ Public Class AR_SM_HIS
                     If IsNothing(CHILD) Then FRM = New AR_RET Else FRM = CHILD
                     With FRM
                         .BringToFront() : .MdiParent = F : .Show() : .WindowState = FormWindowState.Normal
-                        ARR_INDEX(17) = INDEX_NUM("ame_ar_ret", L_1.Text.Trim, "")
+                        ARR_INDEX(FrmRep.AR_RET) = INDEX_NUM("ame_ar_ret", L_1.Text.Trim, "")
                         .B_N.PerformClick() : FRM = Nothing
                     End With
                 Case "AR-CN"
@@ -118,7 +118,7 @@ Public Class AR_SM_HIS
                     If IsNothing(CHILD) Then FRM = New AR_CN Else FRM = CHILD
                     With FRM
                         .BringToFront() : .MdiParent = F : .Show() : .WindowState = FormWindowState.Normal
-                        ARR_INDEX(18) = INDEX_NUM("ame_ar_cn", L_1.Text.Trim, "")
+                        ARR_INDEX(FrmRep.AR_CN) = INDEX_NUM("ame_ar_cn", L_1.Text.Trim, "")
                         .B_N.PerformClick() : FRM = Nothing
                     End With
             End Select
@@ -128,7 +128,7 @@ Public Class AR_SM_HIS
             If IsNothing(CHILD) Then FRM = New AR_SM Else FRM = CHILD
             With FRM
                 .BringToFront() : .MdiParent = F : .Show() : .WindowState = FormWindowState.Normal
-                ARR_INDEX(20) = INDEX_NUM("ame_ar_sm", NullOK(ROW.Cells(0).Value), "")
+                ARR_INDEX(FrmRep.AR_SM) = INDEX_NUM("ame_ar_sm", NullOK(ROW.Cells(0).Value), "")
                 .B_N.PerformClick() : FRM = Nothing
             End With
         End If

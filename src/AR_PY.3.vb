@@ -121,7 +121,7 @@ Partial Public Class AR_PY
         M_SAVE.Tag = ""
         M_ATTACH.Image = Nothing
         BTN_GRID.Visible = False
-        ARR_INDEX(21) = -1
+        ARR_INDEX(FrmRep.AR_PY) = -1
         C_TYPE.SelectedIndex = 0
 
         ' Action 1 resets to the home currency with both rates at 1.

@@ -17,9 +17,9 @@ Partial Public Class AR_PY
                     UpdateTable("ame_ar_py", New Object() {"var_id", "=", T_ID.Text.Trim}, New Object() {"var_status", "Deleted"})
                     MyLog(ModuleType.AR_PY, ActionType.Delete, T_ID.Text.Trim)
                     Loading_Message(MSG_TYPE.Info, MSG_KEY.Deleted, New String() {"receipt", T_ID.Text.Trim})
-                    ' ARR_INDEX(21) is refreshed after the status change, so it sees the deleted
-                    ' receipt. This must run before B_N clears the form, because it reads T_ID.
-                    ARR_INDEX(21) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim, "")
+                    ' ARR_INDEX(FrmRep.AR_PY) is refreshed after the status change, so it sees the
+                    ' deleted receipt. This must run before B_N clears the form, because it reads T_ID.
+                    ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim, "")
                     B_N.PerformClick()
                 End If
             End If

@@ -30,7 +30,7 @@ Partial Public Class AR_PY
                     Loading_Message(MSG_TYPE.Alert, MSG_KEY.Success, {"Post"})
                     ' The position is stored before B_N is clicked, so the reload runs against
                     ' this receipt.
-                    ARR_INDEX(21) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim)
+                    ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim)
                     B_N.PerformClick()
                 End If
 
@@ -75,7 +75,7 @@ Partial Public Class AR_PY
                     ExecuteProcedue("AME_PRO_POST_AR_PY_2", {"P1", T_ID.Text.Trim, "P2", UID, "P3", 1})
                     MyLog(ModuleType.AR_PY, ActionType.Edit, T_ID.Text.Trim)
                     Loading_Message(MSG_TYPE.Alert, MSG_KEY.Success, {"Repost"})
-                    ARR_INDEX(21) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim)
+                    ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim)
                     B_N.PerformClick()
                 End If
             End If
@@ -96,7 +96,7 @@ Partial Public Class AR_PY
                 ExecuteProcedue("AME_PRO_POST_AR_PY_2", {"P1", T_ID.Text.Trim, "P2", UID, "P3", 0})
                 MyLog(ModuleType.AR_PY, ActionType.Unpost, T_ID.Text.Trim)
                 Loading_Message(MSG_TYPE.Alert, MSG_KEY.Success, {"Delete Posted Transaction"})
-                ARR_INDEX(21) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim)
+                ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim)
                 B_N.PerformClick()
             End If
 
@@ -143,7 +143,7 @@ Partial Public Class AR_PY
                 .BringToFront()
                 .MdiParent = F
                 .Show()
-                ARR_INDEX(31) = INDEX_NUM("ame_gl_je", dt(0)(0))
+                ARR_INDEX(FrmRep.GL_JE) = INDEX_NUM("ame_gl_je", dt(0)(0))
                 .B_N.PerformClick()
             End With
         End If

@@ -57,7 +57,7 @@ Partial Public Class AR_PY
                 ' whose invoice appears in the procedure result. Both sides are rounded to
                 ' P_DEC_AMT_FOR first, so a difference smaller than that precision passes.
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso DT_Ba.Select(C_COL & "='" & RW.Cells(C_COL_NO).Value & "'").Length > 0 AndAlso ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) > ToDouble(DT_Ba.Select(C_COL & "='" & RW.Cells(C_COL_NO).Value & "'")(0).Item("Balance"), P_DEC_AMT_FOR) Select RW.Cells(C_AMT)).FirstOrDefault
-                If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 13) : DGV.CurrentCell = CELL : Return True
+                If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.A12) : DGV.CurrentCell = CELL : Return True
                 '// Check Bal For Fully
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_BAL).Value, P_DEC_AMT_FOR) <> ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) AndAlso (ToDouble(RW.Cells(C_SEL).Value, P_DEC_AMT_FOR) = 1) Select RW.Cells(C_BAL)).FirstOrDefault
                 If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 15, "receipt", "sale invoice") : DGV.CurrentCell = CELL : Return True
@@ -69,7 +69,7 @@ Partial Public Class AR_PY
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) <> 0 AndAlso ToDouble(RW.Cells(C_RATE).Value, 4) <= 0).Select(Function(RW) RW.Cells(C_RATE)).FirstOrDefault
                 If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 14) : DGV.CurrentCell = CELL : Return True
                 '//Check Blank Receipt
-                If (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).Sum(Function(x) ToDouble(x.Cells(C_AMT).Value, P_DEC_AMT_FOR)) = 0 Then Loading_Message(MSG_TYPE.Warning, 23) : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
+                If (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False).Sum(Function(x) ToDouble(x.Cells(C_AMT).Value, P_DEC_AMT_FOR)) = 0 Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.A23) : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
             End With
         Else
             With Me
@@ -82,7 +82,7 @@ Partial Public Class AR_PY
                 ' Accounts are matched only against active ones, so an inactive account fails just
                 ' like an unknown one.
                 Dim CELL_ = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso DT_AC.Select("var_id='" & RW.Cells(C_ACCID).Value & "'").Length = 0 Select RW.Cells(C_ACCID)).FirstOrDefault
-                If Not IsNothing(CELL_) Then Loading_Message(MSG_TYPE.Warning, 11, "Account") : DGV.CurrentCell = CELL_ : Return True
+                If Not IsNothing(CELL_) Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.INVALID_VALUE_FIELD, "Account") : DGV.CurrentCell = CELL_ : Return True
                 '//==>> Get data grid class into array
                 Dim DT_Cla As DataTable = GetTable(Tbl.ame_mt_cla, "var_id", Nothing, {"tin_inactive", "=", 0}, Nothing, Nothing)
                 DT_Cla.PrimaryKey = {DT_Cla.Columns(0)}
@@ -90,7 +90,7 @@ Partial Public Class AR_PY
                 If Not IsNothing(CELL_) Then
                     ' A missing class is rejected only when SysClass returns True for the cell
                     ' value.
-                    If SysClass(NullOK(CELL_.Value)) = True Then Loading_Message(MSG_TYPE.Warning, 11, "Class") : DGV.CurrentCell = CELL_ : Return True
+                    If SysClass(NullOK(CELL_.Value)) = True Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.INVALID_VALUE_FIELD, "Class") : DGV.CurrentCell = CELL_ : Return True
                 End If
 
                 '//==> Multiple Currency
@@ -101,7 +101,7 @@ Partial Public Class AR_PY
                 '//==> check blank 
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso (ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) = 0) Select RW.Cells(C_AMT)).FirstOrDefault
                 ' Only an exact zero is refused; negative line amounts pass this check.
-                If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, 23) : DGV.CurrentCell = CELL : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
+                If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.A23) : DGV.CurrentCell = CELL : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
 
                 If Type = "Prepayment" Then
                     '//Check amount paid by account is greater than amount due.

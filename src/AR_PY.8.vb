@@ -66,7 +66,7 @@ Partial Public Class AR_PY
                         Dim _Selected As DataGridViewRow = .dgv.SelectedRows(0)
                         ' The chosen ID goes into slot 21 of ARR_INDEX, and B_N's click handler
                         ' then acts on it.
-                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", _Selected.Cells(0).Value, "")
+                        ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", _Selected.Cells(0).Value, "")
                         B_N.PerformClick()
                     End If
                 End With
@@ -230,7 +230,7 @@ Partial Public Class AR_PY
             End If
         Catch ex As Exception
             ' Any error in these handlers is shown as a message and not thrown on.
-            Loading_Message(MSG_TYPE.No, MSG_KEY.General_Message, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.General_Message, ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -394,7 +394,7 @@ Partial Public Class AR_PY
             End If
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.No, MSG_KEY.General_Message, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.General_Message, ex.Message)
         End Try
     End Sub
     'textbox

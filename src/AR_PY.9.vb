@@ -158,8 +158,8 @@ Partial Class AR_PY
             Dim Row As DataGridViewRow = GRID.SelectedRows(0)
             Select Case CTRL
                 Case CTRL_KEYPRESS.T_ID
-                    ' ARR_INDEX(21) must be set before B_N is clicked.
-                    ARR_INDEX(21) = INDEX_NUM("ame_ar_py", Row.Cells(0).Value, "")
+                    ' ARR_INDEX(FrmRep.AR_PY) must be set before B_N is clicked.
+                    ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", Row.Cells(0).Value, "")
                     B_N.PerformClick()
                     PopUpWF.Close()
                 Case CTRL_KEYPRESS.T_CUS
@@ -260,7 +260,7 @@ Partial Class AR_PY
                         .WindowState = FormWindowState.Normal
                         ' The position must be set before B_N is clicked. The invoice is looked up
                         ' by the value in the line's first cell.
-                        ARR_INDEX(14) = INDEX_NUM("ame_ar_in", r.Cells(0).Value, "")
+                        ARR_INDEX(FrmRep.AR_IN) = INDEX_NUM("ame_ar_in", r.Cells(0).Value, "")
                         .B_N.PerformClick()
                     End With
                 End If

@@ -23,7 +23,7 @@ Public Class AR_PY_APP
             DGV1.Columns(1).Frozen = True
             DGV1.Columns(3).DefaultCellStyle.Format = "dd-MMM-yyyy"
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Erorr, MSG_KEY.A5, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.A5, ex.Message)
         End Try
     End Sub
     Public Sub AP_PY_APP_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -108,7 +108,7 @@ Public Class AR_PY_APP
             End If
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Erorr, MSG_KEY.A5, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.A5, ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -269,7 +269,7 @@ Public Class AR_PY_APP
             Insert_Detail(L_1.Text.Trim())
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Erorr, MSG_KEY.A5, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.A5, ex.Message)
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
@@ -337,7 +337,7 @@ Public Class AR_PY_APP
                 DGV2.Select()
             End If
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Erorr, MSG_KEY.A5, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.A5, ex.Message)
         End Try
     End Sub
     Public Sub DGV_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles DGV2.EditingControlShowing
@@ -425,7 +425,7 @@ Public Class AR_PY_APP
                 End With
             End If
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Erorr, MSG_KEY.A5, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.A5, ex.Message)
         End Try
     End Sub
     Public Sub Temp_GridView_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)

@@ -68,7 +68,7 @@ Public Class AR_PY_HIS_1
   Public Sub CellDoubleClick(sender As Object, e As Windows.Forms.DataGridViewCellEventArgs) Handles DGV1.CellDoubleClick
     ' Header double-clicks have row index -1.
     If e.RowIndex = -1 Then Exit Sub
-    If MyPermission(0, 0, "AR_PY") Then Exit Sub
+    If MyPermission(FrmRep.All, Permission.Inquiry, "AR_PY") Then Exit Sub
     Dim r As DataGridViewRow = DGV1.Rows(e.RowIndex)
     ' An open AR_PY child is reused rather than opening a second one.
     Dim F As Form = GetChild("AR_PY", "AR_PY")

@@ -65,7 +65,7 @@ Public Class AR_PY_HIS_2
                         .BringToFront() : .MdiParent = F : .Show()
                         ' The index is set before B_N is clicked so the click sees the new value (its handler called
                         ' directly: while this window is modal, Mono disables the others and PerformClick does nothing).
-                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", r.Cells("Entry No").Value, "") : .Pagination_Click(.B_N, EventArgs.Empty)
+                        ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", r.Cells("Entry No").Value, "") : .Pagination_Click(.B_N, EventArgs.Empty)
                     End With
                 Case "AR-RF"
                     If MyPermission(FrmRep.NONE, Permission.UserView, "AR_RF") Then Exit Sub
@@ -74,7 +74,7 @@ Public Class AR_PY_HIS_2
                     If IsNothing(frm) Then obj = New AR_RF Else obj = frm
                     With obj
                         .StartPosition = FormStartPosition.Manual : .BringToFront() : .MdiParent = F : .Show()
-                        ARR_INDEX(22) = INDEX_NUM("ame_ar_rf", r.Cells("Entry No").Value, "") : .Pagination_Click(.B_N, EventArgs.Empty)
+                        ARR_INDEX(FrmRep.AR_RF) = INDEX_NUM("ame_ar_rf", r.Cells("Entry No").Value, "") : .Pagination_Click(.B_N, EventArgs.Empty)
                     End With
             End Select
             ' A permission Exit Sub skips this, leaving the dialog open.

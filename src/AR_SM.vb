@@ -49,11 +49,11 @@ Public Class AR_SM
             ' through.
             Da = MySqlDataAdapter(New String(0) {"ame_ar_sm_det"}, "AR_SM_GS", New String(0) {"var_id = @var_id"}, Ds)
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Sub MyAddNewEmployee()
-        If MyPermission(0, 0, "MT_EMP") = True Then Exit Sub
+        If MyPermission(FrmRep.All, Permission.Inquiry, "MT_EMP") = True Then Exit Sub
         Dim DIA As New MT.MT_EMP
 
         With DIA
@@ -77,7 +77,7 @@ Public Class AR_SM
         End With
     End Sub
     Sub MyAddNewShipAddress()
-        If MyPermission(0, 0, "MT_CUS") = True Then Exit Sub
+        If MyPermission(FrmRep.All, Permission.Inquiry, "MT_CUS") = True Then Exit Sub
 
         If InvalidTextBoxDatabase(T_CUS, New String(0) {"Customer"}, "ame_mt_cus", "var_id", New Object() {"var_id", "=", T_CUS.Text.Trim, "AND", _
                                            "COALESCE(tin_inactive, 0)", "=", 0}) = True Then Exit Sub
@@ -147,7 +147,7 @@ Public Class AR_SM
         T_ID.Text = "***NEW***"
         M_SAVE.Tag = "" : M_ATTACH.Image = Nothing : BTN_GRID.Visible = False
         ' -1 marks that no stored entry is current.
-        ARR_INDEX(20) = -1
+        ARR_INDEX(FrmRep.AR_SM) = -1
         Call EnableCtrl(False, M_DELETE, M_PRINT, M_ATTACH)
     End Sub
     Public Sub Click_Save()
@@ -155,9 +155,9 @@ Public Class AR_SM
 
             'Check permission
             If M_SAVE.Tag = "" Then
-                If MyPermission(0, 1, UCase(Me.Name)) = True Then Exit Sub
+                If MyPermission(FrmRep.Form, Permission.Add, UCase(Me.Name)) = True Then Exit Sub
             Else
-                If MyPermission(0, 2, UCase(Me.Name)) = True Then Exit Sub
+                If MyPermission(FrmRep.Form, Permission.Edit, UCase(Me.Name)) = True Then Exit Sub
             End If
 
             'Check valid period
@@ -185,7 +185,7 @@ Public Class AR_SM
                 ' Updates require the entry to still be In Progress or Completed. A Deleted entry
                 ' cannot be saved back.
                 If Exist("ame_ar_sm", "var_id", New Object() {"var_id", "=", NUM, "AND", "var_status", "IN", _
-                    {"In Progress", "Completed"}.ToArray}, New String() {}, False) = False Then Loading_Message(3, 11, "Shipment") : Exit Sub
+                    {"In Progress", "Completed"}.ToArray}, New String() {}, False) = False Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.INVALID_VALUE_FIELD, "Shipment") : Exit Sub
             End If
 
             'Save
@@ -202,7 +202,7 @@ Public Class AR_SM
                                                        "var_status", If(K_PRO.Checked = True, "Completed", "In Progress")})
 
                 M_SAVE.Tag = "SAVE" : T_ID.Text = NUM
-                Loading_Message(1, 0, "shipment", NUM)
+                Loading_Message(MSG_TYPE.Information, MSG_KEY.M001, "shipment", NUM)
             Else
                 'Insert Transaction
                 Insert_Detail(NUM)
@@ -216,7 +216,7 @@ Public Class AR_SM
                                                         "tin_progress", If(K_PRO.Checked = True, 1, 0), _
                                                         "var_status", If(K_PRO.Checked = True, "Completed", "In Progress")})
 
-                Loading_Message(1, 2, "shipment", NUM)
+                Loading_Message(MSG_TYPE.Information, MSG_KEY.M002, "shipment", NUM)
             End If
             Dim STR_CODE As String = ""
             ' Maps the document type to the module code used by the stored procedures. An
@@ -230,12 +230,12 @@ Public Class AR_SM
             ' module code and currency.
             Call ExecuteProcedue("AME_PRO_UPDATE_PMT_STATUS", "P1", STR_CODE, "P2", T_ID.Text.Trim, "P3", T_CUR.Text.Trim)
 
-            ' The position is stored in ARR_INDEX(20) and B_N is clicked, so the form reloads the
-            ' entry from the database. The same pair of steps follows a delete and a finder pick.
-            ARR_INDEX(20) = INDEX_NUM("ame_ar_sm", NUM, "")
+            ' The position is stored in ARR_INDEX(FrmRep.AR_SM) and B_N is clicked, so the form
+            ' reloads the entry from the database. The same pair of steps follows a delete and a finder pick.
+            ARR_INDEX(FrmRep.AR_SM) = INDEX_NUM("ame_ar_sm", NUM, "")
             B_N.PerformClick()
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Public Sub Click_Delete()
@@ -243,7 +243,7 @@ Public Class AR_SM
             ' Delete only marks the status as Deleted; header and detail rows stay. Only In
             ' Progress or Completed entries can be deleted.
             If Exist("ame_ar_sm", "var_status", New Object() {"var_id", "=", T_ID.Text.Trim, "AND", "var_status", "IN", {"In Progress", "Completed"}.ToArray}, New String() {}, False) = True Then
-                If Loading_Message(2, 5, "shipment", T_ID.Text.Trim) = True Then
+                If Loading_Message(MSG_TYPE.Question, MSG_KEY.Deleting, "shipment", T_ID.Text.Trim) = True Then
                     UpdateTable("ame_ar_sm", New Object() {"var_id", "=", T_ID.Text.Trim}, New Object() {"var_status", "Deleted"})
                     Dim STR_CODE As String = ""
                     Select Case C_TYPE.SelectedItem
@@ -255,13 +255,13 @@ Public Class AR_SM
                     ' Deleted.
                     Call ExecuteProcedue("AME_PRO_UPDATE_PMT_STATUS", "P1", STR_CODE, "P2", T_ID.Text.Trim, "P3", T_CUR.Text.Trim)
 
-                    Loading_Message(1, 1, "shipment", T_ID.Text.Trim)
-                    ARR_INDEX(20) = INDEX_NUM("ame_ar_sm", T_ID.Text.Trim, "")
+                    Loading_Message(MSG_TYPE.Information, MSG_KEY.Deleted, "shipment", T_ID.Text.Trim)
+                    ARR_INDEX(FrmRep.AR_SM) = INDEX_NUM("ame_ar_sm", T_ID.Text.Trim, "")
                     B_N.PerformClick()
                 End If
             End If
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Public Overloads Sub Click_Preview()
@@ -315,7 +315,7 @@ Public Class AR_SM
                 End If
             End If
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
 
@@ -545,7 +545,7 @@ Public Class AR_SM
             End If
 
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Public Sub Pagination_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles B_N.Click, B_P.Click, B_L.Click, B_F.Click
@@ -561,7 +561,7 @@ Public Class AR_SM
             End If
             Pagination(T_ID.Text.Trim, C_TYPE.Text.Trim)
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Public Sub Menu_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles M_NEW.Click, M_SAVE.Click, _
@@ -603,7 +603,7 @@ Public Class AR_SM
                     .Pro_Param.Add(T_ID.Text.Trim)
                     If .ShowDialog = Windows.Forms.DialogResult.OK Then
                         Dim r As DataGridViewRow = .dgv.SelectedRows(0)
-                        ARR_INDEX(20) = INDEX_NUM("ame_ar_sm", r.Cells(0).Value, "")
+                        ARR_INDEX(FrmRep.AR_SM) = INDEX_NUM("ame_ar_sm", r.Cells(0).Value, "")
                         B_N.PerformClick()
                     End If
                 End With
@@ -660,7 +660,7 @@ Public Class AR_SM
                 End With
             End If
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Sub TextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) _
@@ -716,14 +716,14 @@ Public Class AR_SM
                     Select Case .DGV.RowCount
                         Case 0
                             .Close() 'Không có giá trị nào phù hợp
-                            Loading_Message(3, 12)
+                            Loading_Message(MSG_TYPE.Warning, MSG_KEY.No_Record)
                         Case 1
                             DoubleClick_KeyPress(tempDGV)
                     End Select
                 End With
             End If
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Private Sub BTN_GRID_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_GRID.Click
@@ -742,7 +742,7 @@ Public Class AR_SM
             DGV.EndEdit()
             DGV.Select()
         Catch ex As Exception
-            Loading_Message(0, 9, ex.Message)
+            Loading_Message(MSG_TYPE.Error, MSG_KEY.ErrorMessage, ex.Message)
         End Try
     End Sub
     Sub Temp_AddNew(ByVal sender As Object, ByVal e As EventArgs)
@@ -783,7 +783,7 @@ Public Class AR_SM
             Dim row As DataGridViewRow = tempDGV.SelectedRows(0)
             Select Case CTRL
                 Case CTRL_KEYPRESS.T_ID
-                    ARR_INDEX(20) = INDEX_NUM("ame_ar_sm", row.Cells(0).Value, "")
+                    ARR_INDEX(FrmRep.AR_SM) = INDEX_NUM("ame_ar_sm", row.Cells(0).Value, "")
                     B_N.PerformClick()
                     tempForm.Close()
                 Case CTRL_KEYPRESS.T_CUS

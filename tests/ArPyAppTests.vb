@@ -52,7 +52,7 @@ Public Class ArPyAppTests
     ' Receipt Id in AR_PY (a new child of F unless Frm is given), as AR_PY_HIS_2 shows it.
     Private Function ShowReceipt(Id As String, Optional Frm As AR_PY = Nothing) As AR_PY
         If Frm Is Nothing Then Frm = New AR_PY With {.MdiParent = CustomModule.F} : Frm.Show()
-        CustomModule.ARR_INDEX(21) = CustomModule.INDEX_NUM("ame_ar_py", Id, "")
+        CustomModule.ARR_INDEX(CustomModule.FrmRep.AR_PY) = CustomModule.INDEX_NUM("ame_ar_py", Id, "")
         Assert.True(TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK) = 0, TestDb.LastShown)
         Return Frm
     End Function
@@ -376,7 +376,7 @@ Public Class ArPyAppTests
 
             Dim Inv1 As New AR_IN With {.MdiParent = CustomModule.F}
             Inv1.Show()
-            CustomModule.ARR_INDEX(14) = CustomModule.INDEX_NUM("ame_ar_in", Inv, "")
+            CustomModule.ARR_INDEX(CustomModule.FrmRep.AR_IN) = CustomModule.INDEX_NUM("ame_ar_in", Inv, "")
             Assert.Equal(0, TestDb.Answer(Sub() Inv1.B_N.PerformClick(), DialogResult.OK))
             ShowReceipt(Pre, Frm)
             Dialog(Sub() Menu(Inv1, "M_PY_HIS").PerformClick(),

@@ -34,7 +34,7 @@ Public Class ArPyPostTests
     Private Function ShowReceipt(Id As String) As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
         Frm.Show()
-        CustomModule.ARR_INDEX(21) = CustomModule.INDEX_NUM("ame_ar_py", Id, "")
+        CustomModule.ARR_INDEX(CustomModule.FrmRep.AR_PY) = CustomModule.INDEX_NUM("ame_ar_py", Id, "")
         Assert.Empty(Drive(Sub() Frm.B_N.PerformClick(), Ok))
         Return Frm
     End Function

@@ -35,7 +35,7 @@ Public Class ArRfTests
     Private Function ShowPrepayment() As AR_PY
         Dim Frm As New AR_PY With {.MdiParent = CustomModule.F}
         Frm.Show()
-        CustomModule.ARR_INDEX(21) = CustomModule.INDEX_NUM("ame_ar_py", Pre, "")
+        CustomModule.ARR_INDEX(CustomModule.FrmRep.AR_PY) = CustomModule.INDEX_NUM("ame_ar_py", Pre, "")
         Assert.Equal(0, TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK))
         Return Frm
     End Function

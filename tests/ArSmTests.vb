@@ -285,7 +285,7 @@ Public Class ArSmTests
             Dim Id = Saved(Frm)
             Frm.Close()
             Doc.Show()
-            CustomModule.ARR_INDEX(14) = CustomModule.INDEX_NUM("ame_ar_in", Inv, "")
+            CustomModule.ARR_INDEX(CustomModule.FrmRep.AR_IN) = CustomModule.INDEX_NUM("ame_ar_in", Inv, "")
             Drive(Sub() Doc.B_N.PerformClick(), Ok)
             Dim Dec = CInt(TestDb.Scalar("SELECT int_qty FROM ame_sys_dec"))
             Dim Seen As String() = Nothing

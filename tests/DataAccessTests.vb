@@ -26,19 +26,19 @@ Public Class DataAccessTests
             MOVE_L("ame_mt_cla", Fld, "var_id", OFFSET._BOX, Ctr, Cond, 0)
             MOVE_N("ame_mt_cla", Fld, "var_id", OFFSET._BOX, Ctr, Cond, 0)
             Assert.Equal(ids(2), t.Text)
-            Assert.Equal(2, ARR_INDEX(21))
+            Assert.Equal(2, ARR_INDEX(FrmRep.AR_PY))
             MOVE_F("ame_mt_cla", Fld, "var_id", OFFSET._BOX, Ctr, Cond, 0)
             Assert.Equal(ids(0), t.Text)
             ' No rows: the controls stay.
             MOVE_L("ame_mt_cla", Fld, "var_id", OFFSET._BOX, Ctr, {"var_name", "=", tag & "X"}, 0)
             Assert.Equal(ids(0), t.Text)
             ' INDEX_NUM then Next shows the record, by the table's primary key (string or numeric).
-            ARR_INDEX(21) = INDEX_NUM("ame_mt_cla", ids(1))
+            ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_mt_cla", ids(1))
             MOVE_N("ame_mt_cla", "var_id", "var_id", OFFSET._BOX, {t}, Nothing, 0)
             Assert.Equal(ids(1), t.Text)
             TestDb.Exec("CREATE TABLE IF NOT EXISTS t_test_je (int_jid INT NOT NULL PRIMARY KEY)")
             TestDb.Exec("INSERT IGNORE INTO t_test_je VALUES (9), (10), (11)")
-            ARR_INDEX(21) = INDEX_NUM("t_test_je", 10L)
+            ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("t_test_je", 10L)
             MOVE_N("t_test_je", "int_jid", "int_jid", OFFSET.TWO, {t}, Nothing, 0)
             Assert.Equal("10", t.Text)
         End Using

@@ -66,7 +66,7 @@ Public Class WindowTests
         Try
             Assert.Equal(0, TestDb.Answer(Sub() CType(M.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems("M_AR_RET").PerformClick(), DialogResult.OK))
             Dim Frm As Lib2.AR_IN = CustomModule.GetChild("AR_RET", "AR_RET")
-            CustomModule.ARR_INDEX(17) = CustomModule.INDEX_NUM("ame_ar_ret", Ret, "")
+            CustomModule.ARR_INDEX(CustomModule.FrmRep.AR_RET) = CustomModule.INDEX_NUM("ame_ar_ret", Ret, "")
             Assert.Equal(0, TestDb.Answer(Sub() Frm.B_N.PerformClick(), DialogResult.OK))
             Assert.Equal(Ret, Frm.T_ID.Text)
             ' The history lists the return's shipment; a double-click on it opens the shipment in AR_SM.
