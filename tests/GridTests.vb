@@ -41,7 +41,7 @@ Public Class GridTests
             ' AR_SM reads its document and line by name; the old rows went with the old layout.
             Assert.Equal({12, 13}, {g.Columns("Num").Index, g.Columns("Line").Index})
             Assert.Equal(1, g.RowCount)
-            ' The form's own decimals replace the layout's after GridProperty (AR_PY.3.vb).
+            ' The form's own decimals replace the layout's after GridProperty (AR_PY.Edit.vb).
             GridProperty("AR-PY", "Apply to Sale Invoice", g)
             Assert.Equal("N2", g.Columns(5).DefaultCellStyle.Format)
             g.IsNumberDoubleIndex = {3, 4, 5, 6, 8, 9, 11}

@@ -148,8 +148,8 @@ Partial Public Class AR_PY
                 Dim ArrINLst() As Object = (From RW As DataGridViewRow In ListINLst Select RW.Cells(C_COL_NO).Value).ToArray
                 Dim DT_INLst As DataTable = GetTable(Tbl.ame_ar_in + " T1", "T1.var_id, T1.dou_rate", "T1.var_id", {"T1.var_id", "IN", ArrINLst}, Nothing, Nothing)
                 DT_INLst.PrimaryKey = {DT_INLst.Columns(0)}
-                ' Each such invoice gives a line (DetailWriter.InvoiceLine, AR_PY2.vb) and adds what it
-                ' settles, at the invoice's own rate, to FUN_AR_NET.
+                ' Each such invoice gives a line (DetailWriter.InvoiceLine) and adds what it settles, at
+                ' the invoice's own rate, to FUN_AR_NET.
                 Dim InvoiceLines As New DetailWriter.InvoiceLine With {.InvoiceRates = DT_INLst, .Writer = Writer}
                 ListINLst.ForEach(AddressOf InvoiceLines.Add)
             Case Else
