@@ -7,7 +7,7 @@ Partial Class AR_PY
 
 #Region "General"
 
-#Region "Temporaty Form"
+#Region "Temporary Form"
     Sub OnKeyDownCell(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode = Keys.F5 Then
             BTN_GRID.PerformClick()
@@ -149,7 +149,7 @@ Partial Class AR_PY
     End Sub
 #End Region
 
-#Region "DoubleClick of Temporaty Form"
+#Region "DoubleClick of Temporary Form"
     Sub DoubleClick_KeyPress(ByVal sender As Object)
         Dim PopUpWF As Windows.Forms.Form = TryCast(Me.Controls("SHOW"), System.Windows.Forms.Form)
         Dim GRID As CustomClass.CustomDataGridView = TryCast(sender, CustomClass.CustomDataGridView)

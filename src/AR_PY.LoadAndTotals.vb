@@ -191,7 +191,7 @@ Partial Public Class AR_PY
             MyAttachFile("AR_PY\" & T_ID.Text.Trim(), L_STATUS.Text.Trim(), M_ATTACH)
         End If
     End Sub
-    Function MyEditVendor(Optional ByVal DEL As Integer = 0) As Boolean
+    Function MyEditCustomer(Optional ByVal DEL As Integer = 0) As Boolean
         ' A non-empty result lists the documents that use this receipt. Such a result blocks the
         ' change.
         Dim ErrTmp As String = GetFunction("AME_FUN_EDIT_VEN_CUS", New Object() {"P1", "AR-PY", "P2", T_ID.Text.Trim(), "P3", T_CUS.Text.Trim(), "P4", DEL})
@@ -343,7 +343,7 @@ Partial Public Class AR_PY
                         ' (credits, GL accounts, lines), each rounded with P_DEC_AMT_FOR before use.
                         Dim MyAmount As Double = ToDouble(.Cells(5).Value, P_DEC_AMT_FOR)
                         Dim MyDiscount As Double = ToDouble(.Cells(8).Value, P_DEC_AMT_FOR)
-                        Dim MyCash As Double = ToDouble(.Cells(11).Value, P_DEC_AMT_FOR)
+                        Dim MyApply As Double = ToDouble(.Cells(11).Value, P_DEC_AMT_FOR)
                         ' Only an edit of column 10 rewrites the cash amount in cell 9. Edits
                         ' to other columns keep whatever cell 9 holds and only recompute the
                         ' remainder.
@@ -351,16 +351,16 @@ Partial Public Class AR_PY
                             If .Cells(10).Value = True Then
                                 ' When ticked, the row pays in cash everything still open. For example,
                                 ' 1000 - 50 - 200 sets cell 9 to 750, and cell 6 then becomes 0.
-                                .Cells(9).Value = (ToDouble(MyAmount - MyDiscount - MyCash, P_DEC_AMT_FOR))
+                                .Cells(9).Value = (ToDouble(MyAmount - MyDiscount - MyApply, P_DEC_AMT_FOR))
                             Else
                                 .Cells(9).Value = 0.0
                             End If
                         End If
                         ' The row remainder is amount - discount - cash - applied. For example,
                         ' 1000 - 50 - 200 - 300 = 450.
-                        .Cells(6).Value = (ToDouble(MyAmount - MyDiscount - MyCash - ToDouble(.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR))
+                        .Cells(6).Value = (ToDouble(MyAmount - MyDiscount - MyApply - ToDouble(.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR))
                         ' Cell 4 is what the row settles: discount + applied + cash.
-                        .Cells(4).Value = (ToDouble(MyDiscount + MyCash + ToDouble(.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR))
+                        .Cells(4).Value = (ToDouble(MyDiscount + MyApply + ToDouble(.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR))
                     End If
                 End With
             Case Else
@@ -422,18 +422,17 @@ Partial Public Class AR_PY
                 ' P_DEC_AMT_FOR.
                 Dim Bal As Double = ToDouble(ToDouble(r.Cells(5).Value, P_DEC_AMT_FOR) - ToDouble(r.Cells(8).Value, P_DEC_AMT_FOR) - ToDouble(r.Cells(11).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR)
                 ' Rows are filled in grid order. For example, with 1000 to spread and open amounts
-                ' of 600, 300 and 500, the rows get 600, 300 and 1000.
+                ' of 600, 300 and 500, the rows get 600, 300 and 100.
                 If Bal >= ToDouble(Balance(0), P_DEC_AMT_FOR) Then
                     ' The row that absorbs the rest takes Balance(0) as it stands, and Balance(0)
                     ' is not reduced for it. In the example above the caller still sees 100 left.
                     r.Cells(9).Value = Balance(0)
                     Exit For
                 Else
-                    Dim Apply = Bal
-                    r.Cells(9).Value = Apply
+                    r.Cells(9).Value = Bal
                     ' Only rows paid in full reduce Balance(0). If every row is paid in full, the
                     ' leftover stays in Balance(0).
-                    Balance(0) = ToDouble(Balance(0) - Apply, P_DEC_AMT_FOR)
+                    Balance(0) = ToDouble(Balance(0) - Bal, P_DEC_AMT_FOR)
                 End If
             Next
         Else

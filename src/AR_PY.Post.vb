@@ -90,7 +90,7 @@ Partial Public Class AR_PY
             If Exist("ame_ar_py", "var_status", {"var_status", "=", "Posted", "AND", "var_id", "=", T_ID.Text.Trim}, New String() {}, False) Then
                 If SysLockPeriod("receipt", T_ID.Text.Trim, D_DATE.Value.Date) Then Exit Sub
 
-                If MyEditVendor(1) Then Exit Sub
+                If MyEditCustomer(1) Then Exit Sub
 
                 If Loading_Message(MSG_TYPE.Message, MSG_KEY.Unpost, {"receipt", T_ID.Text.Trim}) = False Then Exit Sub
                 ExecuteProcedue("AME_PRO_POST_AR_PY_2", {"P1", T_ID.Text.Trim, "P2", UID, "P3", 0})
@@ -170,13 +170,13 @@ Partial Public Class AR_PY
         End If
     End Sub
 
-    Public Sub MyGenerateFromSales(P1 As String)
+    Public Sub MyGenerateFromSales(InvoiceId As String)
         Try
             ' The grid is emptied first, so rows from an earlier receipt cannot be ticked.
             DGV.Rows.Clear()
             Dim dt As DataTable = GetTable("ame_ar_in T1 LEFT JOIN ame_mt_cus T2 ON T1.var_cusid = T2.var_id LEFT JOIN ame_mt_cla T4 ON T1.var_claid = T4.var_id",
                                            "COALESCE(T1.var_cur, '') AS P_CUR, COALESCE(T2.var_pmttype, '') AS P_PMT_TYPE, COALESCE(T1.var_cusid, '') AS P_CUS, COALESCE(T2.var_name, '') AS P_CUS_NAME, COALESCE(T1.var_claid, '') AS P_CLA, COALESCE(T4.var_name, '') AS P_CLA_NAME",
-                                           Nothing, {"T1.var_id", "=", P1})
+                                           Nothing, {"T1.var_id", "=", InvoiceId})
             If dt.Rows.Count > 0 Then
                 T_CUS.Text = dt(0)("P_CUS")
                 T_CUS_NAME.Text = dt(0)("P_CUS_NAME")
@@ -187,8 +187,8 @@ Partial Public Class AR_PY
                 ' This runs after T_CUR is set, because it depends on the invoice currency.
                 MyCurrency(2)
                 Load_Press(T_CUS.Text.Trim, "***NEW***")
-                ' The invoice's row is the one whose id (cell 0) is P1.
-                Dim row As DataGridViewRow = (From itm As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where NullOK(itm.Cells(0).Value) = P1).FirstOrDefault
+                ' The invoice's row is the one whose id (cell 0) is InvoiceId.
+                Dim row As DataGridViewRow = (From itm As DataGridViewRow In DGV.Rows Where NullOK(itm.Cells(0).Value) = InvoiceId).FirstOrDefault
                 If Not IsNothing(row) Then
                     ' The current cell moves to the tick column before it is set, and
                     ' Calculate_Master then includes the invoice in the totals.

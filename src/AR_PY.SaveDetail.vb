@@ -122,7 +122,7 @@ Partial Public Class AR_PY
         End If
 
         '//If data have been existed on transtion raise edit another time
-        If MyEditVendor(0) = True Then Return True
+        If MyEditCustomer(0) = True Then Return True
         Return False
     End Function
     ''' <summary>

@@ -149,7 +149,7 @@ Public Class AR_PY_APP
         dr_audi.PrimaryKey = {dr_audi.Columns(0)}
 
         ' Every GL line's account must be among the active accounts (tin_inactive = 0).
-        cell = (From row As DataGridViewRow In DGV2.Rows.Cast(Of DataGridViewRow) Where Not row.IsNewRow And IsNothing(dr_audi.Rows.Find(row.Cells(0).Value)) Select row.Cells(0)).FirstOrDefault()
+        cell = (From row As DataGridViewRow In DGV2.Rows Where Not row.IsNewRow And IsNothing(dr_audi.Rows.Find(row.Cells(0).Value)) Select row.Cells(0)).FirstOrDefault()
 
         If Not IsNothing(cell) Then
             Loading_Message(MSG_TYPE.Warning, MSG_KEY.A14, "Account")
@@ -162,7 +162,7 @@ Public Class AR_PY_APP
         dr_audi = GetTable("ame_mt_cla", "var_id", , {"tin_inactive", "=", 0})
         dr_audi.PrimaryKey = {dr_audi.Columns(0)}
 
-        cell = (From row As DataGridViewRow In DGV2.Rows.Cast(Of DataGridViewRow) Where Not row.IsNewRow And IsNothing(dr_audi.Rows.Find(row.Cells(2).Value)) Select row.Cells(2)).FirstOrDefault()
+        cell = (From row As DataGridViewRow In DGV2.Rows Where Not row.IsNewRow And IsNothing(dr_audi.Rows.Find(row.Cells(2).Value)) Select row.Cells(2)).FirstOrDefault()
 
         If Not IsNothing(cell) Then
             ' A class missing from the active list blocks the save only when SysClass returns True
@@ -176,14 +176,14 @@ Public Class AR_PY_APP
             End If
         End If
 
-        Dim array As List(Of String) = (From row As DataGridViewRow In DGV2.Rows.Cast(Of DataGridViewRow) Where Not row.IsNewRow Select NullOK(row.Cells(0).Value)).ToList()
+        Dim array As List(Of String) = (From row As DataGridViewRow In DGV2.Rows Where Not row.IsNewRow Select NullOK(row.Cells(0).Value)).ToList()
 
         ' Account ids are passed as one quoted list with embedded quotes doubled, so 1100 and 1200
         ' become '1100','1200'.
         If MyDisallowMultiCurrency(Enum_People.Customer, L_CUR1.Text.Trim(), "'" & String.Join("','", array.Select(Function(s) s.Replace("'", "''"))) & "'") = True Then Return True
 
         ' GL lines with a zero amount are rejected.
-        cell = (From row As DataGridViewRow In DGV2.Rows.Cast(Of DataGridViewRow) Where Not row.IsNewRow And ToDouble(row.Cells(4).Value, P_DEC_AMT_FOR) = 0 Select row.Cells(4)).FirstOrDefault()
+        cell = (From row As DataGridViewRow In DGV2.Rows Where Not row.IsNewRow And ToDouble(row.Cells(4).Value, P_DEC_AMT_FOR) = 0 Select row.Cells(4)).FirstOrDefault()
 
         If Not IsNothing(cell) Then
             Loading_Message(MSG_TYPE.Warning, MSG_KEY.A23)
@@ -211,13 +211,12 @@ Public Class AR_PY_APP
         Dim INT As Double
         Dim INT_FUN As Double
 
-        Dim FirstNum As String = Num
         Dim Count As Integer
 
         ' Only credit rows with a non-zero applied amount are recorded, and their lines are
         ' numbered 1 to Count.
         DGV1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow And ToDouble(r.Cells(9).Value, P_DEC_AMT_FOR) <> 0).ToList().ForEach(Sub(r)
-                                                                                                                                                    Select Case DirectCast(r.Cells(0).Value, Object)
+                                                                                                                                                    Select Case r.Cells(0).Value
                                                                                                                                                         Case "Sale Return"
                                                                                                                                                             DT_RATE = GetTable("ame_ar_ret T1", "T1.dou_rate", , {"T1.var_id", "=", r.Cells(1).Value})
 
@@ -249,14 +248,14 @@ Public Class AR_PY_APP
 
                                                                                                                                                     ' Values are positional and must follow DT_TEMP's
                                                                                                                                                     ' column order.
-                                                                                                                                                    DT_TEMP.Rows.Add({FirstNum, Count, L_3.Text.Trim(), r.Cells(0).Value, r.Cells(1).Value, L_5.Text.Trim(), r.Cells(8).Value, INT, INT_FUN})
+                                                                                                                                                    DT_TEMP.Rows.Add({Num, Count, L_3.Text.Trim(), r.Cells(0).Value, r.Cells(1).Value, L_5.Text.Trim(), r.Cells(8).Value, INT, INT_FUN})
                                                                                                                                                 End Sub)
 
         DGV2.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList().ForEach(Sub(r)
                                                                                                   INT = ToDouble(r.Cells(4).Value, P_DEC_AMT_FOR)
                                                                                                   INT_FUN = ToDouble(INT * RATE_FOR, P_DEC_AMT_FUN)
 
-                                                                                                  DT_TEMP.Rows.Add({FirstNum, Count + r.Index + 1, L_3.Text.Trim(), "Apply to GL Account", r.Cells(0).Value, r.Cells(2).Value, r.Cells(3).Value, INT, INT_FUN})
+                                                                                                  DT_TEMP.Rows.Add({Num, Count + r.Index + 1, L_3.Text.Trim(), "Apply to GL Account", r.Cells(0).Value, r.Cells(2).Value, r.Cells(3).Value, INT, INT_FUN})
                                                                                               End Sub)
     End Sub
     Public Sub BTN_OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles B_OK.Click

@@ -353,14 +353,14 @@ Public Class AR_SM
         ' Only AR-IN shipments are checked against invoices. AR-RET and AR-CN skip this block.
         If "AR-IN" = Type Then
             Dim Dt As DataTable
-            Dim arr() As Object = (From r As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "") Select r.Cells("Num").Value).ToArray
+            Dim arr() As Object = (From r As DataGridViewRow In DGV.Rows Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "") Select r.Cells("Num").Value).ToArray
 
             ' Every document number in the grid must be an invoice of the selected customer.
             ' Lookup is by the pair (invoice id, customer id).
             Dt = GetTable("ame_ar_in T1", "T1.var_id, T1.var_cusid", Nothing, New Object() {"T1.var_id", "IN", arr}, Nothing, Nothing)
             Dt.PrimaryKey = New DataColumn() {Dt.Columns(0), Dt.Columns(1)}
 
-            Dim rTemp As DataGridViewCell = (From r As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "" And IsNothing(Dt.Rows.Find(New Object() {r.Cells("Num").Value, T_CUS.Text.Trim}))) Select r.Cells("Num")).FirstOrDefault
+            Dim rTemp As DataGridViewCell = (From r As DataGridViewRow In DGV.Rows Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "" And IsNothing(Dt.Rows.Find(New Object() {r.Cells("Num").Value, T_CUS.Text.Trim}))) Select r.Cells("Num")).FirstOrDefault
 
             If Not IsNothing(rTemp) Then
                 MsgBox("The customer you chosen is not exist invoice: '" & rTemp.Value & "'. Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
@@ -477,7 +477,7 @@ Public Class AR_SM
 
         Dim LineMax As Integer = DGV.Rows.Cast(Of DataGridViewRow)().Max(Function(r) r.Cells("Line").Value)
 
-        Call (From r As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)() Where Not r.IsNewRow).ToList.ForEach( _
+        Call (From r As DataGridViewRow In DGV.Rows Where Not r.IsNewRow).ToList.ForEach( _
             Sub(r As DataGridViewRow)
                 If ToDouble(r.Cells("Line").Value, 2) = 0 Then
                     LineMax += 1 : r.Cells("Line").Value = LineMax
@@ -515,7 +515,7 @@ Public Class AR_SM
         ' Runs even when the entry is not found, so the menus then stay disabled.
         MyStatus()
         ' Clears every CheckBox hosted inside the grid after a load.
-        Call (From c As Control In DGV.Controls.Cast(Of Control)() Where TypeOf (c) Is CheckBox).ToList.ForEach(Sub(c As Control) CType(c, CheckBox).Checked = False)
+        Call (From c As Control In DGV.Controls Where TypeOf (c) Is CheckBox).ToList.ForEach(Sub(c As Control) CType(c, CheckBox).Checked = False)
     End Sub
     Sub MyStatus()
         Call EnableCtrl(False, M_SAVE, M_DELETE, M_PRINT, M_ATTACH, M_GEN)
