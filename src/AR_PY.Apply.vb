@@ -17,8 +17,8 @@ Partial Public Class AR_PY
                     UpdateTable("ame_ar_py", New Object() {"var_id", "=", T_ID.Text.Trim}, New Object() {"var_status", "Deleted"})
                     MyLog(ModuleType.AR_PY, ActionType.Delete, T_ID.Text.Trim)
                     Loading_Message(MSG_TYPE.Info, MSG_KEY.Deleted, New String() {"receipt", T_ID.Text.Trim})
-                    ' ARR_INDEX(FrmRep.AR_PY) is refreshed after the status change, so it sees the
-                    ' deleted receipt. This must run before B_N clears the form, because it reads T_ID.
+                    ' INDEX_NUM puts ARR_INDEX(FrmRep.AR_PY) just before this receipt, so B_N reloads
+                    ' it, now Deleted. It reads T_ID, so it runs before B_N loads the form anew.
                     ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", T_ID.Text.Trim, "")
                     B_N.PerformClick()
                 End If
@@ -95,8 +95,8 @@ Partial Public Class AR_PY
                                 .L_CUR5.Text = T_CUR.Text.Trim
                                 .L_CUR6.Text = T_CUR.Text.Trim
                                 If .ShowDialog = DialogResult.OK Then
-                                    ' Cleared before the cell write below, so the grid's change
-                                    ' handling does not treat this as a user edit.
+                                    ' Cleared before the cell write below, so DGV_Changed
+                                    ' recalculates the row for it, as for a user edit.
                                     Changed = False
                                     Row.Cells(11).Value = ToDouble(frm.L_8.Text, P_DEC_AMT_FOR)
 
@@ -117,9 +117,9 @@ Partial Public Class AR_PY
                         End Using
                     End If
                 Case "Prepayment"
-                    ' Temp is the amount returned for this receipt and is subtracted from the cash
+                    ' Paid is what has been used of this prepayment; it is subtracted from the cash
                     ' below.
-                    Dim Temp As Double = ToDouble(GetFunction("AME_FUN_AP_PY_PAID", New Object() {"P1", "AR-PY", "P2", T_ID.Text.Trim, "P3", P_DEC_AMT_FOR}), P_DEC_AMT_FOR)
+                    Dim Paid As Double = ToDouble(GetFunction("AME_FUN_AP_PY_PAID", New Object() {"P1", "AR-PY", "P2", T_ID.Text.Trim, "P3", P_DEC_AMT_FOR}), P_DEC_AMT_FOR)
                     Using frm = New AR_PY_APP
                         With frm
                             TabPage_Remove(.T, New TabPage() {.T_1})
@@ -142,8 +142,8 @@ Partial Public Class AR_PY
                             .L_6.Text = ToDoubleFormat(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) +
                                                        ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) +
                                                        ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR)
-                            ' Cash minus Temp, for example 1000 - 300 = 700.
-                            .L_7.Text = ToDoubleFormat(ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR) - Temp, P_DEC_AMT_FOR)
+                            ' Cash minus Paid, for example 1000 - 300 = 700.
+                            .L_7.Text = ToDoubleFormat(ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR) - Paid, P_DEC_AMT_FOR)
                             ' There is no invoice behind a prepayment, so these invoice-side
                             ' figures start at zero.
                             .L_8.Text = ToDoubleFormat(0, P_DEC_AMT_FOR)

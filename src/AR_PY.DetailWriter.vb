@@ -29,8 +29,8 @@ Partial Public Class AR_PY
 
                 ' Rows.Find needs a primary key on InvoiceRates and matches cell 0 against it. With no
                 ' matching row the rate is 1.0, so TotalHome equals Total.
-                Dim currency As DataRow = InvoiceRates.Rows.Find(r.Cells(0).Value)
-                InvoiceRate = If(IsNothing(currency), 1.0, ToDouble(currency(1), Writer.Owner.P_DEC_RATE_FOR))
+                Dim InvoiceRow As DataRow = InvoiceRates.Rows.Find(r.Cells(0).Value)
+                InvoiceRate = If(IsNothing(InvoiceRow), 1.0, ToDouble(InvoiceRow(1), Writer.Owner.P_DEC_RATE_FOR))
                 TotalHome = ToDouble(Total * InvoiceRate, Writer.Owner.P_DEC_AMT_FUN)
                 Writer.Owner.FUN_AR_NET = ToDouble(Writer.Owner.FUN_AR_NET + TotalHome, Writer.Owner.P_DEC_AMT_FUN)
                 ' These split amounts are converted with Writer.Rate, while TotalHome above uses the rate
@@ -38,7 +38,7 @@ Partial Public Class AR_PY
                 DiscountHome = ToDouble(Discount * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
                 CashHome = ToDouble(Cash * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
                 AppliedHome = ToDouble(Applied * Writer.Rate, Writer.Owner.P_DEC_AMT_FUN)
-                ' The line number is the grid index plus one, so detail lines start at 1.
+                ' The line number is the grid index plus one, so a line keeps its grid row's number.
                 Writer.Owner.Ds.Tables(0).Rows.Add(Writer.Num, (r.Index + 1),
                                             r.Cells(0).Value,
                                             Writer.Owner.T_CLA.Text.Trim, r.Cells(7).Value,

@@ -60,12 +60,12 @@ Partial Public Class AR_PY
             ' Table 0 holds the header. For a sale invoice type, table 1 holds the invoice lines,
             ' table 2 the source flag, table 3 credit notes and table 4 prepayments. For a
             ' prepayment type, table 1 holds the ledger lines.
-            Dim DS As DataSet = GetProcedure("AME_PRO_LOAD_PY",
+            Dim Receipt As DataSet = GetProcedure("AME_PRO_LOAD_PY",
                                              New Object() {"P1", Num,
                                                            "P2", Type,
                                                            "P3", "AR-PY"})
             ' If table 0 returns more than one row, the last row's values remain on screen.
-            DS.Tables(0).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+            Receipt.Tables(0).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                              L_STATUS.Text = r.Item("ame_sta")
                                                              T_ID.Text = r.Item("var_id")
                                                              D_DATE.Value = r.Item("ame_dat")
@@ -88,7 +88,7 @@ Partial Public Class AR_PY
 
             Select Case C_TYPE.Text.Trim
                 Case "Apply to Sale Invoice"
-                    DS.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                    Receipt.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                      DGV.Rows.Add(
                                                                          r.Item("var_gid_sal"),
                                                                          r.Item("ame_doc"),
@@ -105,15 +105,15 @@ Partial Public Class AR_PY
                                                                  End Sub)
                     ' Flags 1 to 4 replace the text loaded from the header. Any other flag value
                     ' keeps the header text.
-                    If DS.Tables(2).Rows.Count > 0 Then
-                        Dim Tag As Object = DS.Tables(2).Rows(0)(0)
-                        If Tag = 1 Then
+                    If Receipt.Tables(2).Rows.Count > 0 Then
+                        Dim SourceFlag As Object = Receipt.Tables(2).Rows(0)(0)
+                        If SourceFlag = 1 Then
                             L_PMT.Text = "Paid at Sales"
-                        ElseIf Tag = 2 Then
+                        ElseIf SourceFlag = 2 Then
                             L_PMT.Text = "Applied at Return"
-                        ElseIf Tag = 3 Then
+                        ElseIf SourceFlag = 3 Then
                             L_PMT.Text = "Applied at Credit Note"
-                        ElseIf Tag = 4 Then
+                        ElseIf SourceFlag = 4 Then
                             L_PMT.Text = "Applied at Prepayment"
                         End If
                     Else
@@ -121,7 +121,7 @@ Partial Public Class AR_PY
                         ' Load_Press use it to decide which actions are open.
                         L_PMT.Text = ""
                     End If
-                    DS.Tables(3).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                    Receipt.Tables(3).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                      ' Credit notes and prepayments start with zero paid,
                                                                      ' discount, cash and applied amounts, their open
                                                                      ' balance as the amount left, and "False" as
@@ -139,7 +139,7 @@ Partial Public Class AR_PY
                                                                          Format(CDec(r.Item("Cre_bal")), P_DEC_AMT_FOR), ''AppLeft
                                                                          "False")
                                                                  End Sub)
-                    DS.Tables(4).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                    Receipt.Tables(4).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                      DT_TEMP.Rows.Add(
                                                                         r.Item("var_id_pre"), ''ID
                                                                          r.Item("Pre_num"), ''Numb
@@ -154,7 +154,7 @@ Partial Public Class AR_PY
                                                                          "False")
                                                                  End Sub)
                 Case "Apply to GL Account", "Prepayment"
-                    DS.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                    Receipt.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                      DGV.Rows.Add(
                                                                         r.Item("var_id_gle"), ''cbo_id_col_1
                                                                          r.Item("var_num"), ''cbo_num
@@ -194,12 +194,12 @@ Partial Public Class AR_PY
     Function MyEditCustomer(Optional ByVal DEL As Integer = 0) As Boolean
         ' A non-empty result lists the documents that use this receipt. Such a result blocks the
         ' change.
-        Dim ErrTmp As String = GetFunction("AME_FUN_EDIT_VEN_CUS", New Object() {"P1", "AR-PY", "P2", T_ID.Text.Trim(), "P3", T_CUS.Text.Trim(), "P4", DEL})
-        If ErrTmp <> "" Then
+        Dim UsedBy As String = GetFunction("AME_FUN_EDIT_VEN_CUS", New Object() {"P1", "AR-PY", "P2", T_ID.Text.Trim(), "P3", T_CUS.Text.Trim(), "P4", DEL})
+        If UsedBy <> "" Then
             If DEL = 1 Then
-                MsgBox("You cannot delete posted transaction because it used in:" & vbNewLine & ErrTmp, MsgBoxStyle.Exclamation, AppMsg)
+                MsgBox("You cannot delete posted transaction because it used in:" & vbNewLine & UsedBy, MsgBoxStyle.Exclamation, AppMsg)
             Else
-                MsgBox("You cannot change customer because document it used in:" & vbNewLine & ErrTmp, MsgBoxStyle.Exclamation, AppMsg)
+                MsgBox("You cannot change customer because document it used in:" & vbNewLine & UsedBy, MsgBoxStyle.Exclamation, AppMsg)
             End If
             ' True means the action is blocked. Callers should stop when it is returned.
             Return True
@@ -218,11 +218,11 @@ Partial Public Class AR_PY
     Sub Prefix_Refresh(ByVal Cmb As ComboBox)
         Dim dt As DataTable = GetProcedure("AME_PRO_SYS_PREFIX_CUSTOM").Tables(0)
         ' The typed text is saved because rebinding the DataSource replaces the current selection.
-        Dim tmp As String = Cmb.Text.Trim()
+        Dim TypedText As String = Cmb.Text.Trim()
         Cmb.DataSource = dt.Rows.Cast(Of DataRow)().Where(Function(r) r.Item("Sta").ToString().ToUpper() = "OPEN").CopyToDataTable()
         Cmb.DisplayMember = "Format"
         Cmb.ValueMember = "Module Id"
-        Cmb.Text = tmp
+        Cmb.Text = TypedText
         Cmb.SelectAll()
     End Sub
     Sub Load_Press(ByVal P1 As String, ByVal P2 As String)
@@ -230,7 +230,7 @@ Partial Public Class AR_PY
             ' Only the sale invoice type reloads from this call. For other types the grids keep
             ' what they hold.
             If C_TYPE.Text.Trim = "Apply to Sale Invoice" Then
-                Dim DS As DataSet = GetProcedure("AME_PRO_LOAD_PY_PRESS",
+                Dim OpenItems As DataSet = GetProcedure("AME_PRO_LOAD_PY_PRESS",
                                              New Object() {"P1", P1,
                                                            "P2", P2,
                                                            "P3", "AR-PY",
@@ -239,7 +239,7 @@ Partial Public Class AR_PY
                 DT_APP_ITE_1.Rows.Clear()
                 DT_APP_ITE_2.Rows.Clear()
                 DGV.Rows.Clear()
-                DS.Tables(0).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                OpenItems.Tables(0).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                  DGV.Rows.Add(
                                                                         r.Item("var_gid_sal"),
                                                                         r.Item("ame_doc"),
@@ -254,7 +254,7 @@ Partial Public Class AR_PY
                                                                         r.Item("ame_gid_sal1"),
                                                                         r.Item("ame_gid_sal2"))
                                                              End Sub)
-                DS.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                OpenItems.Tables(1).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                  DT_TEMP.Rows.Add(
                                                                  r.Item("var_id_cre_not"), ''ID
                                                                  r.Item("Cre_num"), ''Numb
@@ -268,7 +268,7 @@ Partial Public Class AR_PY
                                                                  Format(CDec(r.Item("Cre_bal")), P_DEC_AMT_FOR), ''AppLeft
                                                                  "False")
                                                              End Sub)
-                DS.Tables(2).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                OpenItems.Tables(2).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                  DT_TEMP.Rows.Add(
                                                                  r.Item("var_id_pre"), ''ID
                                                                  r.Item("Pre_num"), ''Numb
@@ -283,7 +283,7 @@ Partial Public Class AR_PY
                                                                  "False")
                                                              End Sub)
                 ' These rows are appended after the invoice lines, in the same grid.
-                DS.Tables(3).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
+                OpenItems.Tables(3).Rows.Cast(Of DataRow)().ToList().ForEach(Sub(r)
                                                                  DGV.Rows.Add(
                                                                      r.Item("var_id_pmt"),
                                                                      r.Item("Num"),
@@ -414,8 +414,8 @@ Partial Public Class AR_PY
         DGV.Rows.Cast(Of DataGridViewRow)().ToList().ForEach(Sub(r) r.Cells(10).Value = False)
         ' This is the first row whose column 9 already holds a positive amount. If such a row
         ' exists, the whole balance goes into that one row and no other row is touched.
-        Dim Lst As DataGridViewCell = DGV.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.Cells(9).Value Is Nothing And r.Cells(9).Value > 0).Select(Function(r) r.Cells(9)).FirstOrDefault()
-        If IsNothing(Lst) Then
+        Dim PaidCell As DataGridViewCell = DGV.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.Cells(9).Value Is Nothing And r.Cells(9).Value > 0).Select(Function(r) r.Cells(9)).FirstOrDefault()
+        If IsNothing(PaidCell) Then
             For Each r As DataGridViewRow In DGV.Rows
                 Changed = False
                 ' The row's open amount is column 5 less column 8 less column 11, rounded with
@@ -437,7 +437,7 @@ Partial Public Class AR_PY
             Next
         Else
             Changed = False
-            Lst.Value = Balance(0)
+            PaidCell.Value = Balance(0)
         End If
     End Sub
     Sub Pagination_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles B_L.Click, B_F.Click, B_P.Click, B_N.Click

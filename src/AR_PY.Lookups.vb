@@ -64,8 +64,8 @@ Partial Public Class AR_PY
                         ' An OK result is taken to mean a row is selected; SelectedRows(0) throws
                         ' if the list has none.
                         Dim _Selected As DataGridViewRow = .dgv.SelectedRows(0)
-                        ' The chosen ID goes into slot 21 of ARR_INDEX, and B_N's click handler
-                        ' then acts on it.
+                        ' ARR_INDEX(FrmRep.AR_PY) gets the position just before the chosen receipt,
+                        ' so B_N's click handler shows it.
                         ARR_INDEX(FrmRep.AR_PY) = INDEX_NUM("ame_ar_py", _Selected.Cells(0).Value, "")
                         B_N.PerformClick()
                     End If
@@ -309,7 +309,7 @@ Partial Public Class AR_PY
     Sub TextBox_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles T_ID.KeyPress, T_ACC.KeyPress, T_CUS.KeyPress, T_EMP.KeyPress, T_METH.KeyPress, T_CLA.KeyPress
         Try
             ' Only Enter opens the lookup; other keys fall through untouched.
-            If e.KeyChar = Chr(13) Then
+            If e.KeyChar = ControlChars.Cr Then
                 ' The method list is lined up with the account box's left edge instead of its own.
                 Dim _X As Integer = sender.Left
                 If sender Is T_METH Then

@@ -39,8 +39,8 @@ Partial Public Class AR_PY
                 If MyPermission(FrmRep.Form, Permission.Edit, UCase(Name)) Then Exit Sub
                 If Exist("ame_ar_py", "var_status", {"var_status", "=", "Posted", "AND", "var_id", "=", T_ID.Text.Trim}, New String() {}, False) Then
                     If SysLockPeriod("receipt", T_ID.Text.Trim, D_DATE.Value.Date) Then Exit Sub
-                    ' Reposting also requires save permission for the selected type, because the
-                    ' header is rewritten.
+                    ' Reposting rewrites the details and header, so the receipt must pass the save
+                    ' checks of its type.
                     If Permission_Save(C_TYPE.Text.Trim) Then Exit Sub
 
 
@@ -61,8 +61,8 @@ Partial Public Class AR_PY
                     NET = ToDouble(ToDouble(ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR) * FUN_RATE, P_DEC_AMT_FUN) + ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) * FUN_RATE, P_DEC_AMT_FUN) + ToDouble(ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) * FUN_RATE, P_DEC_AMT_FUN), P_DEC_AMT_FUN)
                     Insert_Detail(T_ID.Text.Trim)
                     ' dou_net is rounded to the foreign-amount decimals, while the dou_fun*
-                    ' columns hold functional amounts. dou_funar takes FUN_AR_NET as it stands,
-                    ' since this method does not set it.
+                    ' columns hold functional amounts. dou_funar takes FUN_AR_NET as
+                    ' Insert_Detail, just above, has computed it.
                     UpdateTable("ame_ar_py", {"var_id", "=", T_ID.Text.Trim}, {"var_type", C_TYPE.Text.Trim, "var_accid", T_ACC.Text.Trim, "var_cusid", T_CUS.Text.Trim, "var_empid", T_EMP.Text.Trim, "var_claid", T_CLA.Text.Trim, "var_ref", T_REF.Text.Trim, "var_desc", T_REM.Text.Trim, "var_pmttype", T_METH.Text.Trim,
                                  "var_pmtref", T_PMT_REF.Text.Trim, "var_modify", UID, "dat_modify", Now, "dat_date", D_DATE.Value.Date.Add(Now.TimeOfDay),
                                  "dou_disc", ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_app", ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_amt", ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_net", ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR),

@@ -94,26 +94,26 @@ Partial Public Class AR_PY
                 End If
 
                 '//==> Multiple Currency
-                Dim TE As List(Of String) = (From RW As DataGridViewRow In DGV.Rows Where RW.Cells(C_ACCID).Value <> "" Select CStr(RW.Cells(C_ACCID).Value)).ToList
+                Dim AccountIds As List(Of String) = (From RW As DataGridViewRow In DGV.Rows Where RW.Cells(C_ACCID).Value <> "" Select CStr(RW.Cells(C_ACCID).Value)).ToList
                 '// ==> Check One Currency Deposit To Account
                 If MyDisallowMultiCurrency(Enum_People.CUS, T_CUR.Text.Trim, "'" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(T_ACC.Text.Trim) _
-                     & "','" & String.Join("','", TE.Select(Function(x) MySql.Data.MySqlClient.MySqlHelper.EscapeString(x))) & "'") = True Then Return True
+                     & "','" & String.Join("','", AccountIds.Select(Function(x) MySql.Data.MySqlClient.MySqlHelper.EscapeString(x))) & "'") = True Then Return True
                 '//==> check blank 
                 CELL = (From RW As DataGridViewRow In DGV.Rows Where RW.IsNewRow = False AndAlso (ToDouble(RW.Cells(C_AMT).Value, P_DEC_AMT_FOR) = 0) Select RW.Cells(C_AMT)).FirstOrDefault
-                ' Only an exact zero is refused; negative line amounts pass this check.
+                ' A line that rounds to zero is refused; negative line amounts pass this check.
                 If Not IsNothing(CELL) Then Loading_Message(MSG_TYPE.Warning, MSG_KEY.A23) : DGV.CurrentCell = CELL : Return True '//Transaction get 0.00 value odered not allowed. Operation not allowed!
 
                 If Type = "Prepayment" Then
                     '//Check amount paid by account is greater than amount due.
-                    Dim AMT1, AMT2 As Double
-                    AMT1 = ToDouble(GetFunction("AME_FUN_AP_PY_PAID", "P1", "AR-PY", "P2", T_ID.Text.Trim, "P3", P_DEC_AMT_FOR), P_DEC_AMT_FOR)  '//Total value receipted via inventory and tax
-                    AMT2 = ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR) '//Total payment amount due
+                    Dim TotalReceipt, AmountDue As Double
+                    TotalReceipt = ToDouble(GetFunction("AME_FUN_AP_PY_PAID", "P1", "AR-PY", "P2", T_ID.Text.Trim, "P3", P_DEC_AMT_FOR), P_DEC_AMT_FOR)  '//Total value receipted via inventory and tax
+                    AmountDue = ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR) '//Total payment amount due
 
                     '//Compare paid by global account and due
-                    If AMT1 > 0 And AMT1 > AMT2 Then
+                    If TotalReceipt > 0 And TotalReceipt > AmountDue Then
                         ' Shown with 2 decimals whatever P_DEC_AMT_FOR is.
-                        MsgBox("- Total Receipt : " & ToDoubleFormat(AMT1, 2) & " is bigger than" & vbNewLine & _
-                               "- Amount Due : " & ToDoubleFormat(AMT2, 2) & vbNewLine & _
+                        MsgBox("- Total Receipt : " & ToDoubleFormat(TotalReceipt, 2) & " is bigger than" & vbNewLine & _
+                               "- Amount Due : " & ToDoubleFormat(AmountDue, 2) & vbNewLine & _
                                "Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
                         Return True
                     End If
@@ -176,18 +176,18 @@ Partial Public Class AR_PY
                 ' Num, and the second AcceptChanges makes Num part of their original values. After
                 ' int_status is set, Update sees every row as Modified.
                 DT_TEMP.AcceptChanges()
-                DT_TEMP.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.var_id) = Num)
+                DT_TEMP.Rows.Cast(Of DataRow).ToList.ForEach(Sub(R) R(Cn.var_id) = Num)
                 DT_TEMP.AcceptChanges()
-                DT_TEMP.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.int_status) = 1)
+                DT_TEMP.Rows.Cast(Of DataRow).ToList.ForEach(Sub(R) R(Cn.int_status) = 1)
 
                 cmdo = New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(1))
                 Da(1).Update(DT_TEMP)
 
                     '//Save detail detail of apply to invoice
                     DT_APP_ITE_1.AcceptChanges()
-                    DT_APP_ITE_1.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.var_id) = Num)
+                    DT_APP_ITE_1.Rows.Cast(Of DataRow).ToList.ForEach(Sub(R) R(Cn.var_id) = Num)
                     DT_APP_ITE_1.AcceptChanges()
-                    DT_APP_ITE_1.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.int_status) = 1)
+                    DT_APP_ITE_1.Rows.Cast(Of DataRow).ToList.ForEach(Sub(R) R(Cn.int_status) = 1)
 
                     cmdo = New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(2))
                     Da(2).Update(DT_APP_ITE_1)
@@ -195,9 +195,9 @@ Partial Public Class AR_PY
                 If C_TYPE.Text.Trim = "Apply to Sale Invoice" Then
                     '//Save detail detail of apply to credit
                     DT_APP_ITE_2.AcceptChanges()
-                    DT_APP_ITE_2.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.var_id) = Num)
+                    DT_APP_ITE_2.Rows.Cast(Of DataRow).ToList.ForEach(Sub(R) R(Cn.var_id) = Num)
                     DT_APP_ITE_2.AcceptChanges()
-                    DT_APP_ITE_2.Rows.Cast(Of DataRow).ToList.ForEach(Sub(F) F(Cn.int_status) = 1)
+                    DT_APP_ITE_2.Rows.Cast(Of DataRow).ToList.ForEach(Sub(R) R(Cn.int_status) = 1)
 
                     cmdo = New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(3))
                     Da(3).Update(DT_APP_ITE_2)

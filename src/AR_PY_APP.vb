@@ -26,7 +26,7 @@ Public Class AR_PY_APP
             Loading_Message(MSG_TYPE.Error, MSG_KEY.A5, ex.Message)
         End Try
     End Sub
-    Public Sub AP_PY_APP_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Public Sub AR_PY_APP_Load(sender As Object, e As EventArgs) Handles Me.Load
         MyIcon(Me)
 
         Top = 0
@@ -74,8 +74,8 @@ Public Class AR_PY_APP
                                                           ' a GL account id never matches a document entry
                                                           ' number.
                                                           Dim dr_app As DataRow = DT_TEMP.Rows.Cast(Of DataRow).Where(Function(rr) rr("var_id") = P2 And rr("var_num") = P3 And rr("var_doctype") = r("Type") And rr("var_doctype") <> "Apply to GL Account" And rr("var_docid") = r("Entry No")).FirstOrDefault()
-                                                          ' Applications of the same document by other receipt
-                                                          ' numbers under this id move from Amount Due into
+                                                          ' This receipt's applications of the same document
+                                                          ' on other invoices (var_num <> P3) move from Amount Due into
                                                           ' Applied Amount. Example: Amount Due 500.00, with
                                                           ' 120.00 applied elsewhere and 200.00 here, gives
                                                           ' Applied Amount +120.00, Amount Due 380.00 and
@@ -133,7 +133,7 @@ Public Class AR_PY_APP
                                                                                      ' A row is rejected when its document is no longer
                                                                                      ' returned. It is also rejected when its applied
                                                                                      ' amount in column 9 exceeds column 6 of the fresh
-                                                                                     ' row less what other receipts apply to it. Example:
+                                                                                     ' row less what this receipt applies to it on other invoices. Example:
                                                                                      ' column 6 at 1,000.00 with 300.00 applied elsewhere
                                                                                      ' allows at most 700.00.
                                                                                      If IsNothing(dr_row) Then Return True Else Return Not row.IsNewRow And ToDouble(row.Cells(9).Value, P_DEC_AMT_FOR) > ToDouble(dr_row(6) - OTHER_APP, P_DEC_AMT_FOR)
@@ -208,8 +208,8 @@ Public Class AR_PY_APP
         Dim DT_RATE As DataTable
         Dim RATE As Double
 
-        Dim INT As Double
-        Dim INT_FUN As Double
+        Dim APP As Double
+        Dim APP_FUN As Double
 
         Dim Count As Integer
 
@@ -240,22 +240,22 @@ Public Class AR_PY_APP
 
                                                                                                                                                     Count += 1
 
-                                                                                                                                                    INT = ToDouble(r.Cells(9).Value, P_DEC_AMT_FOR)
+                                                                                                                                                    APP = ToDouble(r.Cells(9).Value, P_DEC_AMT_FOR)
                                                                                                                                                     ' Example: 100.00 applied at rate 1.2345 gives
                                                                                                                                                     ' 123.45 in functional currency, rounded to
                                                                                                                                                     ' P_DEC_AMT_FUN places.
-                                                                                                                                                    INT_FUN = ToDouble(INT * RATE, P_DEC_AMT_FUN)
+                                                                                                                                                    APP_FUN = ToDouble(APP * RATE, P_DEC_AMT_FUN)
 
                                                                                                                                                     ' Values are positional and must follow DT_TEMP's
                                                                                                                                                     ' column order.
-                                                                                                                                                    DT_TEMP.Rows.Add({Num, Count, L_3.Text.Trim(), r.Cells(0).Value, r.Cells(1).Value, L_5.Text.Trim(), r.Cells(8).Value, INT, INT_FUN})
+                                                                                                                                                    DT_TEMP.Rows.Add({Num, Count, L_3.Text.Trim(), r.Cells(0).Value, r.Cells(1).Value, L_5.Text.Trim(), r.Cells(8).Value, APP, APP_FUN})
                                                                                                                                                 End Sub)
 
         DGV2.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList().ForEach(Sub(r)
-                                                                                                  INT = ToDouble(r.Cells(4).Value, P_DEC_AMT_FOR)
-                                                                                                  INT_FUN = ToDouble(INT * RATE_FOR, P_DEC_AMT_FUN)
+                                                                                                  APP = ToDouble(r.Cells(4).Value, P_DEC_AMT_FOR)
+                                                                                                  APP_FUN = ToDouble(APP * RATE_FOR, P_DEC_AMT_FUN)
 
-                                                                                                  DT_TEMP.Rows.Add({Num, Count + r.Index + 1, L_3.Text.Trim(), "Apply to GL Account", r.Cells(0).Value, r.Cells(2).Value, r.Cells(3).Value, INT, INT_FUN})
+                                                                                                  DT_TEMP.Rows.Add({Num, Count + r.Index + 1, L_3.Text.Trim(), "Apply to GL Account", r.Cells(0).Value, r.Cells(2).Value, r.Cells(3).Value, APP, APP_FUN})
                                                                                               End Sub)
     End Sub
     Public Sub BTN_OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles B_OK.Click
@@ -499,7 +499,7 @@ Public Class AR_PY_APP
         Dim Row As DataGridViewRow = DGV1.Rows(RowInd)
 
         If Not Row.IsNewRow Then
-            Dim ORIG As Double = ToDouble(Row.Cells(6).Value, P_DEC_AMT_FOR)
+            Dim DUE As Double = ToDouble(Row.Cells(6).Value, P_DEC_AMT_FOR)
 
             ' Ticking column 10 applies the smaller of column 6 and the remaining balance plus
             ' what this row already applies; unticking sets 0. Example: balance 300.00 with the
@@ -519,10 +519,10 @@ Public Class AR_PY_APP
                         BAL = ToDouble(BAL + App, P_DEC_AMT_FOR)
                     End If
 
-                    If ORIG >= BAL Then
+                    If DUE >= BAL Then
                         Row.Cells(9).Value = BAL
                     Else
-                        Row.Cells(9).Value = ORIG
+                        Row.Cells(9).Value = DUE
                     End If
                 Else
                     Row.Cells(9).Value = 0
@@ -530,7 +530,7 @@ Public Class AR_PY_APP
             End If
 
             ' Column 7 always holds column 6 less the applied amount.
-            Row.Cells(7).Value = ToDouble(ORIG - ToDouble(Row.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR)
+            Row.Cells(7).Value = ToDouble(DUE - ToDouble(Row.Cells(9).Value, P_DEC_AMT_FOR), P_DEC_AMT_FOR)
         End If
 
         Calculate_Master()
@@ -538,24 +538,24 @@ Public Class AR_PY_APP
     Public Property DT_TEMP As DataTable
     Public Property Params As List(Of Object)
     Public Sub Calculate_Master()
-        Dim AP1 As Double = 0
-        Dim AP2 As Double = 0
+        Dim CREDIT_APP As Double = 0
+        Dim GL_APP As Double = 0
 
         DGV1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList().ForEach(Sub(r)
-                                                                                                  AP1 += ToDouble(r.Cells(9).Value, P_DEC_AMT_FOR)
+                                                                                                  CREDIT_APP += ToDouble(r.Cells(9).Value, P_DEC_AMT_FOR)
                                                                                               End Sub)
         DGV2.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList().ForEach(Sub(r)
-                                                                                                  AP2 += ToDouble(r.Cells(4).Value, P_DEC_AMT_FOR)
+                                                                                                  GL_APP += ToDouble(r.Cells(4).Value, P_DEC_AMT_FOR)
                                                                                               End Sub)
 
-        L_8.Text = ToDoubleFormat((AP1 + AP2), P_DEC_AMT_FOR)
+        L_8.Text = ToDoubleFormat((CREDIT_APP + GL_APP), P_DEC_AMT_FOR)
         ' Balance due is amount due less discount, cash, credit applied and GL applied. Example:
         ' 1,000 − 50 − 600 − 200 − 100 = 50. When the tab control holds a single page, the amount
         ' due is shown unchanged.
-        L_11.Text = If(T.TabCount = 1, L_7.Text.Trim(), ToDoubleFormat(CDbl(L_7.Text) - CDbl(L_9.Text) - CDbl(L_10.Text) - AP1 - AP2, P_DEC_AMT_FOR))
+        L_11.Text = If(T.TabCount = 1, L_7.Text.Trim(), ToDoubleFormat(CDbl(L_7.Text) - CDbl(L_9.Text) - CDbl(L_10.Text) - CREDIT_APP - GL_APP, P_DEC_AMT_FOR))
 
-        T_1.Text = "CREDIT [" & ToDoubleFormat(AP1, P_DEC_AMT_FOR) & "]"
-        T_2.Text = "GL ACC. [" & ToDoubleFormat(AP2, P_DEC_AMT_FOR) & "]"
+        T_1.Text = "CREDIT [" & ToDoubleFormat(CREDIT_APP, P_DEC_AMT_FOR) & "]"
+        T_2.Text = "GL ACC. [" & ToDoubleFormat(GL_APP, P_DEC_AMT_FOR) & "]"
 
         ' Red marks an amount still outstanding.
         If ToDouble(L_11.Text, P_DEC_AMT_FOR) > 0 Then

@@ -31,26 +31,26 @@ Public Class AR_PY_HIS_1
       DGV1.IsNumberDoubleFormatIndex = _NumberFormatIndex.ToArray
       DGV1.IsNumberDoubleIndex = _NumberIndex.ToArray
       DGV1.AutoResizeColumns()
-      Dim _Original As Double = 0, _Cash As Double = 0, _Disc As Double = 0
+      Dim _Applied As Double = 0, _Cash As Double = 0, _Disc As Double = 0
       ' Rows marked "Deleted" are left out. The last three columns must be applied, discount and
       ' cash, in that order, so the procedure's column order has to stay fixed.
       DGV1.Rows.Cast(Of DataGridViewRow).Where(Function(r As DataGridViewRow) (Not r.IsNewRow And r.Cells("Status").Value <> "Deleted")).ToList.ForEach(Sub(r)
                                                                                                                                                                 With Me.DGV1
                                                                                                                                                                   Dim col As Integer = .ColumnCount
-                                                                                                                                                                  _Original += ToDouble(r.Cells(col - 3).Value, Params(1))
+                                                                                                                                                                  _Applied += ToDouble(r.Cells(col - 3).Value, Params(1))
                                                                                                                                                                   _Disc += ToDouble(r.Cells(col - 2).Value, Params(1))
                                                                                                                                                                   _Cash += ToDouble(r.Cells(col - 1).Value, Params(1))
                                                                                                                                                                 End With
                                                                                                                                                               End Sub)
-      L_7.Text = ToDoubleFormat(_Original, Params(1))
+      L_7.Text = ToDoubleFormat(_Applied, Params(1))
       L_8.Text = ToDoubleFormat(_Disc, Params(1))
       L_9.Text = ToDoubleFormat(_Cash, Params(1))
-      L_10.Text = ToDoubleFormat(_Disc + _Cash + _Original, Params(1))
+      L_10.Text = ToDoubleFormat(_Disc + _Cash + _Applied, Params(1))
 
       ' Balance is the original amount in L_6 minus everything paid, rounded to Params(1) places.
       ' For example, 1,000.00 - (600 + 50 + 100) = 250.00, shown in red. L_6 must hold the
       ' original amount before the form loads.
-      Dim balance As Double = ToDouble(ToDouble(L_6.Text.Trim, Params(1)) - (_Disc + _Cash + _Original), Params(1))
+      Dim balance As Double = ToDouble(ToDouble(L_6.Text.Trim, Params(1)) - (_Disc + _Cash + _Applied), Params(1))
       L_11.Text = ToDoubleFormat(balance, Params(1))
       ' Only a positive balance turns red, and nothing here resets the colour.
       If balance > 0 Then L_11.ForeColor = Drawing.Color.Red
@@ -59,7 +59,7 @@ Public Class AR_PY_HIS_1
     End Try
   End Sub
 
-  Public Sub AP_PY_APP_Load(sender As Object, e As EventArgs) Handles Me.Load
+  Public Sub AR_PY_HIS_1_Load(sender As Object, e As EventArgs) Handles Me.Load
     MyIcon(Me)
     Me.Top = 0
     Call Load_Press()
@@ -71,12 +71,12 @@ Public Class AR_PY_HIS_1
     If MyPermission(FrmRep.All, Permission.Inquiry, "AR_PY") Then Exit Sub
     Dim r As DataGridViewRow = DGV1.Rows(e.RowIndex)
     ' An open AR_PY child is reused rather than opening a second one.
-    Dim F As Form = GetChild("AR_PY", "AR_PY")
+    Dim Child As Form = GetChild("AR_PY", "AR_PY")
     Dim _Frm As AR_PY = Nothing
-    If IsNothing(F) Then
+    If IsNothing(Child) Then
       _Frm = New AR_PY
     Else
-      _Frm = F
+      _Frm = Child
     End If
     With _Frm
       .BringToFront()

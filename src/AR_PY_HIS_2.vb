@@ -4,14 +4,14 @@ Public Class AR_PY_HIS_2
     Public Sub Load_Press()
         Try
 
-            Dim _PyType As Double
+            Dim _Applied As Double
 
             ' Params(0) and Params(1) are the procedure keys and Params(2) the decimal places, so
             ' Params needs three items before Load.
             DGV1.DataSource = GetProcedure("AME_PRO_LOAD_PY_HIS", "P1", Params(0), "P2", Params(1)).Tables(0)
             Dim dgvStyle = New DataGridViewCellStyle With {.Alignment = DataGridViewContentAlignment.MiddleRight}
 
-            Dim _double As New List(Of Integer)
+            Dim _doubleIndex As New List(Of Integer)
             Dim _doubleformat As New List(Of String)
             DGV1.Columns.Cast(Of DataGridViewColumn).ToList.ForEach(Sub(c)
                                                                         Select Case c.ValueType
@@ -19,24 +19,24 @@ Public Class AR_PY_HIS_2
                                                                             Case GetType(Double), GetType(Decimal)
                                                                                 ' Each numeric column gets "N" plus the digit count;
                                                                                 ' with Params(2) = 2 this is "N2", showing 1,234.50.
-                                                                                _double.Add(c.Index) : _doubleformat.Add("N" & Params(2))
+                                                                                _doubleIndex.Add(c.Index) : _doubleformat.Add("N" & Params(2))
                                                                         End Select
                                                                     End Sub)
             ' The two arrays are matched by position, so they must be filled together.
             DGV1.IsNumberDoubleFormatIndex = _doubleformat.ToArray
-            DGV1.IsNumberDoubleIndex = _double.ToArray
+            DGV1.IsNumberDoubleIndex = _doubleIndex.ToArray
             DGV1.AutoResizeColumns()
 
             ' Only rows whose Status is not "Deleted" are summed, and the amount is taken from the
             ' last column, so the query must keep the amount column last.
             DGV1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow And r.Cells("Status").Value <> "Deleted").ToList.ForEach(Sub(r)
-                                                                                                                                              _PyType += ToDouble(r.Cells(DGV1.ColumnCount - 1).Value, Params(2))
+                                                                                                                                              _Applied += ToDouble(r.Cells(DGV1.ColumnCount - 1).Value, Params(2))
                                                                                                                                           End Sub)
 
-            L_7.Text = ToDoubleFormat(_PyType, Params(2))
+            L_7.Text = ToDoubleFormat(_Applied, Params(2))
             ' The balance is the amount in L_6 minus the applied total, rounded to Params(2)
             ' digits, e.g. 1,000.00 - 750.50 = 249.50.
-            Dim _balance As Double = ToDouble(ToDouble(L_6.Text.Trim, Params(2)) - _PyType, Params(2))
+            Dim _balance As Double = ToDouble(ToDouble(L_6.Text.Trim, Params(2)) - _Applied, Params(2))
             L_11.Text = ToDoubleFormat(_balance, Params(2))
             ' Only a positive balance turns red; zero or negative keeps the designer color.
             If _balance > 0 Then L_11.ForeColor = Color.Red
@@ -46,7 +46,7 @@ Public Class AR_PY_HIS_2
         End Try
     End Sub
 
-    Public Sub AP_PY_APP_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Public Sub AR_PY_HIS_2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         MyIcon(Me)
         Top = 0
         Load_Press()

@@ -48,7 +48,7 @@ Public Class AR_PY_ITE
     End Sub
 
     ' -------------------- Process Load -------------------- '
-    Sub AP_PY_APP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Sub AR_PY_ITE_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyIcon(Me)
         Me.Top = 0
 
@@ -75,8 +75,8 @@ Public Class AR_PY_ITE
             DGV1.Rows.Clear()
 
             dt.Rows.Cast(Of DataRow).ToList.ForEach(Sub(r)
-                                                         ' Restores amounts already applied earlier in this
-                                                         ' session for the same document, item and line.
+                                                         ' Restores the amounts this receipt already holds (saved
+                                                         ' or entered) for the same document, item and line.
                                                          Dim rF As DataRow = DT_APP_ITE_1.Rows.Cast(Of DataRow).Where(Function(rr) rr("var_id") = P2 And rr("var_num") = P3 And rr("var_itemid") = r("var_itemid") And rr("int_poline") = r("int_poline")).FirstOrDefault
                                                          If Not IsNothing(rF) Then
                                                              r("dou_app") = ToDouble(rF("dou_app"), P_DEC_AMT_FOR)

@@ -119,7 +119,7 @@ Public Class AR_RF
             Dim Rate As Double = ToDoubleNoRound(T_RATE.Text), Amt As Double = ToDouble(T_AMT.Text, P_DEC_AMT_FOR)
             Dim FunAmt As Double = ToDouble(Amt * Rate, P_DEC_AMT_FUN), NUM As String = GetFunction("AME_FUN_PREFIX", "P1", "AR-RF", "P2", 1)
             For Each r As DataRow In Ds.Tables(0).Rows : r("var_id") = NUM : Next
-            Dim Cmd As New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(0))
+            Dim Builder As New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(0))
             Da(0).Update(Ds.Tables(0))
             InsertTable("ame_ar_rf", "var_id", NUM, "dat_date", D_DATE.Value.Date.Add(Now.TimeOfDay), "var_cusid", T_CUS.Text, "var_cur", T_CUR.Text,
                         "dou_rate", Rate, "var_pyid", T_PY.Text, "var_accid", T_ACC.Text.Trim, "var_desc", T_DESC.Text.Trim, "dou_amt", Amt,

@@ -30,7 +30,7 @@ Public Class AR_RF_APP
     End Sub
 
     'form setting
-    Public Sub AP_PY_APP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Public Sub AR_RF_APP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MyIcon(Me)
         Me.Top = 0
         ' Params(3) to Params(6) hold the foreign amount decimals, functional amount decimals,
@@ -201,8 +201,7 @@ Public Class AR_RF_APP
                             .Pro_ProcedureName = "AME_PRO_DIALOG_MT_ACC"
                             .Pro_Param.Add(R.Cells(0).Value)
                             .Pro_Param.Add("TRUE")
-                            ' 1 is DialogResult.OK.
-                            If .ShowDialog = 1 Then
+                            If .ShowDialog = Windows.Forms.DialogResult.OK Then
                                 Dim DIALOG_R As DataGridViewRow = .dgv.SelectedRows(0)
                                 R.Cells("Account Id").Value = DIALOG_R.Cells(0).Value
                                 R.Cells("Account Name").Value = DIALOG_R.Cells(1).Value
@@ -219,7 +218,7 @@ Public Class AR_RF_APP
                 Case "Description"
                     Dim Cell As DataGridViewCell = DGV2.Rows(DGV2.CurrentCell.RowIndex).Cells("Description")
                     Using _DIALOG As New DESC(NullOK(Cell.Value).TrimEnd)
-                        If _DIALOG.ShowDialog = 1 Then
+                        If _DIALOG.ShowDialog = Windows.Forms.DialogResult.OK Then
                             Cell.Value = _DIALOG.T_DESC.Text.TrimEnd
                         End If
                     End Using
@@ -229,7 +228,7 @@ Public Class AR_RF_APP
                             .Pro_ProcedureName = "AME_PRO_DIALOG_MT_CLA"
                             .Pro_Param.Add(R.Cells(2).Value)
                             .Pro_Param.Add("TRUE")
-                            If .ShowDialog = 1 Then
+                            If .ShowDialog = Windows.Forms.DialogResult.OK Then
                                 Dim DIALOG_R As DataGridViewRow = .dgv.SelectedRows(0)
                                 R.Cells(2).Value = DIALOG_R.Cells(0).Value
                             End If

@@ -160,7 +160,7 @@ Public Class AR_SM
                 If MyPermission(FrmRep.Form, Permission.Edit, UCase(Me.Name)) = True Then Exit Sub
             End If
 
-            'Check valid period
+            'Check the entry (type, customer, delivery person, ship address, lines, invoices)
             If Permission_Save(C_TYPE.Text.Trim) = True Then Exit Sub
 
             Dim NUM As String = Nothing
@@ -231,7 +231,8 @@ Public Class AR_SM
             Call ExecuteProcedue("AME_PRO_UPDATE_PMT_STATUS", "P1", STR_CODE, "P2", T_ID.Text.Trim, "P3", T_CUR.Text.Trim)
 
             ' The position is stored in ARR_INDEX(FrmRep.AR_SM) and B_N is clicked, so the form
-            ' reloads the entry from the database. The same pair of steps follows a delete and a finder pick.
+            ' reloads the entry from the database. The same pair of steps follows a delete and a pick
+            ' from the B_ID lookup or the T_ID popup.
             ARR_INDEX(FrmRep.AR_SM) = INDEX_NUM("ame_ar_sm", NUM, "")
             B_N.PerformClick()
         Catch ex As Exception
@@ -360,11 +361,11 @@ Public Class AR_SM
             Dt = GetTable("ame_ar_in T1", "T1.var_id, T1.var_cusid", Nothing, New Object() {"T1.var_id", "IN", arr}, Nothing, Nothing)
             Dt.PrimaryKey = New DataColumn() {Dt.Columns(0), Dt.Columns(1)}
 
-            Dim rTemp As DataGridViewCell = (From r As DataGridViewRow In DGV.Rows Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "" And IsNothing(Dt.Rows.Find(New Object() {r.Cells("Num").Value, T_CUS.Text.Trim}))) Select r.Cells("Num")).FirstOrDefault
+            Dim BadCell As DataGridViewCell = (From r As DataGridViewRow In DGV.Rows Where (Not r.IsNewRow And NullOK(r.Cells("Num").Value) <> "" And IsNothing(Dt.Rows.Find(New Object() {r.Cells("Num").Value, T_CUS.Text.Trim}))) Select r.Cells("Num")).FirstOrDefault
 
-            If Not IsNothing(rTemp) Then
-                MsgBox("The customer you chosen is not exist invoice: '" & rTemp.Value & "'. Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
-                DGV.CurrentCell = DGV.Rows(rTemp.RowIndex).Cells(0)
+            If Not IsNothing(BadCell) Then
+                MsgBox("The customer you chosen is not exist invoice: '" & BadCell.Value & "'. Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
+                DGV.CurrentCell = DGV.Rows(BadCell.RowIndex).Cells(0)
                 Return True
             End If
 
@@ -398,16 +399,16 @@ Public Class AR_SM
                     ' Rows whose full key was not found are matched again on item, cell 3 and UOM
                     ' joined as text, ignoring Num and Line. A row with no match even on that is
                     ' reported.
-                    rTemp = RS.Where(Function(r) Not RS_FOUND.Select(Function(r1) r1.Cells(0).Value & r1.Cells(3).Value & r1.Cells(4).Value).ToList.Contains _
+                    BadCell = RS.Where(Function(r) Not RS_FOUND.Select(Function(r1) r1.Cells(0).Value & r1.Cells(3).Value & r1.Cells(4).Value).ToList.Contains _
                                          (r.Cells(0).Value & r.Cells(3).Value & r.Cells(4).Value)).Select(Function(r) r.Cells(0)).FirstOrDefault
 
-                    If Not IsNothing(rTemp) Then
-                        MsgBox("The item with record id: '" & rTemp.Value & "' is not exist in sales." & vbNewLine & "Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
-                        DGV.CurrentCell = rTemp
+                    If Not IsNothing(BadCell) Then
+                        MsgBox("The item with record id: '" & BadCell.Value & "' is not exist in sales." & vbNewLine & "Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
+                        DGV.CurrentCell = BadCell
                         Return True
                     End If
 
-                    rTemp = RS_FOUND.Where(Function(r)
+                    BadCell = RS_FOUND.Where(Function(r)
                                                Dim r1 As DataRow = Dt.Rows.Find(New Object() {r.Cells("Num").Value, r.Cells("Line").Value, r.Cells(0).Value, _
                                                                                               r.Cells(3).Value, r.Cells(4).Value})
 
@@ -428,12 +429,12 @@ Public Class AR_SM
                                                Return False
                                            End Function).Select(Function(r) r.Cells(9)).FirstOrDefault
 
-                    If Not IsNothing(rTemp) Then
-                        DGV.CurrentCell = rTemp
+                    If Not IsNothing(BadCell) Then
+                        DGV.CurrentCell = BadCell
                         Return True
                     End If
 
-                    rTemp = RS_FOUND.Where(Function(r)
+                    BadCell = RS_FOUND.Where(Function(r)
                                                Dim r1 As DataRow = Dt.Rows.Find(New Object() {r.Cells("Num").Value, r.Cells("Line").Value, r.Cells(0).Value, _
                                                                                               r.Cells(3).Value, r.Cells(4).Value})
 
@@ -450,8 +451,8 @@ Public Class AR_SM
                                                Return False
                                            End Function).Select(Function(r) r.Cells(10)).FirstOrDefault
 
-                    If Not IsNothing(rTemp) Then
-                        DGV.CurrentCell = rTemp
+                    If Not IsNothing(BadCell) Then
+                        DGV.CurrentCell = BadCell
                         Return True
                     End If
                 Else
@@ -496,7 +497,7 @@ Public Class AR_SM
 
         ' The command builder gives Da(0) the insert command. All rows added above are in Added
         ' state, so Update only inserts.
-        Dim Cmd As New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(0))
+        Dim Builder As New MySql.Data.MySqlClient.MySqlCommandBuilder(Da(0))
         Da(0).Update(Ds.Tables(0))
     End Sub
     Sub Pagination(ByVal Num As String, ByVal Type As String)
@@ -667,7 +668,7 @@ Public Class AR_SM
                     Handles T_CUS.KeyPress, T_EMP.KeyPress, _
                             T_ID.KeyPress, T_SA.KeyPress
         Try
-            If e.KeyChar = Chr(13) Then
+            If e.KeyChar = ControlChars.Cr Then
                 Dim tempForm As New SHOW
                 tempForm.TopLevel = False
                 ' An inline popup opens under the text box and stretches to the grid's right edge.
@@ -816,11 +817,11 @@ Public Class AR_SM
         End Select
     End Sub
     Private Sub DGV_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DGV.CellContentDoubleClick, DGV.CellContentClick
-        Dim K_GRID As Boolean
+        Dim IsTickColumn As Boolean
         If {11}.Contains(e.ColumnIndex) Then
-            K_GRID = True
+            IsTickColumn = True
         End If
-        If K_GRID = True Then
+        If IsTickColumn = True Then
             ' A check box cell only raises CellValueChanged once its edit is committed. Ending the
             ' edit here makes DGV_Changed react on the click.
             DGV.EndEdit()

@@ -17,18 +17,18 @@ Public Class AR_SM_HIS
             Dim align = New DataGridViewCellStyle
             align.Alignment = DataGridViewContentAlignment.MiddleRight
             Dim INT_DOU_IND As New List(Of Integer)
-            Dim INT_DOU_FORMAT As New List(Of String)
+            Dim STR_DOU_FORMAT As New List(Of String)
             With DGV1
                 Dim format = Sub(c As DataGridViewColumn)
                                  Select Case c.ValueType
                                      Case GetType(DateTime), GetType(Date)
                                          c.DefaultCellStyle.Format = "dd-MMM-yyyy hh:mm:ss tt"
                                      Case GetType(Double), GetType(Decimal)
-                                         INT_DOU_IND.Add(c.Index) : INT_DOU_FORMAT.Add("N" & Params(2))
+                                         INT_DOU_IND.Add(c.Index) : STR_DOU_FORMAT.Add("N" & Params(2))
                                  End Select
                              End Sub
                 .Columns.Cast(Of DataGridViewColumn).ToList.ForEach(format)
-                .IsNumberDoubleFormatIndex = INT_DOU_FORMAT.ToArray
+                .IsNumberDoubleFormatIndex = STR_DOU_FORMAT.ToArray
                 .IsNumberDoubleIndex = INT_DOU_IND.ToArray
                 .AutoResizeColumns()
                 ' Both tables need an "Item Name" column, or this line throws.
@@ -39,17 +39,17 @@ Public Class AR_SM_HIS
                 ' The earlier ToArray calls already copied the lists into DGV1, so clearing them
                 ' here does not affect its formats.
                 INT_DOU_IND.Clear()
-                INT_DOU_FORMAT.Clear()
+                STR_DOU_FORMAT.Clear()
                 Dim format = Sub(c As DataGridViewColumn)
                                  Select Case c.ValueType
                                      Case GetType(DateTime), GetType(Date)
                                          c.DefaultCellStyle.Format = "dd-MMM-yyyy hh:mm:ss tt"
                                      Case GetType(Double), GetType(Decimal)
-                                         INT_DOU_IND.Add(c.Index) : INT_DOU_FORMAT.Add("N" & Params(2))
+                                         INT_DOU_IND.Add(c.Index) : STR_DOU_FORMAT.Add("N" & Params(2))
                                  End Select
                              End Sub
                 .Columns.Cast(Of DataGridViewColumn).ToList.ForEach(format)
-                .IsNumberDoubleFormatIndex = INT_DOU_FORMAT.ToArray
+                .IsNumberDoubleFormatIndex = STR_DOU_FORMAT.ToArray
                 .IsNumberDoubleIndex = INT_DOU_IND.ToArray
                 .AutoResizeColumns()
                 .Columns.Item("Item Name").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
@@ -82,7 +82,7 @@ Public Class AR_SM_HIS
             Loading_Message(MSG_TYPE.ERROR_MSG, MSG_KEY.ERROR_MSG, ex.Message)
         End Try
     End Sub
-    Sub AP_PY_APP_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Sub AR_SM_HIS_Load(sender As Object, e As EventArgs) Handles Me.Load
         MyIcon(Me) : Me.Top = 0 : Load_Press()
     End Sub
     Sub DGV_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV1.CellDoubleClick, DGV2.CellDoubleClick
