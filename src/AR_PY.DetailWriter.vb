@@ -11,10 +11,10 @@ Imports System.Data.SqlClient
 Partial Public Class AR_PY
     Inherits System.Windows.Forms.Form
 
-    Partial Friend Class DetailWriter
+    Friend Class DetailWriter
         Public Num As String, Rate As Double, Owner As AR_PY
 
-        Partial Friend Class InvoiceLine
+        Friend Class InvoiceLine
 
             Public InvoiceRates As DataTable
             Public Applied, Cash, Discount As Double, Total As Double, AppliedHome As Double, TotalHome As Double, CashHome As Double, DiscountHome As Double, Count As Integer, InvoiceRate As Double

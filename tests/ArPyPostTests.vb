@@ -3,7 +3,7 @@ Imports CustomClass
 Imports Lib2
 Imports Xunit
 
-' Receive Payment (AR_PY), part 2: post, journal, repost, unpost, the GL and prepayment types, print, attachments, item,
+' Receive Payment (AR_PY): post, journal, repost, unpost, the GL and prepayment types, print, attachments, item,
 ' rate and the invoice, through AR_PY as SYSMAIN's "Receive Payment" creates it.
 Public Class ArPyPostTests
     Private Cus, Inv, Acc, Rcp As String

@@ -3,7 +3,7 @@ Imports CustomClass
 Imports Lib2
 Imports Xunit
 
-' Receive Payment (AR_PY), part 1: a new receipt, lookups, amounts, auto payment, save, find and delete, through AR_PY
+' Receive Payment (AR_PY): a new receipt, lookups, amounts, auto payment, save, find and delete, through AR_PY
 ' as SYSMAIN's "Receive Payment" creates it.
 Public Class ArPyTests
     Private Cus, Inv1, Inv2, Cur, Pm As String
