@@ -105,14 +105,14 @@ Partial Public Class AR_PY
 
                 If Type = "Prepayment" Then
                     '//Check amount paid by account is greater than amount due.
-                    Dim TotalReceipt, AmountDue As Double
-                    TotalReceipt = ToDouble(GetFunction("AME_FUN_AP_PY_PAID", "P1", "AR-PY", "P2", T_ID.Text.Trim, "P3", P_DEC_AMT_FOR), P_DEC_AMT_FOR)  '//Total value receipted via inventory and tax
+                    Dim Paid, AmountDue As Double
+                    Paid = ToDouble(GetFunction("AME_FUN_AP_PY_PAID", "P1", "AR-PY", "P2", T_ID.Text.Trim, "P3", P_DEC_AMT_FOR), P_DEC_AMT_FOR)  '//What has been used of this prepayment
                     AmountDue = ToDouble(ToDouble(T_DISC.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_APP.T_1.Text.Trim, P_DEC_AMT_FOR) + ToDouble(T_CASH.T_1.Text.Trim, P_DEC_AMT_FOR), P_DEC_AMT_FOR) '//Total payment amount due
 
                     '//Compare paid by global account and due
-                    If TotalReceipt > 0 And TotalReceipt > AmountDue Then
+                    If Paid > 0 And Paid > AmountDue Then
                         ' Shown with 2 decimals whatever P_DEC_AMT_FOR is.
-                        MsgBox("- Total Receipt : " & ToDoubleFormat(TotalReceipt, 2) & " is bigger than" & vbNewLine & _
+                        MsgBox("- Total Receipt : " & ToDoubleFormat(Paid, 2) & " is bigger than" & vbNewLine & _
                                "- Amount Due : " & ToDoubleFormat(AmountDue, 2) & vbNewLine & _
                                "Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
                         Return True
